@@ -1,0 +1,9 @@
+namespace ralrero.client.Models.Settings
+{
+    /// <summary>
+    /// Declares no members.
+    /// </summary>
+    internal class CameraSettingsDTO
+    {
+    }
+}

@@ -1,0 +1,18 @@
+using Microsoft.EntityFrameworkCore;
+
+namespace ralrero.data.Models
+{
+    [Keyless]
+    public partial class DiscussEnd
+    {
+        public string wynik { get; set; }
+
+        /// <summary>
+        /// Stored as its underlying number, so a value the enum does not name still loads without
+        /// error.
+        /// </summary>
+        public DiscussAskStatus status { get; set; }
+
+        public int uid { get; set; }
+    }
+}

@@ -1,0 +1,9 @@
+using Microsoft.EntityFrameworkCore;
+
+namespace ralrero.data.Models
+{
+    [Keyless]
+    public partial class GlosowaniaPoliczTajne
+    {
+    }
+}

@@ -1,0 +1,14 @@
+using ralrero.data.DataAccess;
+using ralrero.data.Models;
+using ralrero.data.Repositories.Interfaces;
+
+namespace ralrero.data.Repositories;
+
+/// <summary>
+/// No access modifier, so internal; adds nothing beyond the base repository.
+/// </summary>
+class TransmisjaUstawieniumRepository : BaseRepository<TransmisjaUstawienium>, ITransmisjaUstawieniumRepository
+{
+    public TransmisjaUstawieniumRepository(ralreroContext ralreroContext) : base(ralreroContext)
+    { }
+}

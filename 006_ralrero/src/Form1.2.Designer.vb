@@ -1,0 +1,54 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ArchiwumEMAILToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StartToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents TableLayoutPanel4 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents users As System.Windows.Forms.ListView
+    Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents wyloguj As System.Windows.Forms.Button
+    Friend WithEvents chat_status As System.Windows.Forms.Label
+    Friend WithEvents DToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmenu_glosowanie As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GłosowanieToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents rejestr As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents ZarządToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents glosowanie As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents KonfiguratorToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UruchomPulpitToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents wyslijdokumenty As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpenFileDialog2 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents UstawieniaToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SdfToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UstawFolderNotatekToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents raportyobecnosci As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents dokumentyprzeslane As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents WyłączAutologowanieToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menu_zaproszenia As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menu_wyslij_email As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menu_wyslij_sms As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents menu_posiedzenia As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmenu_posiedzenia As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents PokażPosiedzenieWAsystencieToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ĄdkuObradToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmenu_ustawienia_posiedzenia As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents harmonogram_menu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PomocToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents asdasd As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents spolaczenie As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents comet As System.Windows.Forms.WebBrowser
+    Friend WithEvents PokażFolderAplikacjiToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GłosowanieToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmenu_ankieta As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents WypowiedźToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MinutToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+End Class

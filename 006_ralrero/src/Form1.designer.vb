@@ -1,0 +1,57 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents browser As System.Windows.Forms.WebBrowser
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents Status As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents wersja As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents status_zalogowany As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents TableLayoutPanel2 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents MenuStrip2 As System.Windows.Forms.MenuStrip
+    Friend WithEvents PomocToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OProgramieToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents ZalogujSięToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents FolderBrowserDialog1 As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents menu_przerwa As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mp5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mp10 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mp15 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mp20 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mp25 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mp30 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mp45 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mp60 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ContextMenu As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents cmenu_zmien_nazwe As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmenu_usun_zalacznik As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents cmenu_zatwierdz_uchwale As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmenu_uchwala_separator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents menu_sesje As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menu_komisje As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menu_komunikator As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menu_ustawienia As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents kredyty1 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents kredyty2 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents bw As System.ComponentModel.BackgroundWorker
+    Friend WithEvents cmenu_edytuj_link As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ArchiwumSMSToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents bwStatus As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents bwProgress As System.Windows.Forms.ToolStripProgressBar
+    Friend WithEvents ZarzadzanieKontaktamiV2ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UkryjNarzędziaToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TableLayoutPanel3 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents stzalogowany As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
+    Friend WithEvents PingPong As System.Windows.Forms.Timer
+    Friend WithEvents ni As System.Windows.Forms.NotifyIcon
+    Friend WithEvents ContextMenuStrip1 As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ZmininalizujDoPaskaZadańToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ZamknijProgramToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents logowacz As Timer
+    Friend WithEvents ToolStripSeparator2 As ToolStripSeparator
+End Class
