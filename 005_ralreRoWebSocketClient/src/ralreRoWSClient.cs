@@ -6,7 +6,6 @@ using Microsoft.Extensions.Logging;
 using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
 using SocketIOClient;
-using SocketIOClient.EventArguments;
 using System;
 using System.Threading.Tasks;
 
@@ -15,6 +14,8 @@ namespace ralreRo.WebSocketClient
     /// <summary>
     /// klasa implementuj¹ca komunikacjê z serwerem websocket za pomoc¹ socket.oi
     /// </summary>
+    internal sealed record ReceivedEventArgs(string Event, SocketIOResponse Response);
+
     internal class ralreRoWSClient : IeSesjaWSClient
     {
         private ralreRoWebSockeClientEvents _events = new ralreRoWebSockeClientEvents();
@@ -95,7 +96,7 @@ namespace ralreRo.WebSocketClient
 
             Socket.OnConnected += Socket_OnConnected;
             Socket.OnDisconnected += Socket_OnDisconnected;
-            Socket.OnReceivedEvent += Socket_OnReceivedEvent;
+            Socket.OnAny((name, response) => Socket_OnReceivedEvent(Socket, new ReceivedEventArgs(name, response)));
 
             Socket.OnPing += Socket_OnPing;
             Socket.OnPong += Socket_OnPong;
