@@ -18,7 +18,7 @@ namespace ralrero.data.Services
 {
     public sealed partial class AgendasService : BaseService, IAgendasService
     {
-        public async Task UpdateAgendaItem(UserDTO currentUser, int sessionId, int agendaId, AgendaFormDTO request)
+        public async Task UpdateAgendaItem(int sessionId, int agendaId, AgendaFormDTO request, UserDTO currentUser)
         {
             // Async flow lets the ambient transaction follow the awaits below, so every write
             // commits only once Complete is reached.

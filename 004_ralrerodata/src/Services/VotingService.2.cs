@@ -99,7 +99,7 @@ namespace ralrero.data.Services
                     }).First();
                 // Labels are compared exactly, with no trimming or case folding, unlike the parse
                 // helpers below.
-                var onlyAbstainWstrzymujeSieNieWiem = votes.Where(x => x.Option == "WSTRZYMUJĘ SIĘ" || x.Option == "WSTRZYMUJĘ SIĘ" || x.Option == "NIE WIEM")
+                var onlyAbstainWstrzymujeSieNieWiem = votes.Where(x => x.Option == "WSTRZYMUJĘ SIĘ" || x.Option == "WSTRZYMUJE SIE" || x.Option == "NIE WIEM")
                     .Select(x => new
                     {
                         count = x.Count,
@@ -378,10 +378,9 @@ namespace ralrero.data.Services
                 case "PRZECIW":
                     return VotingAnswerEnum.Against;
 
-                // C# rejects duplicate case labels, so these two labels that look alike must
-                // differ in their characters. Both spellings are accepted.
+                // Both spellings are accepted: with Polish letters and without them.
                 case "WSTRZYMUJĘ SIĘ":
-                case "WSTRZYMUJĘ SIĘ":
+                case "WSTRZYMUJE SIE":
                 case "NIE WIEM":
                     return VotingAnswerEnum.Abstain;
 
@@ -417,7 +416,7 @@ namespace ralrero.data.Services
                     return VotingAnswerEnum.Against;
 
                 case "WSTRZYMUJĘ SIĘ":
-                case "WSTRZYMUJĘ SIĘ":
+                case "WSTRZYMUJE SIE":
                 case "NIE WIEM":
                     return VotingAnswerEnum.Abstain;
 
@@ -454,7 +453,7 @@ namespace ralrero.data.Services
                     return VotingAnswerEnum.Against;
 
                 case "WSTRZYMUJĘ SIĘ":
-                case "WSTRZYMUJĘ SIĘ":
+                case "WSTRZYMUJE SIE":
                 case "NIE WIEM":
                     return VotingAnswerEnum.Abstain;
 

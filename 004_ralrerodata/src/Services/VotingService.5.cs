@@ -116,7 +116,7 @@ public sealed partial class VotingService : BaseService, IVotingService
         }
     }
 
-    public async Task<addVotingDTO> AddVoting(addVotingDTO votingDTO, UserDTO currentUser, int pid)
+    public async Task<addVotingDTO> AddVoting(int pid, addVotingDTO votingDTO, UserDTO currentUser)
     {
         using var scope = new TransactionScope(TransactionScopeAsyncFlowOption.Enabled);
         try

@@ -39,7 +39,7 @@ namespace ralrero.data.Services
         /// </summary>
         /// <param name="votingDTO">Voting data</param>
         /// <param name="pid">Session point id</param>
-        public async Task<addVotingDTO> UpdateVoting(addVotingDTO votingDTO, UserDTO currentUser, int pid)
+        public async Task<addVotingDTO> UpdateVoting(int pid, addVotingDTO votingDTO, UserDTO currentUser)
         {
             // Async flow lets every awaited repository call below share one ambient transaction,
             // so voting, answers, groups and edit time commit together or not at all.

@@ -11,9 +11,9 @@ namespace ralrero.data.Services.Interfaces
         /// </summary>
         Task<IEnumerable<DateTime>> GetUserLastLogin(int lid, int page, int itemsOnPage);
         /// <summary>
-        /// Returns a named tuple: a date string and the presence rows.
+        /// Returns a named tuple: the council name and the presence rows.
         /// </summary>
-        Task<(string date, IEnumerable<UserPresenceDTO> data)> GetUsersPresence(int kid, int rid, GetPresenceDTO request);
+        Task<(string rada, IEnumerable<UserPresenceDTO> data)> GetUsersPresence(int kid, int rid, GetPresenceDTO request);
         Task AssignDocumentToSession(addSessionAttachementFromRepositoryDTO atDTO, UserDTO currentUser);
         /// <summary>
         /// Same paging as GetUserLastLogin, but returns login details instead of bare dates.

@@ -3,6 +3,7 @@ using ralrero.data.DTOs.PublicDTO;
 using ralrero.data.DTOs.SessionDTO;
 using ralrero.data.DTOs.VotingDTO;
 using ralrero.data.Enums;
+using ralrero.data.Models;
 
 namespace ralrero.data.Services.Interfaces
 {
