@@ -1,0 +1,6 @@
+namespace ralrero.client.ResourceServices.Interfaces;
+
+public interface IeSesjaCadenceService
+{
+    Task<string> GetCadenceToken();
+}
