@@ -8,7 +8,7 @@ namespace Record
     using System.Text;
     using System.Threading;
     using System.Windows.Forms;
-    using Record.Properties;
+    using global::Record.Properties;
 
     public partial class Record : Form
     {
