@@ -1,5 +1,5 @@
 using DocumentFormat.OpenXml.Drawing;
-using ralrero.common.Extensions.HashExtensions;
+using ralrero.common.Extensions;
 using ralrero.data.DTOs.AuthDTO;
 using ralrero.data.DTOs.UserDTO;
 using FluentValidation;

@@ -4,7 +4,7 @@ namespace ralrero.common.Extensions
 {
     public static class HashExtensions
     {
-        public static string CreateMD5(string input)
+        public static string CreateMD5(this string input)
         {
             // Use input string to calculate MD5 hash
             using MD5 md5 = MD5.Create();

@@ -15,7 +15,7 @@ namespace ralrero.common.Helpers
             // Returns 32 hex characters from a new GUID with the dashes stripped.
             return new string(Guid.NewGuid().ToString().Replace("-", "").ToArray());
         }
-        public static string GenerateCodeWithDash(int length)
+        public static string GenerateCodeWithDash(int length = 36)
         {
             // Dashes are kept, so a length of 12 yields "xxxxxxxx-xxx". Any length above 36 yields
             // 36 characters.
@@ -53,7 +53,7 @@ namespace ralrero.common.Helpers
             return new string(Guid.NewGuid().ToString(format).Replace("-", "").Take(lenght).ToArray());
         }
 
-        public static string CheckSessionPointsCharacters(string pointName)
+        public static string CheckSessionPointsCharacters(this string pointName)
         {
             // Null or empty input returns an empty string.
             if (string.IsNullOrEmpty(pointName))

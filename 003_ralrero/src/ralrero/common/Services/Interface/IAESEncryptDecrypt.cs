@@ -13,7 +13,7 @@ namespace ralrero.common.Services.Interface
         /// </summary>
         CryptoStream EncryptStream(Stream elem, bool url);
 
-        string EncryptIntegrationPass(string elem, bool vmix);
-        string DecryptIntegrationPass(string elem, bool vmix);
+        string EncryptIntegrationPass(string elem, bool vmix = false);
+        string DecryptIntegrationPass(string elem, bool vmix = false);
     }
 }
