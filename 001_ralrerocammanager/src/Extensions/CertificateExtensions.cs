@@ -31,8 +31,8 @@ namespace ralrero.cammanager.Extensions
 
         public static X509Certificate2 GetCustomCetificate()
         {
-            var certPemPath = Path.Combine(Environment.CurrentDirectory, "Certs\\", "localhost.pem");
-            var keyPemPath = Path.Combine(Environment.CurrentDirectory, "Certs\\", "localhost-key.pem");
+            var certPemPath = Path.Combine(Environment.CurrentDirectory, "Certs", "localhost.pem");
+            var keyPemPath = Path.Combine(Environment.CurrentDirectory, "Certs", "localhost-key.pem");
 
             var pemCertificate = X509Certificate2.CreateFromPemFile(certPemPath, keyPemPath);
 

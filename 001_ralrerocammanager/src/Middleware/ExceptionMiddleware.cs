@@ -51,7 +51,7 @@ namespace ralrero.cammanager.Middleware
             switch (exceptionName)
             {
                 case nameof(ralreRoMissingCredentialException):
-                case nameof(ralreRoInvalidAccessTokenResponseException):
+                case nameof(ralreRoInvalidAccessTokenException):
                     return StatusCodes.Status401Unauthorized;
                 case nameof(ralreRoRealTimeNotConnectedException):
                     return StatusCodes.Status409Conflict;

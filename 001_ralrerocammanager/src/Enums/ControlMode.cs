@@ -1,0 +1,11 @@
+namespace ralrero.cammanager.Enums
+{
+    /// <summary>
+    /// Tryb sterowania kamerami: automatyczny (za mówcą) lub ręczny
+    /// </summary>
+    public enum ControlMode
+    {
+        Automatic,
+        Manual
+    }
+}
