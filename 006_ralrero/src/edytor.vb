@@ -29,6 +29,10 @@ Public Class edytor
     End Sub
 
 
+    Private Sub LoadFontSizes()
+        wypelnij_rozmiary_czcionek(m_size, rtb.Font.Size)
+    End Sub
+
     Private Sub LoadFontNames()
         m_font.Items.Clear()
         For Each font As FontFamily In FontFamily.Families

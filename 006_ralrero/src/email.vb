@@ -79,6 +79,10 @@ Public Class email
 
 
 #Region "Font Routines"
+    Private Sub LoadFontSizes()
+        wypelnij_rozmiary_czcionek(m_size, rtb.Font.Size)
+    End Sub
+
     Private Sub LoadFontNames()
         m_font.Items.Clear()
         For Each oFont As FontFamily In FontFamily.Families

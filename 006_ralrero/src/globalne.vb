@@ -168,6 +168,17 @@ Public Module globalne
 
 #Region "Pomocnicze"
     ''' <summary>
+    ''' Typowe rozmiary czcionek w liście edytora tekstu; zaznaczony jest rozmiar bieżący.
+    ''' </summary>
+    Public Sub wypelnij_rozmiary_czcionek(ByVal lista As ToolStripComboBox, ByVal biezacy As Single)
+        lista.Items.Clear()
+        For Each rozmiar As Integer In New Integer() {8, 9, 10, 11, 12, 14, 16, 18, 20, 22, 24, 26, 28, 36, 48, 72}
+            lista.Items.Add(rozmiar.ToString())
+        Next
+        lista.Text = biezacy.ToString()
+    End Sub
+
+    ''' <summary>
     ''' Liczba stron pliku PDF (obiekty /Type /Page).
     ''' </summary>
     Public Function liczpdf(ByVal fi As IO.FileInfo) As Integer
@@ -185,6 +196,26 @@ Public Module globalne
         Next
         Return String.Join(",", tagi)
     End Function
+
+    ''' <summary>
+    ''' Dopisuje do listy adresatów elementy źródła (Tag = numer kontaktu), pomijając te, które
+    ''' już na niej są.
+    ''' </summary>
+    Public Sub dodaj_adresatow(ByVal zrodlo As IEnumerable, ByVal cel As ListView)
+        For Each element As ListViewItem In zrodlo
+            Dim jest As Boolean = False
+            For Each adresat As ListViewItem In cel.Items
+                If CStr(adresat.Tag) = CStr(element.Tag) AndAlso adresat.Text = element.Text Then jest = True : Exit For
+            Next
+            If Not jest Then
+                With cel.Items.Add(element.Text)
+                    .Tag = element.Tag
+                    .ImageIndex = 0
+                    .ToolTipText = element.Text
+                End With
+            End If
+        Next
+    End Sub
 
     ''' <summary>
     ''' Adres e-mail w postaci nazwa@domena.pl
