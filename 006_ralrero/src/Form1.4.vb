@@ -10,6 +10,10 @@ Partial Public Class Form1
         otworz_interpelacje()
     End Sub
 
+    Private Sub ZarzadzanieKontaktamiV2ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ZarzadzanieKontaktamiV2ToolStripMenuItem.Click
+        kontakty.Show()
+    End Sub
+
     ''' <summary>
     ''' Strona startowa po zalogowaniu.
     ''' </summary>
