@@ -49,11 +49,4 @@ Public Class sesjalive
     Private Sub sesja_norvitro_pyt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles sesja_norvitro_pyt.Click
         browser.Url = New System.Uri(adres_strony("/v7/pytania.asp", "sid=" & sesid))
     End Sub
-
-    ''' <summary>
-    ''' Po zamknięciu okna żadne posiedzenie nie jest w nim otwarte (panel_glosowania sprawdza sesid).
-    ''' </summary>
-    Private Sub zamykanie(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
-        sesid = 0
-    End Sub
 End Class

@@ -16,6 +16,7 @@ Public Class LogowanieTests
     Private Shared Function Serwer() As LokalnySerwer
         Return New LokalnySerwer(
             Function(sciezka, tresc)
+                If sciezka = "/v7/pobierz_kontakty.asp" Then Return "12~Jan~Kowalski~Radny~600100200~~jan@rada.pl~3~Rada Miejska" & vbCrLf
                 If sciezka <> "/logowanie.asp" Then Return ""
                 If tresc.Contains("login=jan&haslo=tajne&") Then Return Odpowiedz_OK
                 Return "Access denied"
@@ -45,6 +46,8 @@ Public Class LogowanieTests
             Assert.True(upr_zarzadzanie)
             Assert.Equal("AUTOKEY", Global.ralrero.My.MySettings.Default.autoklucz)
             Assert.StartsWith("Jan Kowalski (15)", Global.ralrero.My.MyProject.Forms.Form1.status_zalogowany.Text)
+            ' managers get the contact list loaded at sign-in
+            Assert.Equal("600100200", Assert.Single(Global.ralrero.My.MyProject.Forms.kontakty.tkontakty).ktelefon)
         End Using
     End Sub
 
