@@ -373,9 +373,12 @@ namespace ralrero.data.Services
             }
         }
 
+        /// <summary>
+        /// The files go to MediaPath/attachments.
+        /// </summary>
         public async Task AddMultipleAttachments(int pointId, IFormCollection data, UserDTO currentUser)
         {
-            await _repository.AddAttachements(_configuration["MediaPath"] ?? string.Empty, pointId, data, currentUser);
+            await _repository.AddAttachements(Path.Combine(_configuration["MediaPath"] ?? string.Empty, "attachments"), pointId, data, currentUser);
         }
 
         /// <summary>

@@ -31,10 +31,22 @@ namespace ralrero.data.Services
     public sealed class ToolsService : BaseService, IToolsService
     {
         private readonly ILogger<ToolsService> _logger;
+        private readonly IRepositoryService _repository;
 
-        public ToolsService(IeSesjaRepository ralreRoRepository, IConfiguration configuration, IExecutionTimeMeasure measure, ILogger<ToolsService> logger) : base(ralreRoRepository, configuration, measure)
+        public ToolsService(IeSesjaRepository ralreRoRepository, IConfiguration configuration, IExecutionTimeMeasure measure, ILogger<ToolsService> logger, IRepositoryService repository) : base(ralreRoRepository, configuration, measure)
         {
             _logger = logger;
+            _repository = repository;
+        }
+
+        /// <summary>
+        /// Copies a document of the repository (MediaPath/repository) into the attachments of a
+        /// point (MediaPath/attachments).
+        /// </summary>
+        public async Task AssignDocumentToSession(addSessionAttachementFromRepositoryDTO atDTO, UserDTO currentUser)
+        {
+            var mediaPath = _configuration["MediaPath"] ?? string.Empty;
+            await _repository.AssingSessionAttachemntFromRepository(Path.Combine(mediaPath, "repository"), Path.Combine(mediaPath, "attachments"), atDTO, currentUser);
         }
 
         public async Task<UserActivityDataDTO> GetUserActivityData(int kid, int rid, DateTime dateFrom)

@@ -1957,6 +1957,34 @@ public sealed partial class UserService : BaseService, IUserService
         };
     }
 
+    /// <summary>
+    /// Login account of a person added through AddMultiplePersons: the e-mail (unique in the
+    /// cadence, checked by the caller) is the login, and a generated password waits in HasloNew
+    /// and Lpass for aktualizuj_hasla_uzytkownikow, as in AddUserLoginData.
+    /// </summary>
+    private static Uzytkownicy createUserObject(Ludzie person, UserDTO currentUser){
+        string password = StringExtenstions.GenerateCode(8);
+        return new Uzytkownicy
+        {
+            HasloNew = password,
+            Lpass = password,
+            LpassReset = DateTime.Now,
+            Imie = person.Imie,
+            Nazwisko = person.Nazwisko,
+            Email = person.Email,
+            Login = person.Email,
+            Lid = person.Id,
+            Rid = currentUser.Rid,
+            Kid = currentUser.Kid,
+            PinNowy = StringExtenstions.GenerateCode(6),
+            Aktywny = true,
+            WysylanieInterpelacji = true,
+            Dyskusja = true,
+            Import = true,
+            Eksport = true
+        };
+    }
+
     private static string? validatePhoneNumber(string phone){
         if(string.IsNullOrEmpty(phone)){
             return phone;
