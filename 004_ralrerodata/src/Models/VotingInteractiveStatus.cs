@@ -6,6 +6,10 @@ namespace ralrero.data.Models
     public enum VotingInteractiveStatus
     {
         /// <summary>
+        /// No voting
+        /// </summary>
+        NONE = 0,
+        /// <summary>
         /// Waiting to start
         /// </summary>
         WaintingToStart = 1,

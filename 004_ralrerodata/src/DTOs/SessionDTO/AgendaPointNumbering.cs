@@ -11,6 +11,11 @@ namespace ralrero.data.DTOs.SessionDTO
         RomanNumerals = 1,
 
         /// <summary>
+        /// cyfryRzymskie: the Polish name of RomanNumerals
+        /// </summary>
+        cyfryRzymskie = RomanNumerals,
+
+        /// <summary>
         /// ArabicNumerals 1,2,3,...
         /// </summary>
         ArabicNumerals = 2,

@@ -1,5 +1,3 @@
-using ralrero.data.Constatnts;
-
 namespace ralrero.data.DTOs.SessionDTO
 {
     public class SessionPointNumberingDTO

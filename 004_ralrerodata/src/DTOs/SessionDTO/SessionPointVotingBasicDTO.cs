@@ -13,5 +13,6 @@ namespace ralrero.data.DTOs.SessionDTO
         public DateTime? AddTime { get; set; }
         public bool? Hide { get; set; }
         public bool? IsPublic { get; set; }
+        public int? SessionId { get; set; }
     }
 }

@@ -39,6 +39,14 @@ namespace ralrero.data.DTOs.VotingDTO
         /// <summary>
         /// Unknown vote
         /// </summary>
-        Unknow = 99
+        Unknow = 99,
+        /// <summary>
+        /// Vote given, answer not shown (non-public voting)
+        /// </summary>
+        LackAwensers = 30,
+        /// <summary>
+        /// Vote points to an answer that is not on the list
+        /// </summary>
+        MissingOption = 40
     }
 }

@@ -1,0 +1,7 @@
+namespace ralrero.data.DTOs.AdfsDTO
+{
+    public class AuthOrganizationDTO
+    {
+
+    }
+}

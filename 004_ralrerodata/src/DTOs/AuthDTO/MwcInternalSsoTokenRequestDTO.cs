@@ -1,0 +1,7 @@
+namespace ralrero.data.DTOs.AuthDTO
+{
+    public class MwcInternalSsoTokenRequestDTO
+    {
+        public string? Token { get; set; }
+    }
+}

@@ -1,0 +1,7 @@
+namespace ralrero.data.DTOs.AuthDTO
+{
+    public class UserLoginIntegrationSsoDTO
+    {
+
+    }
+}

@@ -1,0 +1,7 @@
+namespace ralrero.data.DTOs.BipDTO
+{
+    public class ResponseBipPublishArticleDTO
+    {
+
+    }
+}

@@ -1,0 +1,11 @@
+using ralrero.data.DTOs.MessageDTO;
+
+namespace ralrero.data.DTOs.CommonDTO
+{
+    public class SmsDTO
+    {
+        public int? id { get; set; }
+        public string? label { get; set; }
+        public List<ralrero.data.DTOs.MessageDTO.SelectDTO>? options { get; set; }
+    }
+}

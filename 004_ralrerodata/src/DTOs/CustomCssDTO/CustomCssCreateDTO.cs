@@ -1,0 +1,7 @@
+namespace ralrero.data.DTOs.CustomCssDTO
+{
+    public class CustomCssCreateDTO
+    {
+        public string? Styles { get; set; }
+    }
+}

@@ -1,0 +1,13 @@
+using ralrero.data.DTOs.SignalRDTO.Session;
+
+namespace ralrero.data.DTOs.GlobalDTO
+{
+    public class CurrentSessionBreakStateDTO
+    {
+        public int CouncilId { get; set; }
+        public string? Duration { get; set; }
+        public int SessionId { get; set; }
+        public DateTime StartTime { get; set; }
+        public ralrero.data.DTOs.SignalRDTO.Session.SessionBreakState? State { get; set; }
+    }
+}

@@ -1,0 +1,11 @@
+using ralrero.data.Models;
+
+namespace ralrero.data.DTOs.GlobalDTO
+{
+    public class DiscussAskDTO
+    {
+        public int IsRequest { get; set; }
+        public ralrero.data.Models.DiscussAskStatus? Status { get; set; }
+        public int UserId { get; set; }
+    }
+}

@@ -1,0 +1,10 @@
+using ralrero.data.Models;
+
+namespace ralrero.data.DTOs.GlobalDTO
+{
+    public class DiscussEndDTO
+    {
+        public ralrero.data.Models.DiscussAskStatus? Status { get; set; }
+        public int UserId { get; set; }
+    }
+}

@@ -1,0 +1,9 @@
+namespace ralrero.data.DTOs.GlobalDTO
+{
+    public class DragVotingToPointDTO
+    {
+        public int Id { get; set; }
+        public int? NewPid { get; set; }
+        public int? Pid { get; set; }
+    }
+}

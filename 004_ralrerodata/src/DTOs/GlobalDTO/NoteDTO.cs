@@ -1,0 +1,7 @@
+namespace ralrero.data.DTOs.GlobalDTO
+{
+    public class NoteDTO
+    {
+
+    }
+}

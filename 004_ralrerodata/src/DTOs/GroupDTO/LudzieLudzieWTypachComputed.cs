@@ -1,0 +1,7 @@
+namespace ralrero.data.DTOs.GroupDTO
+{
+    public class LudzieLudzieWTypachComputed
+    {
+
+    }
+}

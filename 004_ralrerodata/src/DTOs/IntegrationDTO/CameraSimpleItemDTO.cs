@@ -1,0 +1,14 @@
+namespace ralrero.data.DTOs.IntegrationDTO
+{
+    public class CameraSimpleItemDTO
+    {
+        public string? IpAddress { get; set; }
+        public int KId { get; set; }
+        public string? Mediaprofile { get; set; }
+        public int Overlay { get; set; }
+        public string? Password { get; set; }
+        public string? Port { get; set; }
+        public string? Timeout { get; set; }
+        public string? Username { get; set; }
+    }
+}

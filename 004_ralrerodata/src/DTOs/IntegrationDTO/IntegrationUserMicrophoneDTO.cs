@@ -1,0 +1,7 @@
+namespace ralrero.data.DTOs.IntegrationDTO
+{
+    public class IntegrationUserMicrophoneDTO
+    {
+        public int? Id { get; set; }
+    }
+}

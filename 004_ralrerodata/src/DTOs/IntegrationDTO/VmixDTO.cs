@@ -1,0 +1,13 @@
+namespace ralrero.data.DTOs.IntegrationDTO
+{
+    public class VmixDTO
+    {
+        public string? AppToken { get; set; }
+        public int Id { get; set; }
+        public string? IpAddress { get; set; }
+        public string? Login { get; set; }
+        public string? Password { get; set; }
+        public string? Port { get; set; }
+        public string? Scheme { get; set; }
+    }
+}

@@ -1,0 +1,10 @@
+using ralrero.data.Models;
+
+namespace ralrero.data.DTOs.IntegrationDTO
+{
+    public class VmixSettingsComputedDTO
+    {
+        public Ustawienium? Settings { get; set; }
+        public KameryVmix? Vmix { get; set; }
+    }
+}

@@ -1,0 +1,7 @@
+namespace ralrero.data.DTOs.InteractiveDTO
+{
+    public class DiscussionTypeItemDTO
+    {
+
+    }
+}

@@ -1,0 +1,8 @@
+namespace ralrero.data.DTOs.InterpellationDTO
+{
+    public class GlobalInterpellationDTO
+    {
+        public List<InterpellationItemDTO>? Interpellations { get; set; }
+        public string? Types { get; set; }
+    }
+}

@@ -1,0 +1,9 @@
+namespace ralrero.data.DTOs.InterpellationDTO
+{
+    public class InterpellationResponseDTO
+    {
+        public string? Body { get; set; }
+        public int? Id { get; set; }
+        public bool? isPublic { get; set; }
+    }
+}

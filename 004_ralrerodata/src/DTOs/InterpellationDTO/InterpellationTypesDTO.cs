@@ -1,0 +1,7 @@
+namespace ralrero.data.DTOs.InterpellationDTO
+{
+    public class InterpellationTypesDTO
+    {
+
+    }
+}

@@ -1,0 +1,11 @@
+using ralrero.data.DTOs.CommonDTO;
+
+namespace ralrero.data.DTOs.InterpellationDTO
+{
+    public class PaginatedIntepellationDTO
+    {
+        public List<InterpellationItemDTO>? Items { get; set; }
+        public PaginatedResponseDTO Paginated { get; set; }
+        public string? Types { get; set; }
+    }
+}

@@ -1,0 +1,7 @@
+namespace ralrero.data.DTOs.SettingsDTO.CameraApiAddressSetting
+{
+    public class CameraApiAddressSettingsDTO
+    {
+
+    }
+}

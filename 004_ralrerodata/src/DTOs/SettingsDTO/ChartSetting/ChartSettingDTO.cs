@@ -1,0 +1,7 @@
+namespace ralrero.data.DTOs.SettingsDTO.ChartSetting
+{
+    public class ChartSettingDTO
+    {
+
+    }
+}

@@ -1,0 +1,7 @@
+namespace ralrero.data.DTOs.SettingsDTO.IntegratinDataAuth
+{
+    public class IntegrationDataAuthDTO
+    {
+
+    }
+}

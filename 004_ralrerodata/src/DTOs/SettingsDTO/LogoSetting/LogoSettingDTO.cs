@@ -1,0 +1,7 @@
+namespace ralrero.data.DTOs.SettingsDTO.LogoSetting
+{
+    public class LogoSettingDTO
+    {
+
+    }
+}

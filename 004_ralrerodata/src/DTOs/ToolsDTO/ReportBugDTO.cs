@@ -1,0 +1,7 @@
+namespace ralrero.data.DTOs.ToolsDTO
+{
+    public class ReportBugDTO
+    {
+
+    }
+}

@@ -1,0 +1,26 @@
+// Stand-in for the MWC.ReCaptcha.Client package: no captcha service is reachable here, so a token
+// passes when it is not empty; every check is recorded with the host it came from.
+using MWC.ReCaptcha.Client.Interfaces;
+using MWC.ReCaptcha.Client.Models;
+
+namespace MWC.ReCaptcha.Client
+{
+    public class ReCaptchaClient : IReCaptchaClient
+    {
+        public List<(string Token, string Host)> Requests { get; } = new List<(string Token, string Host)>();
+
+        public Task<RecaptchaResponse> Validate(string token, string host)
+        {
+            lock (Requests)
+            {
+                Requests.Add((token, host));
+            }
+            var response = new RecaptchaResponse { Success = !string.IsNullOrWhiteSpace(token) };
+            if (!response.Success)
+            {
+                response.ErrorCodes.Add("missing-input-response");
+            }
+            return Task.FromResult(response);
+        }
+    }
+}
