@@ -193,26 +193,9 @@ namespace ralrero.data.Services
             }
 
             await CheckLicence(newKid, rid);
-            var password = StringExtenstions.GenerateCode(8);
-            await _ralreRoRepository.Uzytkownicies.AddAsync(new Uzytkownicy
-            {
-                HasloNew = password,
-                Lpass = password,
-                LpassReset = DateTime.Now,
-                Imie = person.Imie,
-                Nazwisko = person.Nazwisko,
-                Email = person.Email,
-                Login = newUser.Login,
-                Lid = person.Id,
-                Rid = rid,
-                Kid = newKid,
-                PinNowy = StringExtenstions.GenerateCode(6),
-                Aktywny = true,
-                WysylanieInterpelacji = true,
-                Dyskusja = true,
-                Import = true,
-                Eksport = true
-            });
+            var account = UserService.createUserObject(person, new UserDTO { Rid = rid, Kid = newKid });
+            account.Login = newUser.Login;
+            await _ralreRoRepository.Uzytkownicies.AddAsync(account);
         }
 
         /// <summary>

@@ -1962,7 +1962,7 @@ public sealed partial class UserService : BaseService, IUserService
     /// cadence, checked by the caller) is the login, and a generated password waits in HasloNew
     /// and Lpass for aktualizuj_hasla_uzytkownikow, as in AddUserLoginData.
     /// </summary>
-    private static Uzytkownicy createUserObject(Ludzie person, UserDTO currentUser){
+    internal static Uzytkownicy createUserObject(Ludzie person, UserDTO currentUser){
         string password = StringExtenstions.GenerateCode(8);
         return new Uzytkownicy
         {
