@@ -892,14 +892,13 @@ Partial Class Form1
         'Status
         '
         Me.Status.Name = "Status"
-        Me.Status.Size = New System.Drawing.Size(57, 17)
-        Me.Status.Text = "Status:"
+        Me.Status.Size = New System.Drawing.Size(12, 17)
         '
         'stzalogowany
         '
         Me.stzalogowany.Name = "stzalogowany"
-        Me.stzalogowany.Size = New System.Drawing.Size(96, 17)
-        Me.stzalogowany.Text = "niezalogowany"
+        Me.stzalogowany.Size = New System.Drawing.Size(83, 17)
+        Me.stzalogowany.Text = "Użytkownik:"
         '
         'status_zalogowany
         '
@@ -950,8 +949,7 @@ Partial Class Form1
         'spolaczenie
         '
         Me.spolaczenie.Name = "spolaczenie"
-        Me.spolaczenie.Size = New System.Drawing.Size(77, 17)
-        Me.spolaczenie.Text = "Połączenie"
+        Me.spolaczenie.Size = New System.Drawing.Size(12, 17)
         '
         'wersja
         '
@@ -1184,7 +1182,6 @@ Partial Class Form1
         '
         'bw
         '
-        Me.bw.WorkerReportsProgress = True
         '
         'BackgroundWorkerSMS
         '
