@@ -26,8 +26,6 @@ namespace Record.Tests
 
         static void RunJob(Form form, string job)
         {
-            var devices = Find<ComboBox>(form, "Devices");
-            var lines = Find<ComboBox>(form, "Lines");
             switch (job)
             {
                 case "start":
@@ -35,13 +33,13 @@ namespace Record.Tests
                     form.Close();
                     break;
                 case "close":
-                    devices.SelectedItem = Environment.GetEnvironmentVariable("RECORD_DEVICE");
-                    lines.SelectedIndex = 0;
+                    Find<ComboBox>(form, "Devices").SelectedItem = Environment.GetEnvironmentVariable("RECORD_DEVICE");
+                    Find<ComboBox>(form, "Lines").SelectedIndex = 0;
                     form.Close();
                     break;
                 case "record":
-                    devices.SelectedIndex = 0;
-                    lines.SelectedIndex = 0;
+                    Find<ComboBox>(form, "Devices").SelectedIndex = 0;
+                    Find<ComboBox>(form, "Lines").SelectedIndex = 0;
                     Find<Button>(form, "StartRecording").PerformClick();
                     Wait(2500);
                     Print(form);

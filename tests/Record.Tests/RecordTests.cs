@@ -44,6 +44,14 @@ namespace Record.Tests
         }
 
         [Fact]
+        public void Start_without_the_session_values_says_so()
+        {
+            var run = new RecorderRun(recording.Api.Folder).Run("none", recording.Api.Proxy, "42 asdasdasd");
+
+            Assert.Equal("Brak parametrów posiedzenia", run.Values("box").First());
+        }
+
+        [Fact]
         public void Record_names_the_file_by_server_time_and_starts_the_encoder()
         {
             var fileName = recording.Run.Values("FileName").First();
