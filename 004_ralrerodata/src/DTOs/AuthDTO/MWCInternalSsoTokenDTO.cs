@@ -4,5 +4,6 @@ namespace ralrero.data.DTOs.AuthDTO
     {
         public string? Login { get; set; }
         public string? UserToken { get; set; }
+        public int PersonId { get; set; }
     }
 }

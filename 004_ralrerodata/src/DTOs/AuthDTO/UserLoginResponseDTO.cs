@@ -6,15 +6,15 @@ namespace ralrero.data.DTOs.AuthDTO
     public class UserLoginResponseDTO
     {
         public string? access_token { get; set; }
-        public List<ralrero.data.DTOs.UserDTO.UserAccountErrorDTO>? accountErrors { get; set; }
+        public IEnumerable<UserAccountErrorDTO>? accountErrors { get; set; }
         public UserLoginAccountSettingsDTO? accountSettings { get; set; }
         public string? ClientLogo { get; set; }
-        public ralrero.data.DTOs.GlobalDTO.ClientSettingsDTO? clientSettings { get; set; }
+        public ClientSettingsDTO? clientSettings { get; set; }
         public int expires_in { get; set; }
         public ModuleDTO? modules { get; set; }
         public PrivilegesDTO? priv { get; set; }
         public string? token_type { get; set; }
-        public ralrero.data.DTOs.AuthDTO.UserLoginDataDTO? user { get; set; }
-        public ralrero.data.DTOs.GlobalDTO.UserSettingsDTO? userAccountSettings { get; set; }
+        public UserLoginDataDTO? user { get; set; }
+        public UserSettingsDTO? userAccountSettings { get; set; }
     }
 }

@@ -6,6 +6,6 @@ namespace ralrero.data.DTOs.CommonDTO
     {
         public int? id { get; set; }
         public string? label { get; set; }
-        public List<ralrero.data.DTOs.MessageDTO.SelectDTO>? options { get; set; }
+        public List<SelectDTO>? options { get; set; }
     }
 }

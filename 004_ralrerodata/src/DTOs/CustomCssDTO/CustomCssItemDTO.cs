@@ -6,6 +6,11 @@ namespace ralrero.data.DTOs.CustomCssDTO
         public int Id { get; set; }
         public int Revision { get; set; }
         public string? Styles { get; set; }
-        public ralrero.data.DTOs.CustomCssDTO.UserSimpleDTO? User { get; set; }
+        public UserSimpleDTO? User { get; set; }
+
+        /// <summary>
+        /// An item with no styles, returned instead of null.
+        /// </summary>
+        public static CustomCssItemDTO Empty() => new CustomCssItemDTO { Styles = string.Empty };
     }
 }

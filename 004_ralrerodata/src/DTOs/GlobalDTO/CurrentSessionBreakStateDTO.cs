@@ -8,6 +8,6 @@ namespace ralrero.data.DTOs.GlobalDTO
         public string? Duration { get; set; }
         public int SessionId { get; set; }
         public DateTime StartTime { get; set; }
-        public ralrero.data.DTOs.SignalRDTO.Session.SessionBreakState? State { get; set; }
+        public SessionBreakState? State { get; set; }
     }
 }

@@ -5,7 +5,7 @@ namespace ralrero.data.DTOs.GlobalDTO
     public class DiscussAskDTO
     {
         public int IsRequest { get; set; }
-        public ralrero.data.Models.DiscussAskStatus? Status { get; set; }
+        public DiscussAskStatus? Status { get; set; }
         public int UserId { get; set; }
     }
 }

@@ -4,7 +4,7 @@ namespace ralrero.data.DTOs.GlobalDTO
 {
     public class DiscussEndDTO
     {
-        public ralrero.data.Models.DiscussAskStatus? Status { get; set; }
+        public DiscussAskStatus? Status { get; set; }
         public int UserId { get; set; }
     }
 }

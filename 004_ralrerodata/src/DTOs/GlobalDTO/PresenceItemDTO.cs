@@ -5,5 +5,6 @@ namespace ralrero.data.DTOs.GlobalDTO
         public bool IsPresence { get; set; }
         public string? Name { get; set; }
         public string? Surname { get; set; }
+        public int Id { get; set; }
     }
 }

@@ -10,9 +10,9 @@ namespace ralrero.data.DTOs.GlobalDTO
         public DateTime? LastLoginDate { get; set; }
         public int? Lid { get; set; }
         public bool? LoggedByAdfs { get; set; }
-        public ralrero.data.DTOs.AuthDTO.ModuleDTO? Modules { get; set; }
+        public ModuleDTO? Modules { get; set; }
         public string? Name { get; set; }
-        public ralrero.data.DTOs.AuthDTO.PrivilegesDTO? Privileges { get; set; }
+        public PrivilegesDTO? Privileges { get; set; }
         public int? Rid { get; set; }
         public string? Role { get; set; }
         public string? UserAgent { get; set; }

@@ -9,7 +9,7 @@ namespace ralrero.data.DTOs.GroupDTO
         public int Id { get; set; }
         public string? Junior { get; set; }
         public int Liczba { get; set; }
-        public string? LidWeryfikujacyGlosowanie { get; set; }
+        public int? LidWeryfikujacyGlosowanie { get; set; }
         public LudzieTypy? LudzieTypy { get; set; }
         public string? Nazwa { get; set; }
         public int OwnerId { get; set; }

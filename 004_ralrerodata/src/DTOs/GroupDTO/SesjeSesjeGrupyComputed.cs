@@ -4,7 +4,7 @@ namespace ralrero.data.DTOs.GroupDTO
 {
     public class SesjeSesjeGrupyComputed
     {
-        public ralrero.data.Models.Sesje? Sesje { get; set; }
-        public ralrero.data.Models.SesjeGrupy? SesjeGrupy { get; set; }
+        public Sesje? Sesje { get; set; }
+        public SesjeGrupy? SesjeGrupy { get; set; }
     }
 }

@@ -2,8 +2,8 @@ namespace ralrero.data.DTOs.IntegrationDTO
 {
     public class CameraConfigurationItemDTO
     {
-        public int? KpId { get; set; }
-        public int Position { get; set; }
+        public int? Position { get; set; }
         public string? PositionName { get; set; }
+        public int? KpId { get; set; }
     }
 }

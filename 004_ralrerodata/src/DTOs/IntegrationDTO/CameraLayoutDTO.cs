@@ -2,7 +2,7 @@ namespace ralrero.data.DTOs.IntegrationDTO
 {
     public class CameraLayoutDTO
     {
-        public string? Positions { get; set; }
-        public string? Zones { get; set; }
+        public IEnumerable<CameraLayoutPositionDTO>? Positions { get; set; }
+        public IEnumerable<CameraLayoutZoneDTO>? Zones { get; set; }
     }
 }

@@ -2,10 +2,10 @@ namespace ralrero.data.DTOs.IntegrationDTO
 {
     public class IntegrationUserDTO
     {
-        public ralrero.data.DTOs.IntegrationDTO.IntegrationUserCameraDTO? Camera { get; set; }
+        public IntegrationUserCameraDTO? Camera { get; set; }
         public string? FirstName { get; set; }
         public string? LastName { get; set; }
-        public ralrero.data.DTOs.IntegrationDTO.IntegrationUserMicrophoneDTO? Microphone { get; set; }
+        public IntegrationUserMicrophoneDTO? Microphone { get; set; }
         public string? NfcCode { get; set; }
         public int PersonId { get; set; }
         public string? Role { get; set; }

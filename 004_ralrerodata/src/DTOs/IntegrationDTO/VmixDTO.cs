@@ -2,12 +2,12 @@ namespace ralrero.data.DTOs.IntegrationDTO
 {
     public class VmixDTO
     {
-        public string? AppToken { get; set; }
-        public int Id { get; set; }
-        public string? IpAddress { get; set; }
-        public string? Login { get; set; }
-        public string? Password { get; set; }
-        public string? Port { get; set; }
-        public string? Scheme { get; set; }
+        public int? Id { get; set; }
+        public string Scheme { get; set; }
+        public string IpAddress { get; set; }
+        public string Port { get; set; }
+        public string Login { get; set; }
+        public string Password { get; set; }
+        public string AppToken { get; set; }
     }
 }

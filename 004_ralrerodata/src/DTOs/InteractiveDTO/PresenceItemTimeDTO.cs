@@ -6,7 +6,7 @@ namespace ralrero.data.DTOs.InteractiveDTO
         public bool IsPresence { get; set; }
         public int Lid { get; set; }
         public string? Name { get; set; }
-        public DateTime PresesnceTime { get; set; }
+        public string? PresesnceTime { get; set; }
         public string? Surname { get; set; }
     }
 }

@@ -3,6 +3,6 @@ namespace ralrero.data.DTOs.InterpellationDTO
     public class GlobalInterpellationDTO
     {
         public List<InterpellationItemDTO>? Interpellations { get; set; }
-        public string? Types { get; set; }
+        public List<InterpellationTypesDTO>? Types { get; set; }
     }
 }

@@ -4,7 +4,7 @@ namespace ralrero.data.DTOs.InterpellationDTO
     {
         public string? Author { get; set; }
         public string? Body { get; set; }
-        public List<ralrero.data.DTOs.InterpellationDTO.AttachmentIntDTO>? Files { get; set; }
+        public List<AttachmentIntDTO>? Files { get; set; }
         public int Id { get; set; }
         public bool? isPublic { get; set; }
         public List<int?>? Lid { get; set; }

@@ -6,6 +6,6 @@ namespace ralrero.data.DTOs.InterpellationDTO
     {
         public List<InterpellationItemDTO>? Items { get; set; }
         public PaginatedResponseDTO Paginated { get; set; }
-        public string? Types { get; set; }
+        public List<InterpellationTypesDTO>? Types { get; set; }
     }
 }

@@ -2,6 +2,7 @@ namespace ralrero.data.DTOs.ToolsDTO
 {
     public class ChangeDocumentNameDTO
     {
-
+        public int Id { get; set; }
+        public string? Name { get; set; }
     }
 }

@@ -2,7 +2,7 @@ namespace ralrero.data.DTOs.ToolsDTO
 {
     public class UserActivityDataDTO
     {
-        public IEnumerable<ralrero.data.DTOs.ToolsDTO.ChartDTO>? Chart { get; set; }
-        public string? Users { get; set; }
+        public IEnumerable<ChartDTO>? Chart { get; set; }
+        public IEnumerable<UsersActivityDTO>? Users { get; set; }
     }
 }

@@ -4,7 +4,7 @@ namespace ralrero.data.DTOs.ToolsDTO
 {
     public class UzytkownicyLudzieDTO
     {
-        public ralrero.data.Models.Ludzie? Person { get; set; }
-        public ralrero.data.Models.Uzytkownicy? User { get; set; }
+        public Ludzie? Person { get; set; }
+        public Uzytkownicy? User { get; set; }
     }
 }

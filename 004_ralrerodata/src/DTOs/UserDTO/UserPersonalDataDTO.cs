@@ -2,7 +2,7 @@ namespace ralrero.data.DTOs.UserDTO
 {
     public class UserPersonalDataDTO
     {
-        public string? AccountSince { get; set; }
+        public DateTime AccountSince { get; set; }
         public string? City { get; set; }
         public string? Email { get; set; }
         public string? Fax { get; set; }

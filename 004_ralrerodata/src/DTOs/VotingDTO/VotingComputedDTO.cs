@@ -4,8 +4,8 @@ namespace ralrero.data.DTOs.VotingDTO
 {
     public class VotingComputedDTO
     {
-        public ralrero.data.Models.Glosowanium? Voting { get; set; }
-        public ralrero.data.Models.GlosowaniaOdpowiedzi? VotingAnswer { get; set; }
-        public ralrero.data.Models.GlosowaniaGrupy? VotingGroup { get; set; }
+        public Glosowanium? Voting { get; set; }
+        public GlosowaniaOdpowiedzi? VotingAnswer { get; set; }
+        public GlosowaniaGrupy? VotingGroup { get; set; }
     }
 }

@@ -12,15 +12,15 @@ namespace ralrero.data.DTOs.VotingDTO
         public bool IsRegistered { get; set; }
         public short MaxAnswers { get; set; }
         public short MinAnswers { get; set; }
-        public ralrero.data.DTOs.VotingDTO.VotingModesDTO? Mode { get; set; }
+        public VotingModesDTO? Mode { get; set; }
         public string? Name { get; set; }
         public string? Pin { get; set; }
         public int PointId { get; set; }
         public DateTime? ResultTimestamp { get; set; }
         public DateTime SessionDateTime { get; set; }
         public int SessionId { get; set; }
-        public ralrero.data.Models.VotingInteractiveStatus? Status { get; set; }
-        public IEnumerable<ralrero.data.DTOs.VotingDTO.VotingUsers>? Users { get; set; }
+        public VotingInteractiveStatus? Status { get; set; }
+        public IEnumerable<VotingUsers>? Users { get; set; }
         public string? VoteCode { get; set; }
         public int VotingId { get; set; }
         public string? WCode { get; set; }

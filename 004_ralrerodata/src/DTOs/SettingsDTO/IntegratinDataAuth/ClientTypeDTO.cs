@@ -2,6 +2,7 @@ namespace ralrero.data.DTOs.SettingsDTO.IntegratinDataAuth
 {
     public class ClientTypeDTO
     {
-
+        public string? Name { get; set; }
+        public string? Type { get; set; }
     }
 }
