@@ -2,7 +2,7 @@
 // The programs keep their hard-coded hosts and reach it through http_proxy, so it answers proxy-form
 // requests (absolute URI in the request line) by path, whatever the host.
 // Settings: --Db=<SQLite file> (default ralrero-api.db), --SetupZip=<zip served as the updater's setup>,
-// --seed (adds seed.sql), --urls=http://127.0.0.1:<port>.
+// --seed (adds seed*.sql), --urls=http://127.0.0.1:<port>.
 using System.Globalization;
 using Microsoft.Data.Sqlite;
 
@@ -15,9 +15,9 @@ var app = builder.Build();
 
 using (var db = Open())
 {
-    Execute(db, File.ReadAllText(Path.Combine(AppContext.BaseDirectory, "schema.sql")));
-    if (seed)
-        Execute(db, File.ReadAllText(Path.Combine(AppContext.BaseDirectory, "seed.sql")));
+    foreach (var kind in seed ? new[] { "schema", "seed" } : new[] { "schema" })    // schema.sql before schema-006.sql, ...
+        foreach (var file in Directory.GetFiles(AppContext.BaseDirectory, kind + "*.sql").OrderBy(Path.GetFileNameWithoutExtension, StringComparer.Ordinal))
+            Execute(db, File.ReadAllText(file));
 }
 
 app.Use(async (context, next) =>
@@ -35,6 +35,7 @@ var routes = new Dictionary<string, RequestDelegate>
 };
 foreach (var (path, handler) in routes)
     app.Map(path, handler);
+DesktopRoutes.Map(app, Open);                            // 006 sign-in and the menus after it
 
 app.Run();
 
