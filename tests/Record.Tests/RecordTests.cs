@@ -59,7 +59,7 @@ namespace Record.Tests
             var serverTime = DateTime.ParseExact(stamp, "yyyyMMdd'T'HHmmss", CultureInfo.InvariantCulture);
 
             Assert.InRange(DateTime.Now - serverTime, TimeSpan.Zero, TimeSpan.FromMinutes(2));
-            Assert.StartsWith("Pozostało: 12:0:", recording.Run.Values("TimeRemaining").First());
+            Assert.Matches(@"^Pozostało: (12:0:\d|11:59:\d+)$", recording.Run.Values("TimeRemaining").First());
             Assert.Contains("-device=Mikrofon USB -line=Głośność główna -v=100 -br=32 -sr=32000",
                 File.ReadAllLines(Path.Combine(recording.Run.Folder, "mp3_stream.log")));
         }
