@@ -236,6 +236,12 @@ public partial class ralreroContext : DbContext
     public virtual DbSet<Zamowienium> Zamowienia { get; set; }
 
     public virtual DbSet<Zapytanium> Zapytania { get; set; }
+
+    public virtual DbSet<LudzieTypyOpiniujacyUstawienia> LudzieTypyOpiniujacyUstawienia { get; set; }
+
+    public virtual DbSet<PunktyAgenda> PunktyAgenda { get; set; }
+
+    public virtual DbSet<LinkLudzieTypyLudzie> LinkLudzieTypyLudzie { get; set; }
     /// <summary>
     /// From here on, the sets hold result shapes of stored procedures and logins rather than plain
     /// tables. Rows come from running the procedure against the set, for example with FromSqlRaw.

@@ -1,4 +1,3 @@
-using ralrero.data.Interfaces;
 using System.Diagnostics.CodeAnalysis;
 using System.Linq;
 

@@ -1,3 +1,5 @@
+using System.ComponentModel.DataAnnotations.Schema;
+
 namespace ralrero.data.Models
 {
     public partial class GlosowaniaOdpowiedzi
@@ -15,5 +17,10 @@ namespace ralrero.data.Models
         public short Wstrzymuje { get; set; }
         public decimal Waga { get; set; }
         public int? ImportId { get; set; }
+        /// <summary>
+        /// Another name for Wybor, the text of the answer; not a column of its own.
+        /// </summary>
+        [NotMapped]
+        public string Nazwa { get => Wybor; set => Wybor = value; }
     }
 }

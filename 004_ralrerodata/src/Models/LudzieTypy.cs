@@ -146,4 +146,24 @@ public class LudzieTypy
     /// The other side of LudzieWTypach, with one row for each link between a person and a body.
     /// </summary>
     public virtual ICollection<LudzieWTypach> LudzieWTypaches { get; set; } = new HashSet<LudzieWTypach>();
+
+    public int ArmId { get; set; }
+
+    public int OwnerId { get; set; }
+
+    public int RalreroId { get; set; }
+
+    public string? Rodzaj { get; set; }
+
+    public string? Junior { get; set; }
+
+    public virtual ICollection<LudzieTypyOpiniujacyUstawienia> LudzieTypyOpiniujacyUstawienia { get; set; } = new HashSet<LudzieTypyOpiniujacyUstawienia>();
+
+    /// <summary>
+    /// Rodzaje ciał
+    /// </summary>
+    public enum enLudzie
+    {
+        Vipy = 1
+    }
 }

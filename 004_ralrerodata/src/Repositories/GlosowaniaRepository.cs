@@ -1,8 +1,8 @@
 using ralrero.data.DataAccess;
+using ralrero.data.DTOs.SessionDTO;
 using ralrero.data.DTOs.VotingDTO;
 using ralrero.data.Models;
 using ralrero.data.Repositories.Interfaces;
-using ralrero.infrastructure.Exceptions;
 using Microsoft.EntityFrameworkCore;
 using System.Linq.Expressions;
 
@@ -54,5 +54,45 @@ public sealed class GlosowaniaRepository : BaseRepository<Glosowanium>, IGlosowa
         }).ToList();
 
         return result;
+    }
+
+    public async Task<List<SessionPointVotingBasicDTO>> GetReorderVotingData(int?[] votingIds) =>
+        await Set.Where(voting => votingIds.Contains(voting.Id))
+            .AsNoTracking()
+            .Select(voting => new SessionPointVotingBasicDTO
+            {
+                Id = voting.Id,
+                Pid = voting.Pid,
+                Status = voting.Status,
+                Name = voting.Nazwa,
+                Order = voting.Kolejnosc,
+                AddTime = voting.CzasDodania,
+                Hide = voting.Ukryte,
+                IsPublic = voting.Jawne == 1
+            })
+            .ToListAsync();
+
+    public async Task<List<Glosowanium>> BulkUpdateAsync(IEnumerable<Glosowanium> entities, string[] updateColumns, bool response)
+    {
+        List<Glosowanium> saved = new List<Glosowanium>();
+        foreach (Glosowanium entity in entities)
+        {
+            // A row already tracked by the context takes the new values; any other row is
+            // attached as it is.
+            Glosowanium? tracked = Set.Local.FirstOrDefault(item => item.Id == entity.Id);
+            var entry = tracked != null ? _ralreroContext.Entry(tracked) : Set.Attach(entity);
+            foreach (string column in updateColumns)
+            {
+                var property = entry.Property(column);
+                if (tracked != null && !ReferenceEquals(tracked, entity))
+                {
+                    property.CurrentValue = typeof(Glosowanium).GetProperty(column)!.GetValue(entity);
+                }
+                property.IsModified = true;
+            }
+            saved.Add(entry.Entity);
+        }
+        await _ralreroContext.SaveChangesAsync();
+        return response ? saved : new List<Glosowanium>();
     }
 }

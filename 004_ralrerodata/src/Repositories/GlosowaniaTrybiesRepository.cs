@@ -2,7 +2,6 @@ using ralrero.data.DataAccess;
 using ralrero.data.DTOs.VotingDTO;
 using ralrero.data.Models;
 using ralrero.data.Repositories.Interfaces;
-using ralrero.infrastructure.Exceptions;
 using Microsoft.EntityFrameworkCore;
 using System.Diagnostics.CodeAnalysis;
 

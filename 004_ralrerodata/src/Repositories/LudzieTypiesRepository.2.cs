@@ -51,5 +51,44 @@ namespace ralrero.data.Repositories
             // translated into the same SQL.
             return resultQuery;
         }
+
+        /// <summary>
+        /// Attachments marked for the registry in the cadence's active groups and sessions, of any
+        /// attachment type, each with its resolution. Newest attachments come first.
+        /// </summary>
+        public IQueryable<RegistryComputedDTO> GetAllAttachemntsWithViewInRegistry(int cadenceId)
+        {
+            return from userType in Set
+                   join sessionGroup in _ralreroContext.SesjeGrupies on userType.Id equals sessionGroup.Lid
+                   join session in _ralreroContext.Sesjes on sessionGroup.Sid equals session.Id
+                   join point in _ralreroContext.Punkties on session.Id equals point.Sid
+                   join attachment in _ralreroContext.PunktyZalacznikis on point.Id equals attachment.Pid
+                   join resolution in _ralreroContext.Uchwalies on attachment.Id equals resolution.Zid
+                   where userType.Rejestr == true && userType.Aktywny == true && userType.Kid == cadenceId
+                         && session.Aktywny == true && session.Szablon == false
+                         && attachment.Rejestr == true
+                   orderby attachment.Czas descending
+                   select new RegistryComputedDTO()
+                   {
+                       UserType = userType,
+                       Session = session,
+                       Point = point,
+                       Attachemnt = attachment,
+                       Resolution = resolution,
+                       SessionGroups = sessionGroup
+                   };
+        }
+
+        /// <summary>
+        /// Groups of the cadence, leaving out those that GrupyBlokada blocks for Uid equal to lid.
+        /// </summary>
+        public IQueryable<LudzieTypy> ByCadence(int cadenceId, int lid)
+        {
+            return Set.Where(userType => userType.Kid == cadenceId
+                                         && !_ralreroContext.GrupyBlokada
+                                                 .Where(x => x.Uid == lid)
+                                                 .Select(x => x.Lid)
+                                                 .Contains(userType.Id));
+        }
     }
 }

@@ -1,7 +1,6 @@
 using ralrero.data.DataAccess;
 using ralrero.data.DTOs.GroupDTO;
 using ralrero.data.DTOs.SessionDTO;
-using ralrero.data.Migrations;
 using ralrero.data.Models;
 using ralrero.data.Repositories.Interfaces;
 using ralrero.data.Services;

@@ -1,11 +1,9 @@
 using ralrero.common.Extensions;
 using ralrero.data.DataAccess;
 using ralrero.data.DTOs.GroupDTO;
-using ralrero.data.DTOs.LudzieTypyDTO;
 using ralrero.data.DTOs.SessionDTO;
 using ralrero.data.Models;
 using ralrero.data.Repositories.Interfaces;
-using ralrero.data.validators.BlockedDaysValidators;
 using Microsoft.EntityFrameworkCore;
 using System;
 using System.Collections.Generic;
@@ -18,7 +16,7 @@ namespace ralrero.data.Repositories
     /// Queries over LudzieTypies. Every method narrows its result to the single group id given by
     /// lid, so each list holds that group or nothing.
     /// </summary>
-    public sealed class LudzieTypiesRepository : BaseRepository<LudzieTypy>, ILudzieTypiesRepository
+    public sealed partial class LudzieTypiesRepository : BaseRepository<LudzieTypy>, ILudzieTypiesRepository
     {
         public LudzieTypiesRepository(ralreroContext ralreroContext) : base(ralreroContext) { }
         public async Task<IEnumerable<LudzieTypy>> BySessionId(int sessionId, int cadenceId, int lid)

@@ -326,6 +326,7 @@ namespace ralrero.data.Repositories
 
         public IKameryVmixRepository KameryVmix { get; private set; }
         public ITransmisjaUstawieniumRepository TransmisjaUstawienium { get; private set; }
+        public IRejestriesRepository Rejestries { get; private set; }
         public IProtokolyRepository Protokoly { get; private set; }
 
         #endregion Properties
@@ -478,6 +479,7 @@ namespace ralrero.data.Repositories
             KameraPozycjeUzytkownicy = new KameraPozycjeUzytkownicyRepository(ralreroContext);
             KameryVmix = new KameryVmixRepository(ralreroContext);
             TransmisjaUstawienium = new TransmisjaUstawieniumRepository(ralreroContext);
+            Rejestries = new RejestriesRepository(ralreroContext);
         }
         #endregion Constructor
     }

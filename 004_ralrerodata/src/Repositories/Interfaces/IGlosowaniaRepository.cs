@@ -1,4 +1,5 @@
 using ralrero.data.DTOs;
+using ralrero.data.DTOs.SessionDTO;
 using ralrero.data.DTOs.VotingDTO;
 using ralrero.data.Models;
 using System.Collections.Generic;
@@ -13,5 +14,16 @@ namespace ralrero.data.Repositories.Interfaces
         /// Glosowanium entities.
         /// </summary>
         Task<List<VotingComplexDTO>> GetVotingsWithAnswersAndGroupsByPointIds(List<int> pointId);
+
+        /// <summary>
+        /// Id, point, order and the other list fields of the votings with the given ids.
+        /// </summary>
+        Task<List<SessionPointVotingBasicDTO>> GetReorderVotingData(int?[] votingIds);
+
+        /// <summary>
+        /// Saves only the named columns of the given votings. With response true the saved rows
+        /// are returned, otherwise an empty list.
+        /// </summary>
+        Task<List<Glosowanium>> BulkUpdateAsync(IEnumerable<Glosowanium> entities, string[] updateColumns, bool response);
     }
 }

@@ -1,5 +1,4 @@
 using ralrero.data.Services.Interfaces;
-using ralrero.infrastructure.Repositories;
 namespace ralrero.data.Repositories.Interfaces;
 
 /// <summary>
@@ -301,6 +300,12 @@ public interface IeSesjaRepository
     #region Transmisja
 
     ITransmisjaUstawieniumRepository TransmisjaUstawienium { get; }
+
+    #endregion
+
+    #region Rejestry
+
+    IRejestriesRepository Rejestries { get; }
 
     #endregion
 }

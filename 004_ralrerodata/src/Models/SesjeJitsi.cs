@@ -1,0 +1,7 @@
+namespace ralrero.data.Models
+{
+    public partial class SesjeJitsi
+    {
+        public int Id { get; set; }
+    }
+}

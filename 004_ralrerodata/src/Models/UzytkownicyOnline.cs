@@ -1,0 +1,7 @@
+namespace ralrero.data.Models
+{
+    public partial class UzytkownicyOnline
+    {
+        public int Id { get; set; }
+    }
+}

@@ -1,0 +1,7 @@
+namespace ralrero.data.Models
+{
+    public partial class VcOnline
+    {
+        public int Id { get; set; }
+    }
+}

@@ -1,0 +1,7 @@
+namespace ralrero.data.Models
+{
+    public partial class Zadanium
+    {
+        public int Id { get; set; }
+    }
+}

@@ -1,0 +1,8 @@
+using ralrero.data.Models;
+
+namespace ralrero.data.Repositories.Interfaces
+{
+    public interface IDiscussGiveSpeechesRepository : IBaseRepository<DiscussGiveSpeech>
+    {
+    }
+}

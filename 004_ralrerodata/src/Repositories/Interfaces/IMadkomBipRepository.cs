@@ -1,0 +1,8 @@
+using ralrero.data.Models;
+
+namespace ralrero.data.Repositories.Interfaces
+{
+    public interface IMadkomBipRepository : IBaseRepository<MadkomBip>
+    {
+    }
+}
