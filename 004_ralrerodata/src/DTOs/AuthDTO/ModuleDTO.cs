@@ -2,13 +2,13 @@ namespace ralrero.data.DTOs.AuthDTO
 {
     public class ModuleDTO
     {
-        public string? Bip { get; set; }
+        public short Bip { get; set; }
         public short Cam { get; set; }
-        public string? D { get; set; }
-        public string? G { get; set; }
-        public string? Inf { get; set; }
-        public string? Int { get; set; }
+        public short D { get; set; }
+        public short G { get; set; }
+        public short Inf { get; set; }
+        public short Int { get; set; }
         public short Pm { get; set; }
-        public string? S { get; set; }
+        public short S { get; set; }
     }
 }

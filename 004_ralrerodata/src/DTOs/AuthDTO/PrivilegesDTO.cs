@@ -8,7 +8,7 @@ namespace ralrero.data.DTOs.AuthDTO
         public bool informator { get; set; }
         public bool komisje { get; set; }
         public bool komunikator { get; set; }
-        public bool mwc { get; set; }
+        public bool? mwc { get; set; }
         public bool odbieranie_plikow { get; set; }
         public bool przewodniczacy { get; set; }
         public bool sesje { get; set; }

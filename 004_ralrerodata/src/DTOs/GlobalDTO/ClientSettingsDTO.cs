@@ -2,6 +2,6 @@ namespace ralrero.data.DTOs.GlobalDTO
 {
     public class ClientSettingsDTO
     {
-        public string? Settings { get; set; }
+        public List<ClientSettingItemDTO>? Settings { get; set; }
     }
 }

@@ -5,9 +5,9 @@ namespace ralrero.data.DTOs.GlobalDTO
         public DateTime Date { get; set; }
         public string? Description { get; set; }
         public int Id { get; set; }
-        public bool IsPublic { get; set; }
-        public bool IsVisibleForUsers { get; set; }
+        public bool? IsPublic { get; set; }
+        public bool? IsVisibleForUsers { get; set; }
         public string? Name { get; set; }
-        public string? ShowInRegister { get; set; }
+        public bool? ShowInRegister { get; set; }
     }
 }

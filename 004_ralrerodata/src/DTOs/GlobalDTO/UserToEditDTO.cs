@@ -9,5 +9,8 @@ namespace ralrero.data.DTOs.GlobalDTO
         public string? Login { get; set; }
         public string? Password { get; set; }
         public string? Password2 { get; set; }
+        public string? Avatar { get; set; }
+        public DateTime? LastLoginDate { get; set; }
+        public int? VisitsCount { get; set; }
     }
 }

@@ -15,7 +15,7 @@ namespace ralrero.data.DTOs.GlobalDTO
         public short? max { get; set; }
         public short? min { get; set; }
         public string? name { get; set; }
-        public string? origin_session { get; set; }
+        public int? origin_session { get; set; }
         public int? pid { get; set; }
         public string? pinCode { get; set; }
         public string? proceedural_action { get; set; }

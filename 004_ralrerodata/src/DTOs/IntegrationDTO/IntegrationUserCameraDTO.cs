@@ -4,7 +4,7 @@ namespace ralrero.data.DTOs.IntegrationDTO
     {
         public string? IpAddress { get; set; }
         public int? Overlay { get; set; }
-        public string? Position { get; set; }
+        public int? Position { get; set; }
         public string? PositionName { get; set; }
     }
 }

@@ -5,6 +5,6 @@ namespace ralrero.data.DTOs.SessionDTO
         public int? DestinationAgendaId { get; set; }
         public string? Duration { get; set; }
         public string? Name { get; set; }
-        public int? SourceAgendaId { get; set; }
+        public int SourceAgendaId { get; set; }
     }
 }

@@ -9,5 +9,7 @@ namespace ralrero.data.DTOs.SessionDTO
         /// Nullable, unlike Id, so a row may carry no Sid.
         /// </summary>
         public int? Sid { get; set; }
+        public int LudzieTypyId { get; set; }
+        public int PunktySesjiId { get; set; }
     }
 }

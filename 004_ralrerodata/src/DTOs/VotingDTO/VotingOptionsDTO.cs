@@ -7,7 +7,7 @@ namespace ralrero.data.DTOs.VotingDTO
         public string? Color { get; set; }
         public int Count { get; set; }
         public int For { get; set; }
-        public int Id { get; set; }
+        public int? Id { get; set; }
         public string? Option { get; set; }
         public decimal Waga { get; set; }
     }

@@ -7,7 +7,7 @@ namespace ralrero.data.DTOs.VotingDTO
         public string? msg_result { get; set; }
         public List<VotingOptionsDTO> options { get; set; }
         public int qualified_majority { get; set; }
-        public string? statutory_majority { get; set; }
+        public int statutory_majority { get; set; }
         public List<VotingUsers>? users { get; set; }
     }
 }

@@ -2,6 +2,6 @@ namespace ralrero.data.DTOs.SettingsDTO.ChartSetting
 {
     public class ChartSettingDTO
     {
-        public string? ChartType { get; set; }
+        public ChartTypes ChartType { get; set; }
     }
 }

@@ -2,7 +2,7 @@ namespace ralrero.data.DTOs.SettingsDTO.LogoSetting
 {
     public class LogoSettingDTO
     {
-        public string? FileType { get; set; }
+        public FileType FileType { get; set; }
         public string? Image { get; set; }
     }
 }

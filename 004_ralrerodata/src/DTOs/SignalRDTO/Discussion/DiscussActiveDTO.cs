@@ -3,8 +3,8 @@ namespace ralrero.data.DTOs.SignalRDTO.Discussion
     public class DiscussActiveDTO
     {
         public string? CameraIp { get; set; }
-        public string? CameraOverlay { get; set; }
-        public string? CameraPosition { get; set; }
+        public int? CameraOverlay { get; set; }
+        public int? CameraPosition { get; set; }
         public int DiscussionId { get; set; }
         public bool? Gong { get; set; }
         public bool IsCountdown { get; set; }

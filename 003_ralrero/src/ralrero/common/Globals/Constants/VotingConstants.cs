@@ -3,19 +3,19 @@ namespace ralrero.common.Globals.Constants
     /// <summary>
     /// Voting type (Glosowanium.Gtyp): open or secret.
     /// </summary>
-    public static class VOTING_GTYPE
+    public enum VOTING_GTYPE
     {
-        public const int JAWNE = 3;
-        public const int TAJNE = 2;
+        JAWNE = 3,
+        TAJNE = 2
     }
 
     /// <summary>
     /// Voting mode chosen for a voting (Glosowanium.Tryb).
     /// </summary>
-    public static class VOTING_TRYB
+    public enum VOTING_TRYB
     {
-        public const int IMIENNE = 1;
-        public const int TAJNE = 2;
+        IMIENNE = 1,
+        TAJNE = 2
     }
 
     /// <summary>
