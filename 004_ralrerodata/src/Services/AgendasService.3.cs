@@ -1,15 +1,10 @@
 using ralrero.common.Exceptions;
 using ralrero.common.Helpers;
-using ralrero.data.DTOs.AgendaDTO;
-using ralrero.data.DTOs.Base;
-using ralrero.data.DTOs.Common;
-using ralrero.data.DTOs.DocumentDTO;
 using ralrero.data.DTOs.GlobalDTO;
 using ralrero.data.DTOs.SessionDTO;
 using ralrero.data.Enums;
 using ralrero.data.Helpers;
 using ralrero.data.Models;
-using ralrero.data.Notifications.Services.Interfaces;
 using ralrero.data.Repositories.Interfaces;
 using ralrero.data.Services.Interfaces;
 using FluentValidation;

@@ -1,11 +1,8 @@
 using DocumentFormat.OpenXml.Office2010.PowerPoint;
-using ralrero.common.Entities.Responses;
 using ralrero.common.Helpers;
-using ralrero.data.DTOs.ParticipantDTO;
 using ralrero.data.DTOs.SessionDTO;
 using ralrero.data.Models;
 using ralrero.data.Services.Interfaces;
-using ralrero.infrastructure.ActionFilters;
 using Microsoft.AspNetCore.Http;
 using Microsoft.Data.SqlClient;
 using Microsoft.EntityFrameworkCore;

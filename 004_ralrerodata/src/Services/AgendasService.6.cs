@@ -1,5 +1,4 @@
 using ralrero.common.Helpers;
-using ralrero.common.Validators;
 using ralrero.data.DTOs.GlobalDTO;
 using ralrero.data.DTOs.GroupDTO;
 using ralrero.data.DTOs.SessionDTO;

@@ -1,18 +1,14 @@
 using ralrero.common.Exceptions;
 using ralrero.common.Helpers;
-using ralrero.data.DTOs.Common;
 using ralrero.data.DTOs.GlobalDTO;
-using ralrero.data.DTOs.ResolutionDTO;
 using ralrero.data.DTOs.SessionDTO;
 using ralrero.data.Models;
 using ralrero.data.Repositories.Interfaces;
 using ralrero.data.Services.Interfaces;
-using ralrero.infrastructure.Utils;
 using Microsoft.Extensions.Logging;
 using System;
 using System.Threading.Tasks;
 using System.Transactions;
-using static ralrero.data.Services.FileRequestService;
 
 namespace ralrero.data.Services
 {

@@ -2,7 +2,6 @@ using ralrero.common.Exceptions;
 using ralrero.common.Helpers;
 using ralrero.common.Helpers.Interface;
 using ralrero.common.Services.Interfaces;
-using ralrero.data.Consts;
 using ralrero.data.DTOs.SessionDTO;
 using ralrero.data.Models;
 using ralrero.data.Repositories.Interfaces;

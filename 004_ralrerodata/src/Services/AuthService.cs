@@ -9,7 +9,6 @@ using ralrero.data.DTOs.SettingsDTO;
 using ralrero.data.DTOs.UserDTO;
 using ralrero.data.Models;
 using ralrero.data.Repositories.Interfaces;
-using ralrero.data.Services.Enums;
 using ralrero.data.Services.Interfaces;
 using ralrero.infrastructure.Adfs.Models;
 using ralrero.infrastructure.Adfs.ResourceServices.Interfaces;

@@ -11,7 +11,6 @@ namespace ralrero.data.Services
     using ralrero.common.Exceptions;
     using ralrero.data.DTOs.CommonDTO;
     using ralrero.data.DTOs.GlobalDTO;
-    using ralrero.data.DTOs.InternalDTO;
     using ralrero.data.DTOs.InterpellationDTO;
     using ralrero.data.DTOs.MessageDTO;
     using ralrero.data.Helpers;

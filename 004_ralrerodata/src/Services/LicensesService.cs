@@ -1,6 +1,5 @@
 using ralrero.common.Exceptions;
 using ralrero.common.Services.Interfaces;
-using ralrero.common.Utils;
 using ralrero.data.Models;
 using ralrero.data.Repositories.Interfaces;
 using ralrero.data.Services.Interfaces;

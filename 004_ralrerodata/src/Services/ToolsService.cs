@@ -1,15 +1,9 @@
 using DocumentFormat.OpenXml.Bibliography;
 using ralrero.common.Exceptions;
 using ralrero.common.Helpers;
-using ralrero.common.Infrastructure.Consts;
 using ralrero.common.Services.Interfaces;
-using ralrero.data.DTOs.AgendaDTO;
-using ralrero.data.DTOs.FileDTO;
 using ralrero.data.DTOs.GlobalDTO;
 using ralrero.data.DTOs.ToolsDTO;
-using ralrero.data.Infrastructure.Enums;
-using ralrero.data.Mappers;
-using ralrero.data.Mappers.Interfaces;
 using ralrero.data.Models;
 using ralrero.data.Repositories.Interfaces;
 using ralrero.data.Services.Interfaces;

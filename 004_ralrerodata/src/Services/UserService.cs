@@ -23,7 +23,6 @@ using sesja.common.Helpers.Interface;
 using System.ComponentModel.DataAnnotations;
 using ralrero.common.Helpers.Interface;
 using ralrero.common.Helpers;
-using ralrero.data.DTOs.RequestDTO;
 using ralrero.data.Repositories;
 using ralrero.common.Services.Interfaces;
 using System.Text;

@@ -8,16 +8,12 @@ namespace ralrero.data.Services
     using System.Linq;
     using System.Security.Claims;
     using System.Threading.Tasks;
-    using ralrero.common.Configuration;
     using ralrero.common.Exceptions;
     using ralrero.data.DTOs.VotingDTO;
     using ralrero.data.Helpers;
-    using ralrero.data.Hubs;
-    using ralrero.data.Migrations;
     using ralrero.data.Models;
     using ralrero.data.Repositories.Interfaces;
     using ralrero.data.Services.Interfaces;
-    using ralrero.data.Services.Session;
     using FluentValidation;
     using Microsoft.AspNetCore.Http;
     using Microsoft.AspNetCore.SignalR;

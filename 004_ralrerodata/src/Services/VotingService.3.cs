@@ -1,11 +1,9 @@
 using ralrero.common.Exceptions;
 using ralrero.common.Helpers;
-using ralrero.data.DbCommands.Queries;
 using ralrero.data.DTOs.GlobalDTO;
 using ralrero.data.DTOs.SessionDTO;
 using ralrero.data.DTOs.VotingDTO;
 using ralrero.data.Enums;
-using ralrero.data.Extentions;
 using ralrero.data.Models;
 using ralrero.data.Services.Interfaces;
 using Microsoft.EntityFrameworkCore;

@@ -1,15 +1,12 @@
 using ralrero.common.Exceptions;
 using ralrero.common.Helpers;
-using ralrero.data.DTOs.ExportDTO;
 using ralrero.data.DTOs.GlobalDTO;
-using ralrero.data.DTOs.KworumDTO;
 using ralrero.data.DTOs.PublicDTO;
 using ralrero.data.DTOs.SessionDTO;
 using ralrero.data.DTOs.VotingDTO;
 using ralrero.data.Models;
 using ralrero.data.Repositories.Interfaces;
 using ralrero.data.Services.Interfaces;
-using ralrero.infrastructure.Services;
 using Microsoft.EntityFrameworkCore;
 using Microsoft.Extensions.Logging;
 using System;

@@ -5,7 +5,6 @@ using ralrero.data.DTOs;
 using ralrero.data.DTOs.GlobalDTO;
 using ralrero.data.DTOs.VotingDTO;
 using ralrero.data.Models;
-using ralrero.infrastructure.DbExtensions;
 using FluentValidation;
 using Microsoft.EntityFrameworkCore;
 using Microsoft.Extensions.Logging;
@@ -17,17 +16,12 @@ using System.Threading.Tasks;
 using System.Transactions;
 using System.Data.Common;
 using ralrero.data.Enums;
-using ralrero.data.Models.Pagination;
-using ralrero.data.DTOs.Shared;
-using ralrero.data.Models.YourVideoDownload;
-using ralrero.data.Models.Options;
 using ralrero.data.Services.Interfaces;
 using Microsoft.Extensions.Options;
 using System.Linq.Expressions;
 using DocumentFormat.OpenXml.Spreadsheet;
 using static Newtonsoft.Json.Formatting;
 using DocumentFormat.OpenXml.Office2016.Drawing.Command;
-using ralrero.data.DTO.ExportDTO;
 using DocumentFormat.OpenXml.Office.CustomUI;
 
 namespace ralrero.data.Services

@@ -7,7 +7,6 @@ using ralrero.data.DTOs.GlobalDTO;
 using ralrero.data.DTOs.UserDTO;
 using ralrero.data.Models;
 using ralrero.data.Repositories.Interfaces;
-using ralrero.data.ResponseCodes;
 using ralrero.data.Services.Interfaces;
 using System.Transactions;
 using Microsoft.EntityFrameworkCore;

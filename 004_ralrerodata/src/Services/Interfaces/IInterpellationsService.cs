@@ -1,8 +1,3 @@
-using Ralrero.Infrastructure.Exceptions;
-using ralrero.common.Common.Options;
-using ralrero.common.Common.Tools;
-using ralrero.data.Contexts;
-using ralrero.data.DTOs.ClientDTO;
 using ralrero.data.DTOs.CommonDTO;
 using ralrero.data.DTOs.GlobalDTO;
 using ralrero.data.DTOs.InterpellationDTO;

@@ -1,6 +1,3 @@
-using ralrero.common.Common.Options;
-using ralrero.data.Contexts;
-using ralrero.data.DTOs.TransmissionDTO;
 using ralrero.data.Enums;
 using Microsoft.Data.SqlClient;
 using Microsoft.EntityFrameworkCore;

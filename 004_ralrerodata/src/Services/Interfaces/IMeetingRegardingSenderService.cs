@@ -1,6 +1,3 @@
-using ralrero.common.Common.Exceptions;
-using ralrero.common.Email;
-using ralrero.data.Contexts;
 using ralrero.data.DTOs.GlobalDTO;
 using ralrero.data.DTOs.SessionDTO;
 using ralrero.data.Enums;

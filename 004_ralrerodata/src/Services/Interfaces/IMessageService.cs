@@ -1,10 +1,3 @@
-using Ralrero.Infrastructure.Loggers;
-using ralrero.common.Common.Exceptions;
-using ralrero.common.Common.Options;
-using ralrero.common.Common.Phone;
-using ralrero.common.Common.Tools;
-using ralrero.common.Email;
-using ralrero.data.Contexts;
 using ralrero.data.DTOs.CommonDTO;
 using ralrero.data.DTOs.GlobalDTO;
 using ralrero.data.DTOs.MessageDTO;

@@ -1,4 +1,3 @@
-using ralrero.data.Contexts;
 using ralrero.data.DTOs.GlobalDTO;
 using ralrero.data.DTOs.NewCadenceDTO;
 using ralrero.data.Enums;

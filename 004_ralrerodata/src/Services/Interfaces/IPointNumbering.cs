@@ -1,4 +1,3 @@
-using ralrero.data.Contexts;
 using ralrero.data.DTOs.SessionDTO;
 using System.Threading.Tasks;
 

@@ -1,5 +1,3 @@
-using Ralrero.Infrastructure.Exceptions;
-using ralrero.data.Contexts;
 using ralrero.data.DTOs.CommonDTO;
 using ralrero.data.DTOs.GlobalDTO;
 using ralrero.data.DTOs.RegisterDTO;

@@ -1,6 +1,3 @@
-using Ralrero.Infrastructure.Exceptions;
-using ralrero.common.Common.Tools;
-using ralrero.data.Contexts;
 using ralrero.data.DTOs.GlobalDTO;
 using ralrero.data.DTOs.ToolsDTO;
 using ralrero.data.Enums;

@@ -1,8 +1,3 @@
-using Ralrero.Infrastructure.Exceptions;
-using Ralrero.Infrastructure.FileExtentions;
-using ralrero.common.Common.Options;
-using ralrero.common.Common.Static;
-using ralrero.data.Contexts;
 using ralrero.data.DTOs.GlobalDTO;
 using ralrero.data.DTOs.MessageDTO;
 using ralrero.data.DTOs.ProtocolDTO;

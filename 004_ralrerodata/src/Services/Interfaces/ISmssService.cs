@@ -1,8 +1,6 @@
 using ralrero.data.DTOs.CommonDTO;
 using ralrero.data.DTOs.GlobalDTO;
 using ralrero.data.DTOs.MessageDTO;
-using ralrero.data.DTOs.MWC;
-using ralrero.data.DTOs.SignalRDTO.SMSs;
 
 namespace ralrero.data.Services.Interfaces
 {
