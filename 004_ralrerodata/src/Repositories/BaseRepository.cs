@@ -142,10 +142,10 @@ namespace ralrero.data.Repositories
 		/// With save false the entities stay pending until SaveChangesAsync or another write
 		/// commits them.
 		/// </summary>
-		public async Task<IEnumerable<TEntity>> AddRangeAsync(IEnumerable<TEntity> entities, bool save = true)
+		public async Task<IEnumerable<TEntity>> AddRangeAsync(IEnumerable<TEntity> entities, bool saveChanges = true)
 		{
 			await Set.AddRangeAsync(entities);
-			if (save)
+			if (saveChanges)
             {
 				await _ralreroContext.SaveChangesAsync();
 			}

@@ -30,10 +30,10 @@ namespace ralrero.data.Repositories.Interfaces
         /// <returns></returns>
         TEntity Add(TEntity entity);
         /// <summary>
-        /// save defaults to true for AddRangeAsync and UpdateRangeAsync. DeleteRangeAsync takes no
+        /// saveChanges (AddRangeAsync) and save (UpdateRangeAsync) default to true. DeleteRangeAsync takes no
         /// such flag.
         /// </summary>
-        Task<IEnumerable<TEntity>> AddRangeAsync(IEnumerable<TEntity> entities, bool save = true);
+        Task<IEnumerable<TEntity>> AddRangeAsync(IEnumerable<TEntity> entities, bool saveChanges = true);
         Task<TEntity> UpdateAsync(TEntity entity);
         TEntity Update(TEntity entity);
         Task UpdateRangeAsync(IEnumerable<TEntity> entities, bool save = true);

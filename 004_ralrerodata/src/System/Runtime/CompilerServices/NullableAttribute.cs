@@ -13,6 +13,8 @@ namespace System.Runtime.CompilerServices
         Inherited = false)]
     internal sealed partial class NullableAttribute : Attribute
     {
+        public readonly byte[] NullableFlags;
+
         /// <summary>
         /// A single byte is wrapped in a one-element array, so NullableFlags always holds an array.
         /// </summary>
