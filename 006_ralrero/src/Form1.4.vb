@@ -10,6 +10,20 @@ Partial Public Class Form1
         otworz_interpelacje()
     End Sub
 
+    ''' <summary>
+    ''' Po uruchomieniu programu, gdy nikt nie jest zalogowany, otwiera okno logowania (loguje ono
+    ''' samo, gdy zapamiętano klucz automatycznego logowania).
+    ''' </summary>
+    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If uid = 0 Then
+            Logowanie.Show()
+        End If
+    End Sub
+
+    Private Sub ZalogujSięToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ZalogujSięToolStripMenuItem.Click
+        Logowanie.Show()
+    End Sub
+
     Private Sub ZarzadzanieKontaktamiV2ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ZarzadzanieKontaktamiV2ToolStripMenuItem.Click
         kontakty.Show()
     End Sub
