@@ -19,7 +19,7 @@ namespace ralrero.data.Models
         public string? Dotyczy { get; set; }
         public string? Numer { get; set; }
         public bool Ukryty { get; set; }
-        public int? ProfilDyskusji { get; set; }
+        public int ProfilDyskusji { get; set; }
         public int? GrupaOdpowiedzialna { get; set; }
         public int? ImportId { get; set; }
         public string? Hash { get; set; }

@@ -7,7 +7,7 @@ namespace ralrero.data.Models
         public int Id { get; set; }
         public int Pid { get; set; }
         public int Typ { get; set; }
-        public bool Rejestr { get; set; }
+        public bool? Rejestr { get; set; }
         public DateTime Czas { get; set; }
         public string? Nazwa { get; set; }
         public string? Kod { get; set; }
@@ -15,8 +15,8 @@ namespace ralrero.data.Models
         public string? Tresc { get; set; }
         public int? Uid { get; set; }
         public int Kolejnosc { get; set; }
-        public bool Publiczny { get; set; }
+        public bool? Publiczny { get; set; }
         public bool WidocznyDlaRadnych { get; set; }
-        public DateTime? CzasUpdate { get; set; }
+        public DateTime CzasUpdate { get; set; }
     }
 }

@@ -6,8 +6,8 @@ namespace ralrero.data.Models
     public partial class Sesje
     {
         public int Id { get; set; }
-        public int Kid { get; set; }
-        public bool Aktywny { get; set; }
+        public int? Kid { get; set; }
+        public bool? Aktywny { get; set; }
         public bool Szablon { get; set; }
         public bool Zakonczone { get; set; }
         public DateTime? Czas { get; set; }
@@ -23,7 +23,7 @@ namespace ralrero.data.Models
         public int? Uid { get; set; }
         public bool Zalogowani { get; set; }
         public virtual ICollection<SesjeNagraniaLinki> SesjeNagraniaLinkis { get; set; } = new HashSet<SesjeNagraniaLinki>();
-        public DateTime? CzasDodania { get; set; }
-        public DateTime? CzasEdycji { get; set; }
+        public DateTime CzasDodania { get; set; }
+        public DateTime CzasEdycji { get; set; }
     }
 }

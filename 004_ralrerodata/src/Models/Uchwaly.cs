@@ -4,6 +4,6 @@ namespace ralrero.data.Models
     {
         public int Id { get; set; }
         public int Zid { get; set; }
-        public int Numer { get; set; }
+        public int? Numer { get; set; }
     }
 }

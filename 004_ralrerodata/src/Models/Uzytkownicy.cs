@@ -12,7 +12,7 @@ namespace ralrero.data.Models
         public string Haslo { get; set; }
         public string HasloNew { get; set; }
         public string Lpass { get; set; }
-        public DateTime? LpassReset { get; set; }
+        public DateTime LpassReset { get; set; }
         public string Npass { get; set; }
         public string Salt { get; set; }
         public string Email { get; set; }
@@ -61,7 +61,7 @@ namespace ralrero.data.Models
         public bool ZarzadzanieKontaktami { get; set; }
         public bool? AutolockEnable { get; set; }
         public int? AutolockInterval { get; set; }
-        public bool? RemindChangePassword { get; set; }
+        public bool RemindChangePassword { get; set; }
         public DateTime? LastRemindDate { get; set; }
         public bool? Qrcodelogin { get; set; }
         public string Qrcode { get; set; }

@@ -5,6 +5,9 @@ namespace ralrero.data.Models
     [Keyless]
     public partial class VotingsGetUsersResults
     {
-        public int Id { get; set; }
+        public int id { get; set; }
+        public string? imie { get; set; }
+        public string? nazwisko { get; set; }
+        public int? opcja { get; set; }
     }
 }
