@@ -1,5 +1,6 @@
 using ralrero.data.DTOs.GlobalDTO;
 using ralrero.data.DTOs.InterpellationDTO;
+using ralrero.data.DTOs.SessionDTO;
 using ralrero.data.Models;
 
 namespace ralrero.data;
@@ -69,5 +70,14 @@ public static class MappingExtensions
         last_name = guest.nazwisko,
         description = guest.nazwa,
         favourite = guest.ulubiony
+    };
+
+    /// <summary>
+    /// The voting with the order that the request gives it, for an update of its order alone.
+    /// </summary>
+    public static Glosowanium ChangePosition(this SessionPointVotingBasicDTO voting, IEnumerable<SessionPointVotingBasicDTO> requested) => new()
+    {
+        Id = voting.Id!.Value,
+        Kolejnosc = requested.First(item => item.Id == voting.Id).Order
     };
 }
