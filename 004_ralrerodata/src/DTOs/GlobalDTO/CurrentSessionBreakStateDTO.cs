@@ -5,7 +5,7 @@ namespace ralrero.data.DTOs.GlobalDTO
     public class CurrentSessionBreakStateDTO
     {
         public int CouncilId { get; set; }
-        public string? Duration { get; set; }
+        public int Duration { get; set; }
         public int SessionId { get; set; }
         public DateTime StartTime { get; set; }
         public SessionBreakState? State { get; set; }

@@ -13,7 +13,7 @@ namespace ralrero.data.DTOs.GlobalDTO
         public bool is_authorized { get; set; }
         public bool is_end { get; set; }
         public bool? is_public { get; set; }
-        public bool is_published { get; set; }
+        public bool? is_published { get; set; }
         public DateTime? meeting_date { get; set; }
         public string? meeting_place { get; set; }
         public string? name { get; set; }

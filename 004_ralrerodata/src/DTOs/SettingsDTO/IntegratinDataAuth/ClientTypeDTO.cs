@@ -3,6 +3,6 @@ namespace ralrero.data.DTOs.SettingsDTO.IntegratinDataAuth
     public class ClientTypeDTO
     {
         public string? Name { get; set; }
-        public string? Type { get; set; }
+        public int Type { get; set; }
     }
 }
