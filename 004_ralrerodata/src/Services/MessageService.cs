@@ -223,7 +223,7 @@ namespace ralrero.data.Services
                                                           Kid = announcement.Id
                                                       });
 
-            await _ralreRoRepository.KomunikatyGrupies.AddRangeAsync(announcementsGroups, autoCommit: true);
+            await _ralreRoRepository.KomunikatyGrupies.AddRangeAsync(announcementsGroups, saveChanges: true);
         }
 
         private async Task AssingUsersToAnnouncement(Komunikaty announcement, IEnumerable<int> usersId)
@@ -245,7 +245,7 @@ namespace ralrero.data.Services
                                                           Kid = announcement.Id
                                                       });
 
-            await _ralreRoRepository.KomunikatyLudzies.AddRangeAsync(announcementsUsers, autoCommit: true);
+            await _ralreRoRepository.KomunikatyLudzies.AddRangeAsync(announcementsUsers, saveChanges: true);
         }
 
         public async Task DeleteAnnouncement(int id, UserDTO currentUser)
@@ -796,7 +796,7 @@ namespace ralrero.data.Services
                     entities.Add(entity);
                 }
 
-                await _ralreRoRepository.EmailTemp.AddRangeAsync(entities, autoCommit: true);
+                await _ralreRoRepository.EmailTemp.AddRangeAsync(entities, saveChanges: true);
 
                 return true;
             }
