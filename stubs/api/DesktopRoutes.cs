@@ -118,7 +118,7 @@ static class DesktopRoutes
     static string Credits(SqliteConnection db, IFormCollection form, long rid) => Lines(db,
         "SELECT credits FROM councils WHERE rid = $rid", ("$rid", rid)).TrimEnd();
 
-    static async Task Signed(HttpContext context, Func<SqliteConnection> open, Func<SqliteConnection, IFormCollection, long, string> answer)
+    internal static async Task Signed(HttpContext context, Func<SqliteConnection> open, Func<SqliteConnection, IFormCollection, long, string> answer)
     {
         var form = await ReadForm(context);
         using var db = open();
@@ -129,7 +129,7 @@ static class DesktopRoutes
         await Reply(context, user.ExecuteScalar() is long rid ? answer(db, form, rid) : "error");
     }
 
-    static string Lines(SqliteConnection db, string sql, params (string Name, object Value)[] parameters)
+    internal static string Lines(SqliteConnection db, string sql, params (string Name, object Value)[] parameters)
     {
         using var command = db.CreateCommand();
         command.CommandText = sql;
@@ -142,13 +142,13 @@ static class DesktopRoutes
         return body.ToString();
     }
 
-    static long Number(IFormCollection form, string key) =>
+    internal static long Number(IFormCollection form, string key) =>
         long.TryParse(form[key], NumberStyles.Integer, CultureInfo.InvariantCulture, out var n) ? n : 0;
 
-    static async Task<IFormCollection> ReadForm(HttpContext context) =>
+    internal static async Task<IFormCollection> ReadForm(HttpContext context) =>
         context.Request.HasFormContentType ? await context.Request.ReadFormAsync() : FormCollection.Empty;
 
-    static Task Reply(HttpContext context, string body)
+    internal static Task Reply(HttpContext context, string body)
     {
         context.Response.ContentType = "text/plain; charset=utf-8";
         return context.Response.WriteAsync(body);
