@@ -4,6 +4,6 @@ namespace ralrero.data.Models
     {
         public int Id { get; set; }
         public int? Pid { get; set; }
-        public int? Gid { get; set; }
+        public int Gid { get; set; }
     }
 }
