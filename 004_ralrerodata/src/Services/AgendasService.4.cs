@@ -66,9 +66,9 @@ namespace ralrero.data.Services
                 {
                     id = attachment.Id,
                     agenda_item_id = attachment.Pid,
-                    show_in_register = attachment.Rejestr.Value ? 1 : 0,
+                    show_in_register = (short?)(attachment.Rejestr.Value ? 1 : 0),
                     name = attachment.Typ != 6 ? attachment.Nazwa : attachment.Roz,
-                    Public = attachment.Publiczny.Value ? 1 : 0,
+                    Public = (short?)(attachment.Publiczny.Value ? 1 : 0),
                     type_id = attachment.Typ,
                     user_id = attachment.Uid,
                     url = attachment.Typ == 6 ? attachment.Nazwa : string.Empty,

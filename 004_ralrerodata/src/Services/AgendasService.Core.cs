@@ -48,7 +48,7 @@ namespace ralrero.data.Services
                 throw new NotFoundException();
             }
 
-            var point = await _ralreRoRepository.Punkties.AsNoTracking().FirstOrDefaultAsync(point => point.Sid == sessionId && point.Id == agendaId && point.Pid != 1);
+            var point = await _ralreRoRepository.Punkties.Where(point => point.Sid == sessionId && point.Id == agendaId && point.Pid != 1).AsNoTracking().FirstOrDefaultAsync();
             if (point == null)
             {
                 throw new NotFoundException("Brak wskazanego punktu");

@@ -121,7 +121,7 @@ public class ClientSettingsService : BaseService, IClientSettingsService
 
     public async Task<ClientTypeDTO> GetClientType(UserDTO currentUser)
     {
-        var council = await _ralreRoRepository.RadyMiejskies.AsNoTracking().FirstOrDefaultAsync(item => item.Id == currentUser.Rid);
+        var council = await _ralreRoRepository.RadyMiejskies.Where(item => item.Id == currentUser.Rid).AsNoTracking().FirstOrDefaultAsync();
         if (council == null)
         {
             throw new NotFoundException("Cannot find client with given data!");

@@ -184,7 +184,7 @@ public class GroupsService : BaseService, IGroupsService
 
     public async Task<List<GroupItemDTO>> GetOpinionGroupsByAgenda(int pointId, int cadenceId, int lid)
     {
-        var groupIds = _ralreRoRepository.PunktyOpiniujas.Where(item => item.Pid == pointId).Select(item => (int?)item.Lid);
+        var groupIds = _ralreRoRepository.PunktyOpiniujas.Where(item => item.Pid == pointId).Select(item => item.Lid);
         return await GetCadenceGroups(groupIds, cadenceId);
     }
 
@@ -222,7 +222,7 @@ public class GroupsService : BaseService, IGroupsService
         }).ToList();
     }
 
-    private async Task<List<GroupItemDTO>> GetCadenceGroups(IQueryable<int?> groupIds, int cadenceId)
+    private async Task<List<GroupItemDTO>> GetCadenceGroups(IQueryable<int> groupIds, int cadenceId)
     {
         return (await _ralreRoRepository.LudzieTypies
                 .Where(group => groupIds.Contains(group.Id) && group.Kid == cadenceId)

@@ -424,8 +424,8 @@ namespace ralrero.data.Services
 
                 var announcementsReads = await _ralreRoRepository.KomunikatyOdczyts
                                                                 .Where(x => announcementsIds.Contains(x.Kid!.Value))
-                                                                .Select(x => x.Kid!.Value)
                                                                 .AsNoTracking()
+                                                                .Select(x => x.Kid!.Value)
                                                                 .ToListAsync();
 
 

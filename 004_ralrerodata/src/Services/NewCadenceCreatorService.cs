@@ -115,7 +115,7 @@ namespace ralrero.data.Services
 
         private async Task<int> CopyGroup(int groupId, int oldKid, int newKid, string? name, bool? isSessions, IEnumerable<int> people)
         {
-            var group = await _ralreRoRepository.LudzieTypies.AsNoTracking().FirstOrDefaultAsync(item => item.Id == groupId && item.Kid == oldKid);
+            var group = await _ralreRoRepository.LudzieTypies.Where(item => item.Id == groupId && item.Kid == oldKid).AsNoTracking().FirstOrDefaultAsync();
             if (group == null)
             {
                 throw new NotFoundException("Brak wskazanych grup u klienta");
@@ -210,7 +210,7 @@ namespace ralrero.data.Services
 
         private async Task CopyTemplate(int templateId, int oldKid, int newKid, Dictionary<int, int> groupMap)
         {
-            var template = await _ralreRoRepository.Sesjes.AsNoTracking().FirstOrDefaultAsync(session => session.Id == templateId && session.Kid == oldKid && session.Szablon);
+            var template = await _ralreRoRepository.Sesjes.Where(session => session.Id == templateId && session.Kid == oldKid && session.Szablon).AsNoTracking().FirstOrDefaultAsync();
             if (template == null)
             {
                 throw new NotFoundException("Cannot find template with given data");

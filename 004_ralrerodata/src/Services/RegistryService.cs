@@ -110,14 +110,14 @@ namespace ralrero.data.Services
 
         public async Task<AttaRegisterDTO> GetRegistryById(int attachmentId)
         {
-            var attachment = await _ralreRoRepository.PunktyZalacznikis.AsNoTracking().FirstOrDefaultAsync(item => item.Id == attachmentId && item.Rejestr == true);
+            var attachment = await _ralreRoRepository.PunktyZalacznikis.Where(item => item.Id == attachmentId && item.Rejestr == true).AsNoTracking().FirstOrDefaultAsync();
             if (attachment == null)
             {
                 throw new NotFoundException("Cannot find registry with given data");
             }
 
-            var registry = await _ralreRoRepository.Rejestries.AsNoTracking().FirstOrDefaultAsync(item => item.Zid == attachmentId);
-            var resolution = await _ralreRoRepository.Uchwalies.AsNoTracking().FirstOrDefaultAsync(item => item.Zid == attachmentId);
+            var registry = await _ralreRoRepository.Rejestries.Where(item => item.Zid == attachmentId).AsNoTracking().FirstOrDefaultAsync();
+            var resolution = await _ralreRoRepository.Uchwalies.Where(item => item.Zid == attachmentId).AsNoTracking().FirstOrDefaultAsync();
             return ToRegisterDTO(attachment, registry, resolution);
         }
 
@@ -152,7 +152,7 @@ namespace ralrero.data.Services
 
         public async Task<IEnumerable<RegisterItemDTO>> GetRegistriesForSession(int sessionId)
         {
-            var session = await _ralreRoRepository.Sesjes.AsNoTracking().FirstOrDefaultAsync(item => item.Id == sessionId);
+            var session = await _ralreRoRepository.Sesjes.Where(item => item.Id == sessionId).AsNoTracking().FirstOrDefaultAsync();
             if (session == null)
             {
                 throw new NotFoundException("Cannot find session with given data!");

@@ -30,6 +30,7 @@ namespace ralrero.data.Services
         public IEnumerable<ReportBugTypeDTO> GetAllTypes()
         {
             return _ralreRoRepository.ReportBugType
+                .Where(item => item.Id > 0)
                 .OrderBy(item => item.Id)
                 .Select(item => new ReportBugTypeDTO { Id = item.Id, Name = item.Nazwa })
                 .AsNoTracking()

@@ -164,7 +164,7 @@ namespace ralrero.data.Services
                         throw new NotFoundException("Some voting does not exist!");
 
                     await _ralreRoRepository.Glosowania.BulkUpdateAsync(votingPositions.Select(x => x.ChangePosition(votings)),
-                        updateColumns: ["Lp"],
+                        updateColumns: [nameof(Glosowanium.Kolejnosc)],
                         response: false);
 
                     scope.Complete();

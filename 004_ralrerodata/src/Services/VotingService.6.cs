@@ -44,7 +44,7 @@ namespace ralrero.data.Services
                     .Select(x => x.Lid).ToList(),
                 description = string.Join("\r\n", _ralreRoRepository.GlosowaniaOdpowiedzis.Where(x => x.Gid == voting.Id && x.Widoczna == true).Select(x => x.Wybor)),
                 hide = voting.Ukryte,
-                excluded_count = _ralreRoRepository.GlosowaniaWykluczenia.Count(x => x.Gid == voting.Id)
+                excluded_count = _ralreRoRepository.GlosowaniaWykluczenia.Where(x => x.Gid == voting.Id).Count()
             };
 
             return res;
@@ -68,18 +68,18 @@ namespace ralrero.data.Services
                     MaxOdpowiedzi = (short)votingDTO.max!,
                     MinOdpowiedzi = (short)votingDTO.min!,
                     Typ = 6,
-                    Gtyp = (int)votingDTO.selected == (int)VOTING_TRYB.TAJNE ? (int)VOTING_GTYPE.TAJNE : (int)VOTING_GTYPE.JAWNE,
-                    Ukryte = (short)votingDTO.hide!,
+                    Gtyp = (short)((int)votingDTO.selected == (int)VOTING_TRYB.TAJNE ? (int)VOTING_GTYPE.TAJNE : (int)VOTING_GTYPE.JAWNE),
+                    Ukryte = votingDTO.hide,
                     Jawne =
                         (bool)votingDTO.is_secret_voting! ? (short)0 :
                         (int)votingDTO.selected == (int)VOTING_TRYB.IMIENNE ? (short)1 :
                         votingDTO.is_application == true ? (short)1 : previousValue == true ? (short)0 : (short)1,
-                    Tryb = (short)votingDTO.selected!,
+                    Tryb = (byte)votingDTO.selected!,
                     MowcaId = null,
                     PunktProceduralny = votingDTO.proceedural_action,
                     Wniosek = (bool)votingDTO.is_application! ? (short)1 : (short)0,
                     OstatniGrupyUstaw = DateTime.Now.ToString(),
-                    Pin = string.IsNullOrEmpty(votingDTO.pinCode) ? null : int.Parse(votingDTO.pinCode) == 0 ? null : int.Parse(votingDTO.pinCode),
+                    Pin = string.IsNullOrEmpty(votingDTO.pinCode) ? null : int.Parse(votingDTO.pinCode) == 0 ? null : votingDTO.pinCode,
                     SprawdzenieObecnosci = (bool)votingDTO.check_presence!,
                 };
 
