@@ -42,5 +42,14 @@ namespace ralrero.data.Models
         public int? ImportId { get; set; }
         public int Kolejnosc { get; set; }
         public bool Ukryte { get; set; }
+        public short Typ { get; set; }
+        public int? MowcaId { get; set; }
+        public int? IdWybrany { get; set; }
+        public bool Zawieszony { get; set; }
+        public string? PunktProceduralny { get; set; }
+        public string? OstatniGrupyUstaw { get; set; }
+        public string? Hash { get; set; }
+        public int? Group { get; set; }
+        public int? HasrGlosowaniaId { get; set; }
     }
 }

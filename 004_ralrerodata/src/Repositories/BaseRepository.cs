@@ -107,6 +107,11 @@ namespace ralrero.data.Repositories
 			return await Set.AsNoTracking().CountAsync(expression);
 		}
 
+		public int Count(Expression<Func<TEntity, bool>> expression)
+		{
+			return Set.AsNoTracking().Count(expression);
+		}
+
 		public async Task<TEntity> FirstOrDefaultAsync(Expression<Func<TEntity, bool>> expression)
 		{
 			// Tracked, unlike the Any and Count helpers.

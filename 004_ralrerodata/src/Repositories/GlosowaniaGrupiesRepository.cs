@@ -29,5 +29,25 @@ public sealed class GlosowaniaGrupiesRepository
                   .AsNoTracking()
                   .Select(x => x.lt.Nazwa ?? string.Empty)
                   .ToListAsync();
-    } 
+    }
+
+    public void CopyFromDialogSave(object copyData)
+    {
+        int gid = (int)copyData.GetType().GetProperty("gid")!.GetValue(copyData)!;
+        int pid = (int)copyData.GetType().GetProperty("pid")!.GetValue(copyData)!;
+        int? newVotingId = _ralreroContext.Glosowania
+            .Where(voting => voting.Pid == pid)
+            .OrderByDescending(voting => voting.Id)
+            .Select(voting => (int?)voting.Id)
+            .FirstOrDefault();
+        if (newVotingId == null)
+        {
+            return;
+        }
+
+        var groups = Set.Where(group => group.Gid == gid).AsNoTracking().ToList()
+            .Select(group => new GlosowaniaGrupy { Gid = newVotingId, Lid = group.Lid });
+        Set.AddRange(groups);
+        _ralreroContext.SaveChanges();
+    }
 }

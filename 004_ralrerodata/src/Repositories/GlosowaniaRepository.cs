@@ -95,4 +95,15 @@ public sealed class GlosowaniaRepository : BaseRepository<Glosowanium>, IGlosowa
         await _ralreroContext.SaveChangesAsync();
         return response ? saved : new List<Glosowanium>();
     }
+
+    public async Task<int> CreateAsync(Glosowanium voting) => (await AddAsync(voting)).Id;
+
+    public async Task<Glosowanium?> ByIdAsync(int id) => await Set.FirstOrDefaultAsync(voting => voting.Id == id);
+
+    public async Task<Glosowanium?> SpecialToCopyAsync(int votingId, int sessionId) =>
+        await Set.Join(_ralreroContext.Punkties, voting => voting.Pid, point => point.Id, (voting, point) => new { voting, point })
+            .Where(item => item.voting.Id == votingId && item.voting.Gtyp == 4 && item.point.Sid == sessionId)
+            .Select(item => item.voting)
+            .AsNoTracking()
+            .FirstOrDefaultAsync();
 }

@@ -48,6 +48,7 @@ namespace ralrero.data.Repositories.Interfaces
         IIncludableQueryable<TEntity, TProperty> Include<TProperty>(Expression<Func<TEntity, TProperty>> expression);
         bool Any(Expression<Func<TEntity, bool>> expression);
         Task<int> CountAsync(Expression<Func<TEntity, bool>> expression);
+        int Count(Expression<Func<TEntity, bool>> expression);
 
         /// <summary>
         /// The ? marks results that may be null when no row matches. SingleAsync and Single are

@@ -10,5 +10,11 @@ namespace ralrero.data.Repositories.Interfaces
     public interface IGlosowaniaGrupiesRepository : IBaseRepository<GlosowaniaGrupy>
     {
         Task<List<string>> GetVotingsGroupsNames(int git);
+
+        /// <summary>
+        /// Copies the groups of voting gid to the newest voting of point pid, the one that the copy
+        /// dialog has just saved. copyData carries gid and pid as int properties.
+        /// </summary>
+        void CopyFromDialogSave(object copyData);
     }
 }

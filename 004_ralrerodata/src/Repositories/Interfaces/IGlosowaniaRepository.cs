@@ -25,5 +25,21 @@ namespace ralrero.data.Repositories.Interfaces
         /// are returned, otherwise an empty list.
         /// </summary>
         Task<List<Glosowanium>> BulkUpdateAsync(IEnumerable<Glosowanium> entities, string[] updateColumns, bool response);
+
+        /// <summary>
+        /// Adds the voting and gives back its new id.
+        /// </summary>
+        Task<int> CreateAsync(Glosowanium voting);
+
+        /// <summary>
+        /// The voting with the id, or null.
+        /// </summary>
+        Task<Glosowanium?> ByIdAsync(int id);
+
+        /// <summary>
+        /// The special voting (Gtyp 4) with the id when it belongs to a point of the session, or
+        /// null.
+        /// </summary>
+        Task<Glosowanium?> SpecialToCopyAsync(int votingId, int sessionId);
     }
 }
