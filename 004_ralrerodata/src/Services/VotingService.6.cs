@@ -92,7 +92,8 @@ namespace ralrero.data.Services
                     newVoting.Hash = $"{sessionPoint.Result.Hash}H{pid}H{voting}H0H{newVoting.Group}";
 
                     if (dane.HasrGlosowaniaId > 0)
-                        newVoting.HasrGlosowaniaId = (int)dane.HasrGlosowania!.Copy(currentUser).Result.id!;
+                        // The copy stays linked to the voting its source is linked to.
+                        newVoting.HasrGlosowaniaId = dane.HasrGlosowaniaId;
                 }
 
                 await _ralreRoRepository.Glosowania.UpdateAsync(newVoting);
