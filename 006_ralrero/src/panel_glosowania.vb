@@ -210,6 +210,19 @@ Public Class panel_glosowania
         WebBrowser1.Url = New System.Uri(strurl)
     End Sub
 
+    ''' <summary>
+    ''' Wywołanie trwającego głosowania - ponowne wezwanie do oddania głosu.
+    ''' </summary>
+    Private Sub wywolaj_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles wywolaj.Click
+        Dim lnr As Integer
+
+        Randomize()
+        lnr = Int(1000000 * Rnd())
+
+        Dim strurl As Object = apiurl & "/v7/glosuj3.asp?akcja=wywolaj&ukryj=" & ukryjwyn & "&azamykanie=" & azamykanie & "&gid=" & gid & "&sid=" & aktywna_sesja & "&v=" & wersja_aplikacji & "&ukod=" & ukod & "&kid=" & kadencja & "&uid=" & uid & "&lnrnd=" & lnr
+        WebBrowser1.Url = New System.Uri(strurl)
+    End Sub
+
     Public Sub zamknij_okno()
         Me.Close()
     End Sub

@@ -36,6 +36,7 @@ var routes = new Dictionary<string, RequestDelegate>
 foreach (var (path, handler) in routes)
     app.Map(path, handler);
 DesktopRoutes.Map(app, Open);                            // 006 sign-in and the menus after it
+GlosowaniaRoutes.Map(app, Open);                         // 006 votes, polls, resolutions, attendance, quorum
 PosiedzeniaRoutes.Map(app, Open);                        // 006 sessions, meetings, agenda, discussion, breaks
 
 app.Run();
