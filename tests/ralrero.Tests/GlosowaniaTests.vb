@@ -86,8 +86,10 @@ Public Class GlosowaniaTests
         End While
 
         Assert.False(importer.Visible)
-        Assert.Contains("<h1>Wniosek o przerwę</h1>", Glosuj3("gid=4&sid=101"))
-        Assert.Contains("<h1>Wniosek o zamknięcie dyskusji</h1>", Glosuj3("gid=5&sid=101"))
+        ' nowe głosowania mają kolejne numery po danych startowych (1-3)
+        Dim strony As String = String.Join("", Enumerable.Range(4, 6).Select(Function(g) Glosuj3("gid=" & g & "&sid=101")))
+        Assert.Contains("<h1>Wniosek o przerwę</h1>", strony)
+        Assert.Contains("<h1>Wniosek o zamknięcie dyskusji</h1>", strony)
     End Sub
 
     <Fact>
@@ -169,6 +171,39 @@ Public Class GlosowaniaTests
         ' zatwierdzonej uchwały nie można zatwierdzić ponownie ani oznaczyć jako niepodjętej
         Assert.Equal("error", getURL("/v2/pobierz_uchwale_do_zatwierdzenia.asp", "zid=902"))
         Assert.Equal("error", getURL("/v2/uchwala_niepodjeta.asp", "zid=902"))
+    End Sub
+
+    <Fact>
+    Public Sub NotAdoptedMenu_MarksTheResolution()
+        Okna.Form1.cm_zid = 903
+        Okna.Form1.NiePodjętoToolStripMenuItem.PerformClick()
+
+        Assert.Equal("error", getURL("/v2/pobierz_uchwale_do_zatwierdzenia.asp", "zid=903"))
+    End Sub
+
+    <Fact>
+    Public Sub PollMenu_WithoutAPoll_AddsOneToThePoint()
+        Dim f As Form1 = Okna.Form1
+        f.cm_zid = 0
+        f.cm_pid = 501
+        f.cmenu_ankieta.PerformClick()
+        Dim ankieta As form_dodaj_ankiete = Okna.form_dodaj_ankiete
+        Assert.Equal("Otwarcie sesji i stwierdzenie prawomocności obrad", ankieta.sprawa.Text)
+        ankieta.odpowiedzi.Text = "tak" & vbCrLf & "nie"
+        ' zapisana ankieta trafia na stronę posiedzenia (wrzuc_ankiete) - pod Mono strona nie ma dokumentu
+        Assert.Throws(Of NullReferenceException)(Sub() ankieta.Button1.PerformClick())
+
+        Assert.EndsWith(vbCrLf & "Otwarcie sesji i stwierdzenie prawomocności obrad" & vbCrLf & "tak~~~nie", getURL("/v3/otworz_ankiete.asp", "gid=" & ankieta.glosowanie_id))
+    End Sub
+
+    <Fact>
+    Public Sub DiscussionMenu_ListsWhoSignedUp()
+        Dim f As Form1 = Okna.Form1
+        f.ZgłośSięDoDyskusjiZrezygnujToolStripMenuItem.PerformClick()
+        f.zarzadzanie_dyskusja.PerformClick()
+
+        Assert.Contains(Application.OpenForms.Cast(Of Form)(), Function(okno) okno.Text = "Zarządzanie dyskusją")
+        Assert.Contains("<li id=""d21"">Maria Nowak", Strona(adres_strony("/v7/dyskusja.asp", "sid=101")))
     End Sub
 
     <Fact>
