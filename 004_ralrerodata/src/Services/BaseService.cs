@@ -1,5 +1,8 @@
+using ralrero.common.Exceptions;
 using ralrero.common.Services.Interfaces;
+using ralrero.data.DTOs.GlobalDTO;
 using ralrero.data.Repositories.Interfaces;
+using Microsoft.EntityFrameworkCore;
 using Microsoft.AspNetCore.Http;
 using Microsoft.Extensions.Configuration;
 
@@ -23,5 +26,17 @@ public abstract class BaseService
         _ralreRoRepository = ralreRoRepository;
         _configuration = configuration;
         _measure = measure;
+    }
+
+    /// <summary>
+    /// The agenda point must lie in a session of the user's Kid.
+    /// </summary>
+    protected async Task CheckPointInUserSession(int pointId, UserDTO currentUser)
+    {
+        var sessionId = await _ralreRoRepository.Punkties.Where(point => point.Id == pointId && point.Pid != 1).Select(point => (int?)point.Sid).FirstOrDefaultAsync();
+        if (sessionId == null || !await _ralreRoRepository.Sesjes.AnyAsync(session => session.Id == sessionId && session.Kid == currentUser.Kid))
+        {
+            throw new NotFoundException("Brak wskazanego punktu");
+        }
     }
 }

@@ -31,13 +31,13 @@ namespace ralrero.data.Services
 
         public async Task<NoteDTO> GetNote(int pointId, int noteId, UserDTO currentUser)
         {
-            await CheckPoint(pointId, currentUser);
+            await CheckPointInUserSession(pointId, currentUser);
             return ToNoteDTO(await GetNoteRow(pointId, noteId));
         }
 
         public async Task<NoteDTO> UpdateNote(int pointId, int noteId, NoteDTO request, UserDTO currentUser)
         {
-            await CheckPoint(pointId, currentUser);
+            await CheckPointInUserSession(pointId, currentUser);
 
             var note = await GetNoteRow(pointId, noteId);
             note.Nazwa = request.Name ?? string.Empty;
@@ -51,7 +51,7 @@ namespace ralrero.data.Services
 
         public async Task<NoteDTO> AddNote(int pointId, NoteDTO request, UserDTO currentUser)
         {
-            await CheckPoint(pointId, currentUser);
+            await CheckPointInUserSession(pointId, currentUser);
 
             var note = await _ralreRoRepository.PunktyZalacznikis.AddAsync(new PunktyZalaczniki
             {
@@ -72,7 +72,7 @@ namespace ralrero.data.Services
 
         public async Task AddLinkAsNote(int pointId, LinkDTO request, UserDTO currentUser)
         {
-            await CheckPoint(pointId, currentUser);
+            await CheckPointInUserSession(pointId, currentUser);
 
             if (string.IsNullOrWhiteSpace(request.Url))
             {
@@ -96,7 +96,7 @@ namespace ralrero.data.Services
 
         public async Task DeleteNote(int pointId, int noteId, UserDTO currentUser)
         {
-            await CheckPoint(pointId, currentUser);
+            await CheckPointInUserSession(pointId, currentUser);
             await _ralreRoRepository.PunktyZalacznikis.DeleteAsync(await GetNoteRow(pointId, noteId));
         }
 
@@ -128,18 +128,6 @@ namespace ralrero.data.Services
             if (copies.Any())
             {
                 await _ralreRoRepository.PunktyZalacznikis.AddRangeAsync(copies, true);
-            }
-        }
-
-        /// <summary>
-        /// The point must lie in a session of the user's Kid.
-        /// </summary>
-        private async Task CheckPoint(int pointId, UserDTO currentUser)
-        {
-            var sessionId = await _ralreRoRepository.Punkties.Where(point => point.Id == pointId && point.Pid != 1).Select(point => (int?)point.Sid).FirstOrDefaultAsync();
-            if (sessionId == null || !await _ralreRoRepository.Sesjes.AnyAsync(session => session.Id == sessionId && session.Kid == currentUser.Kid))
-            {
-                throw new NotFoundException("Brak wskazanego punktu");
             }
         }
 

@@ -123,7 +123,7 @@ namespace ralrero.data.Services
         public async Task AssingSessionAttachemntFromRepository(string repositoryBasePath, string attahchmentBasePath, addSessionAttachementFromRepositoryDTO request, UserDTO currentUser)
         {
             var document = await GetDocument(request.DocumentId, currentUser);
-            await CheckPoint(request.PointId, currentUser);
+            await CheckPointInUserSession(request.PointId, currentUser);
 
             var code = NewCode(document.Nazwa);
             Directory.CreateDirectory(attahchmentBasePath);
@@ -150,7 +150,7 @@ namespace ralrero.data.Services
 
         public async Task UpdateAttachemnt(int pointId, int attachemntId, NoteDTO request, UserDTO currentUser)
         {
-            await CheckPoint(pointId, currentUser);
+            await CheckPointInUserSession(pointId, currentUser);
             var attachment = await GetAttachment(pointId, attachemntId);
 
             attachment.Nazwa = request.Name ?? attachment.Nazwa;
@@ -163,7 +163,7 @@ namespace ralrero.data.Services
 
         public async Task RemoveAttachment(string basePath, int pointId, int attachemntId, UserDTO currentUser)
         {
-            await CheckPoint(pointId, currentUser);
+            await CheckPointInUserSession(pointId, currentUser);
             var attachment = await GetAttachment(pointId, attachemntId);
 
             await _ralreRoRepository.PunktyZalacznikis.DeleteAsync(attachment);
@@ -214,7 +214,7 @@ namespace ralrero.data.Services
         public async Task AddAttachements(string basePath, int pointId, IFormCollection files, UserDTO currentUser)
         {
             CheckFiles(files);
-            await CheckPoint(pointId, currentUser);
+            await CheckPointInUserSession(pointId, currentUser);
 
             var order = await NextAttachmentOrder(pointId);
             foreach (var file in files.Files)
@@ -437,15 +437,6 @@ namespace ralrero.data.Services
         {
             var document = await _ralreRoRepository.Repozytoria.FirstOrDefaultAsync(item => item.Id == repositoryId && item.Kid == currentUser.Kid && item.Status == ActiveStatus);
             return document ?? throw new NotFoundException("Cannot find document with given data");
-        }
-
-        private async Task CheckPoint(int pointId, UserDTO currentUser)
-        {
-            var sessionId = await _ralreRoRepository.Punkties.Where(point => point.Id == pointId && point.Pid != 1).Select(point => (int?)point.Sid).FirstOrDefaultAsync();
-            if (sessionId == null || !await _ralreRoRepository.Sesjes.AnyAsync(session => session.Id == sessionId && session.Kid == currentUser.Kid))
-            {
-                throw new NotFoundException("Brak wskazanego punktu");
-            }
         }
 
         private async Task<PunktyZalaczniki> GetAttachment(int pointId, int attachmentId)
