@@ -8,6 +8,7 @@ using System.Net;
 using System.Security.Cryptography;
 using System.Text;
 using Microsoft.Data.Sqlite;
+using static DesktopRoutes;
 
 static class GlosowaniaRoutes
 {
@@ -396,9 +397,6 @@ static class GlosowaniaRoutes
 
     static string[] Lines(string text) =>
         text.Split('\n').Select(l => l.Trim()).Where(l => l != "").ToArray();
-
-    static long Number(IFormCollection form, string key) =>
-        long.TryParse(form[key], NumberStyles.Integer, CultureInfo.InvariantCulture, out var n) ? n : 0;
 
     static string Roman(long n)
     {
