@@ -38,6 +38,14 @@ Partial Public Class Form1
         form_dodaj_ankiete.Show()
     End Sub
 
+    ''' <summary>
+    ''' Projekt uchwały dodaje się do punktu jak każdy załącznik; zatwierdza się go potem z menu
+    ''' załącznika (Zatwierdź uchwałę / Nie podjęto).
+    ''' </summary>
+    Private Sub cm_punkt_uchwala_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cm_punkt_uchwala.Click
+        cm_punkt_zalacznik.PerformClick()
+    End Sub
+
     Private Sub cmenu_zatwierdz_uchwale_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmenu_zatwierdz_uchwale.Click
         uchwala_numer.zid = cm_zid
         uchwala_numer.cm_zid = cm_zid
