@@ -39,7 +39,7 @@ if ! psql_pg -d postgres -tAc "SELECT 1 FROM pg_database WHERE datname='ralrero'
   psql_pg -d postgres -c "CREATE DATABASE ralrero OWNER ralrero"
   for f in "$sqldir"/*.sql; do
     [ -f "$f" ] || continue
-    as_pg "$bin/psql" -h "$data" -p "$port" -U ralrero -d ralrero -X -q -v ON_ERROR_STOP=1 -f - < "$f" >/dev/null
+    PGOPTIONS="-c client_min_messages=warning" as_pg "$bin/psql" -h "$data" -p "$port" -U ralrero -d ralrero -X -q -v ON_ERROR_STOP=1 -f - < "$f" >/dev/null
   done
 fi
 echo "PostgreSQL: 127.0.0.1:$port, database ralrero"

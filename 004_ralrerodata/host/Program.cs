@@ -1,0 +1,18 @@
+using ralrero.data.DataAccess;
+using ralrero.host;
+
+var builder = WebApplication.CreateBuilder(args);
+builder.Services.ralreRoHostConfigure(builder.Configuration);
+
+var app = builder.Build();
+
+using (var scope = app.Services.CreateScope())
+{
+    // Bez bazy host nie ma czego obsługiwać: sprawdzenie połączenia przy starcie.
+    if (!scope.ServiceProvider.GetRequiredService<ralreroContext>().Database.CanConnect())
+    {
+        throw new InvalidOperationException("Brak połączenia z bazą danych (ConnectionStrings:ralrero)");
+    }
+}
+
+app.Run();
