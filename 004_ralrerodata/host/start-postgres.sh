@@ -37,9 +37,11 @@ if [ "${RALRERO_PG_FRESH:-0}" = 1 ]; then
 fi
 if ! psql_pg -d postgres -tAc "SELECT 1 FROM pg_database WHERE datname='ralrero'" | grep -q 1; then
   psql_pg -d postgres -c "CREATE DATABASE ralrero OWNER ralrero"
-  for f in "$sqldir"/*.sql; do
-    [ -f "$f" ] || continue
-    PGOPTIONS="-c client_min_messages=warning" as_pg "$bin/psql" -h "$data" -p "$port" -U ralrero -d ralrero -X -q -v ON_ERROR_STOP=1 -f - < "$f" >/dev/null
-  done
+  # All files in one transaction; if one fails, the database goes, so the next start loads anew.
+  if ! cat "$sqldir"/*.sql | PGOPTIONS="-c client_min_messages=warning" \
+      as_pg "$bin/psql" -h "$data" -p "$port" -U ralrero -d ralrero -X -q -1 -v ON_ERROR_STOP=1 -f - >/dev/null; then
+    psql_pg -d postgres -c "DROP DATABASE ralrero"
+    exit 1
+  fi
 fi
 echo "PostgreSQL: 127.0.0.1:$port, database ralrero"

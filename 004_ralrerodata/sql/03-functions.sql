@@ -10,7 +10,7 @@ LANGUAGE sql IMMUTABLE AS $$
 $$;
 
 -- #3: hasła i PIN-y czekające jawnym tekstem (haslo_new, npass, pin_nowy) zapisuje jako skróty
--- z solą konta i czyści pola oczekujące.
+-- z solą konta i opróżnia pola oczekujące.
 CREATE FUNCTION aktualizuj_hasla_uzytkownikow() RETURNS TABLE(wynik text)
 LANGUAGE plpgsql AS $$
 BEGIN
@@ -19,18 +19,18 @@ BEGIN
      WHERE coalesce(u.haslo_new, '') <> '' OR coalesce(u.npass, '') <> '' OR coalesce(u.pin_nowy, '') <> '';
     UPDATE uzytkownicy u
        SET haslo = ralrero_skrot(u.salt, coalesce(nullif(u.npass, ''), u.haslo_new)),
-           haslo_new = NULL,
-           npass = NULL
+           haslo_new = '',
+           npass = ''
      WHERE coalesce(u.haslo_new, '') <> '' OR coalesce(u.npass, '') <> '';
     UPDATE uzytkownicy u
        SET pin = ralrero_skrot(u.salt, u.pin_nowy),
-           pin_nowy = NULL
+           pin_nowy = ''
      WHERE coalesce(u.pin_nowy, '') <> '';
     RETURN QUERY SELECT 'ok'::text;
 END
 $$;
 
--- #1: logowanie loginem i hasłem. Zawsze jeden wiersz: wynik 'ok' albo opis odmowy.
+-- #1: logowanie loginem i hasłem. Zawsze jeden wiersz: wynik 'ok' albo opis odmowy (wtedy teksty puste).
 -- Udane logowanie liczy wizytę i zapisuje czas logowania.
 CREATE FUNCTION zaloguj_new(p_login text, p_haslo text)
 RETURNS TABLE(wynik text, id integer, lid integer, kid integer, rid integer, imie text, nazwisko text,
@@ -50,16 +50,16 @@ BEGIN
      WHERE u.login = p_login AND coalesce(u.aktywny, false)
      ORDER BY u.id LIMIT 1;
     IF v_id IS NULL THEN
-        RETURN QUERY SELECT 'brak konta'::text, 0, 0, NULL::integer, NULL::integer, NULL::text, NULL::text,
-            NULL::text, NULL::text, NULL::boolean, NULL::boolean, NULL::boolean, NULL::boolean, NULL::boolean,
+        RETURN QUERY SELECT 'brak konta'::text, 0, 0, NULL::integer, NULL::integer, ''::text, ''::text,
+            ''::text, ''::text, NULL::boolean, NULL::boolean, NULL::boolean, NULL::boolean, NULL::boolean,
             NULL::boolean, NULL::boolean, NULL::boolean, NULL::boolean, NULL::boolean, NULL::boolean,
             NULL::boolean, NULL::boolean, NULL::boolean, NULL::boolean, NULL::integer, NULL::timestamp,
             NULL::boolean, NULL::integer;
         RETURN;
     END IF;
     IF NOT EXISTS (SELECT 1 FROM uzytkownicy u WHERE u.id = v_id AND u.haslo = ralrero_skrot(u.salt, p_haslo)) THEN
-        RETURN QUERY SELECT 'bledne haslo'::text, v_id, v_lid, NULL::integer, NULL::integer, NULL::text, NULL::text,
-            NULL::text, NULL::text, NULL::boolean, NULL::boolean, NULL::boolean, NULL::boolean, NULL::boolean,
+        RETURN QUERY SELECT 'bledne haslo'::text, v_id, v_lid, NULL::integer, NULL::integer, ''::text, ''::text,
+            ''::text, ''::text, NULL::boolean, NULL::boolean, NULL::boolean, NULL::boolean, NULL::boolean,
             NULL::boolean, NULL::boolean, NULL::boolean, NULL::boolean, NULL::boolean, NULL::boolean,
             NULL::boolean, NULL::boolean, NULL::boolean, NULL::boolean, NULL::integer, NULL::timestamp,
             NULL::boolean, NULL::integer;

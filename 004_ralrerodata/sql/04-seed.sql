@@ -21,30 +21,30 @@ VALUES
      'KB', 'Sala nr 12', true, true, true, 'kb', 1, 1, 1, 1, false, true, false, 0, 0, 0, 0);
 
 INSERT INTO "Ludzies" ("Id", "Typ", "Imie", "Nazwisko", "Email", "Telefon", "Aktywny", "CzasDodania",
-    "MandatAktywny", "Pglos", "Sid", "Utemp", "Oldid", "Olduid", "Waga")
+    "MandatAktywny", "Pglos", "Sid", "Utemp", "Oldid", "Olduid", "Waga", "Tytul")
 VALUES
-    (1, 1, 'Anna', 'Administracyjna', 'admin@ralrero.local', '500000001', true, LOCALTIMESTAMP, false, false, 0, false, 0, 0, 1),
-    (2, 1, 'Jan', 'Kowalski', 'radny1@ralrero.local', '500000002', true, LOCALTIMESTAMP, true, false, 0, false, 0, 0, 1),
-    (3, 1, 'Maria', 'Nowak', 'radny2@ralrero.local', '500000003', true, LOCALTIMESTAMP, true, false, 0, false, 0, 0, 1),
-    (4, 1, 'Piotr', 'Wiśniewski', 'radny3@ralrero.local', '500000004', true, LOCALTIMESTAMP, true, true, 0, false, 0, 0, 1);
+    (1, 1, 'Anna', 'Administracyjna', 'admin@ralrero.local', '500000001', true, LOCALTIMESTAMP, false, false, 0, false, 0, 0, 1, ''),
+    (2, 1, 'Jan', 'Kowalski', 'radny1@ralrero.local', '500000002', true, LOCALTIMESTAMP, true, false, 0, false, 0, 0, 1, ''),
+    (3, 1, 'Maria', 'Nowak', 'radny2@ralrero.local', '500000003', true, LOCALTIMESTAMP, true, false, 0, false, 0, 0, 1, ''),
+    (4, 1, 'Piotr', 'Wiśniewski', 'radny3@ralrero.local', '500000004', true, LOCALTIMESTAMP, true, true, 0, false, 0, 0, 1, '');
 
 INSERT INTO "LudzieWTypaches" ("Lid", "Tid") VALUES (2, 1), (3, 1), (4, 1), (2, 2), (3, 2);
 
-INSERT INTO uzytkownicy (imie, nazwisko, login, haslo_new, lpass, pin_nowy, email, email_confirmed, lid, kid, rid,
+INSERT INTO uzytkownicy (imie, nazwisko, login, haslo, haslo_new, npass, lpass, pin, pin_nowy, autoryzacja_numer, ip, qrcode, email, email_confirmed, lid, kid, rid,
     sid, aktywny, advocem, autoryzacja_sms, eksport, informator, komisje, komunikator, odbieranie_plikow,
     openvidu_domyslny, pglos, przewodniczacy, sesje, uprawnienia, utemp, wizyty, zarzadzanie,
     zarzadzanie_glosowaniem, zarzadzanie_interpelacjami, zarzadzanie_kontaktami, remind_change_password)
 VALUES
-    ('Anna', 'Administracyjna', 'admin', 'admin1234', 'admin1234', '1234', 'admin@ralrero.local', true, 1, 1, 1,
+    ('Anna', 'Administracyjna', 'admin', '', 'admin1234', '', 'admin1234', '', '1234', '', '', '', 'admin@ralrero.local', true, 1, 1, 1,
      0, true, false, false, true, true, true, true, true, false, false, false, true, true, false, 0, true,
      true, true, true, false),
-    ('Jan', 'Kowalski', 'radny1', 'radny1234', 'radny1234', '1111', 'radny1@ralrero.local', true, 2, 1, 1,
+    ('Jan', 'Kowalski', 'radny1', '', 'radny1234', '', 'radny1234', '', '1111', '', '', '', 'radny1@ralrero.local', true, 2, 1, 1,
      0, true, true, false, false, true, true, true, true, false, false, true, true, false, false, 0, false,
      false, false, false, false),
-    ('Maria', 'Nowak', 'radny2', 'radny1234', 'radny1234', '1111', 'radny2@ralrero.local', true, 3, 1, 1,
+    ('Maria', 'Nowak', 'radny2', '', 'radny1234', '', 'radny1234', '', '1111', '', '', '', 'radny2@ralrero.local', true, 3, 1, 1,
      0, true, true, false, false, true, true, true, true, false, false, false, true, false, false, 0, false,
      false, false, false, false),
-    ('Piotr', 'Wiśniewski', 'radny3', 'radny1234', 'radny1234', '1111', 'radny3@ralrero.local', true, 4, 1, 1,
+    ('Piotr', 'Wiśniewski', 'radny3', '', 'radny1234', '', 'radny1234', '', '1111', '', '', '', 'radny3@ralrero.local', true, 4, 1, 1,
      0, true, true, false, false, true, true, true, true, false, false, false, true, false, false, 0, false,
      false, false, false, false);
 
