@@ -31,6 +31,9 @@ static class PosiedzeniaRoutes
             (db, form, rid) => Agenda(db, context.Request.Query["id"].ToString(), rid)));
     }
 
+    // Dates go out as the Polish short date, the text the forms' date pickers take.
+    const string ShortDate = "dd.MM.yyyy";
+
     // kid, sid (0 = a new one), tid = board group for a board meeting. "ok", the edit flag (1/0), the
     // number (for a new one the next free number), the date and the signature, one a line.
     static string EditSession(SqliteConnection db, IFormCollection form, long rid)
@@ -44,10 +47,10 @@ static class PosiedzeniaRoutes
             var next = DesktopRoutes.Lines(db,
                 "SELECT COALESCE(MAX(number), 0) + 1 FROM meetings WHERE kid = $kid AND gid = $gid",
                 ("$kid", DesktopRoutes.Number(form, "kid")), ("$gid", gid)).TrimEnd();
-            return string.Join("\r\n", "ok", "0", next, DateTime.Today.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture), "");
+            return string.Join("\r\n", "ok", "0", next, DateTime.Today.ToString(ShortDate, CultureInfo.InvariantCulture), "");
         }
         var row = DesktopRoutes.Lines(db, """
-            SELECT m.number || char(10) || m.date || char(10) || m.signature FROM meetings m JOIN sessions s ON s.id = m.id
+            SELECT m.number || char(10) || COALESCE(strftime('%d.%m.%Y', m.date), m.date) || char(10) || m.signature FROM meetings m JOIN sessions s ON s.id = m.id
             WHERE m.id = $sid AND s.rid = $rid AND m.gid = $gid
             """, ("$sid", sid), ("$rid", rid), ("$gid", gid)).TrimEnd();
         return row == "" ? "error" : "ok\r\n1\r\n" + row.Replace("\n", "\r\n");
@@ -116,7 +119,7 @@ static class PosiedzeniaRoutes
     static string Meeting(SqliteConnection db, IFormCollection form, long rid)
     {
         var row = DesktopRoutes.Lines(db, """
-            SELECT 'ok' || char(10) || m.number || char(10) || m.date || char(10) || m.signature || char(10) || m.gid || char(10) || m.time
+            SELECT 'ok' || char(10) || m.number || char(10) || COALESCE(strftime('%d.%m.%Y', m.date), m.date) || char(10) || m.signature || char(10) || m.gid || char(10) || m.time
             FROM meetings m JOIN sessions s ON s.id = m.id WHERE m.id = $pid AND s.rid = $rid
             """, ("$pid", DesktopRoutes.Number(form, "pid")), ("$rid", rid)).TrimEnd();
         return row == "" ? "error" : row.Replace("\n", "\r\n");
