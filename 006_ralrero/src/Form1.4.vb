@@ -41,6 +41,7 @@ Partial Public Class Form1
     ''' </summary>
     Public Sub otworz_posiedzenie(ByVal sid As Integer)
         aktywna_sesja = sid
+        czas_ostatniej_aktualizacji = Now
         browser.Url = New System.Uri(adres_strony("/v7/posiedzenie.asp", "id=" & sid))
     End Sub
 

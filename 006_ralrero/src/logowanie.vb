@@ -213,6 +213,7 @@ Public Class Logowanie
                     Form1.menu_posiedzenia.Visible = True
                     wczytaj_grupy(kadencja)
                     wczytaj_posiedzenia(kadencja)
+                    If zarzad <> 0 Then wczytaj_zarzad_do_menu(kadencja)
 
                 End If
                 wczytaj_rejestry(kadencja)
