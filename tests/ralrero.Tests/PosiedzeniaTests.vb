@@ -1,0 +1,347 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+Imports ralrero
+
+''' <summary>
+''' Posiedzenia przez okna programu na stand-inie serwera API z danymi startowymi: sesje rady 101
+''' (nr 12, 2026-12-17) i 103 (nr 13, 2027-01-21), posiedzenie Komisji Budżetowej 102 (grupa 4, nr 5),
+''' posiedzenie Zarządu 104 (grupa 5, nr 3). Sekretarz/sesja2024 ma wszystkie uprawnienia.
+''' </summary>
+<Collection("globalne")>
+Public Class PosiedzeniaTests
+    Implements IClassFixture(Of SerwerApi), IDisposable
+
+    Private ReadOnly poprzedni_proxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
+    Private ReadOnly poprzednia_kultura As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+    Private ReadOnly komunikaty As New List(Of String)
+    Private ReadOnly folder As String = Path.GetDirectoryName(GetType(Form1).Assembly.Location)
+
+    Public Sub New(serwer As SerwerApi)
+        ' polski użytkownik: pola dat (DateTimePicker) przyjmują krótką datę dd.MM.yyyy
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("pl-PL")
+        ' folder programu (My.Application.Info) to folder ralrero.exe, nie programu uruchamiającego testy
+        GetType(Microsoft.VisualBasic.ApplicationServices.ApplicationBase).GetField("m_AssemblyInfo", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(
+            Global.ralrero.My.MyProject.Application, New Microsoft.VisualBasic.ApplicationServices.AssemblyInfo(GetType(Form1).Assembly))
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy(serwer.Proxy)
+        apiurl = Global.ralrero.My.MySettings.Default.api_url
+        api_url = apiurl
+        tryb_niewidzacy = False
+        Global.ralrero.My.MySettings.Default.uid = 0
+        Global.ralrero.My.MySettings.Default.autoklucz = ""
+        uid = 0
+        Okna.Form1.Show()
+        With Okna.Logowanie
+            .UsernameTextBox.Text = "sekretarz"
+            .PasswordTextBox.Text = "sesja2024"
+            .OK.PerformClick()
+        End With
+    End Sub
+
+    Private Shared ReadOnly Property Okna As Global.ralrero.My.MyProject.MyForms
+        Get
+            Return Global.ralrero.My.MyProject.Forms
+        End Get
+    End Property
+
+    Private Shared ReadOnly Property f As Form1
+        Get
+            Return Okna.Form1
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Wykonuje akcję; okno modalne, które przy tym się otworzy, dostaje obsługa, a komunikaty
+    ''' (MessageBox) trafiają do listy komunikaty i są zamykane.
+    ''' </summary>
+    Private Sub Wykonaj(akcja As Action, Optional obsluga As Action(Of Form) = Nothing)
+        Dim obsluzone As New HashSet(Of Form)
+        Dim blad As Exception = Nothing
+        Using zegar As New Timer With {.Interval = 100}
+            AddHandler zegar.Tick,
+                Sub()
+                    For Each okno As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                        If okno.GetType().Name = "MessageBoxForm" AndAlso obsluzone.Add(okno) Then
+                            komunikaty.Add(CStr(okno.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(okno)))
+                            okno.DialogResult = DialogResult.OK
+                        ElseIf okno.Modal AndAlso obsluga IsNot Nothing AndAlso obsluzone.Add(okno) Then
+                            ' poza zdarzeniem zegara, bo okno pokaże własne komunikaty; nieudana
+                            ' obsługa zamyka okno, żeby test się nie zawiesił
+                            okno.BeginInvoke(New MethodInvoker(
+                                Sub()
+                                    Try
+                                        obsluga(okno)
+                                    Catch ex As Exception
+                                        blad = ex
+                                        okno.Close()
+                                    End Try
+                                End Sub))
+                        End If
+                    Next
+                End Sub
+            zegar.Start()
+            akcja()
+        End Using
+        If blad IsNot Nothing Then Throw New Xunit.Sdk.XunitException("Obsługa okna: " & blad.Message)
+    End Sub
+
+    Private Shared Function Pozycja(menu As ToolStripMenuItem, tekst As String) As ToolStripMenuItem
+        Return menu.DropDownItems.OfType(Of ToolStripMenuItem)().Single(Function(p) p.Text = tekst)
+    End Function
+
+    Private Shared Function Teksty(menu As ToolStripMenuItem) As IEnumerable(Of String)
+        Return menu.DropDownItems.Cast(Of ToolStripItem)().Select(Function(p) p.Text)
+    End Function
+
+    <Fact>
+    Public Sub NowaSesja_ZapisanaNaSerwerze_JestWMenuSesje()
+        Wykonaj(Sub() Pozycja(f.menu_sesje, "Nowa sesja...").PerformClick(),
+            Sub(okno)
+                Dim s As dodaj_nowa_sesje = CType(okno, dodaj_nowa_sesje)
+                Assert.Equal("Dodawanie sesji", s.Text)
+                Assert.Equal("14", s.numer_sesji.Text)
+                s.termin.Value = New Date(2027, 2, 18)
+                s.sygnatura.Text = "BR.0002.14.2027"
+                s.godzina.Text = "10:00"
+                s.OK_Button.PerformClick()
+            End Sub)
+
+        Assert.Equal({"Dane zostały pomyślnie zapisane."}, komunikaty)
+        Assert.Contains("Sesja nr 14 z dnia 2027-02-18", Teksty(f.menu_sesje))
+    End Sub
+
+    <Fact>
+    Public Sub NowaSesja_ZajetyNumer_MowiOTym_IOknoZostaje()
+        Wykonaj(Sub() Pozycja(f.menu_sesje, "Nowa sesja...").PerformClick(),
+            Sub(okno)
+                Dim s As dodaj_nowa_sesje = CType(okno, dodaj_nowa_sesje)
+                s.numer_sesji.Text = "12"
+                s.OK_Button.PerformClick()
+                Assert.True(s.Visible)
+                s.Cancel_Button.PerformClick()
+            End Sub)
+
+        Assert.Equal({"Podany numer sesji w tej kadencji jest już zajęty."}, komunikaty)
+        Assert.Equal(1, Teksty(f.menu_sesje).Count(Function(t) t.StartsWith("Sesja nr 12 ")))
+    End Sub
+
+    <Fact>
+    Public Sub NowePosiedzenieKomisji_ZapisaneNaSerwerze()
+        Dim komisja As ToolStripMenuItem = CType(f.menu_komisje.DropDownItems.Find("grupa4", False).Single(), ToolStripMenuItem)
+        Wykonaj(Sub() Pozycja(komisja, "Nowe posiedzenie...").PerformClick(),
+            Sub(okno)
+                Dim p As dodaj_nowe_posiedzenie = CType(okno, dodaj_nowe_posiedzenie)
+                Assert.Equal("Komisja Budżetowa", p.komisja.Text)
+                p.termin.Value = New Date(2027, 1, 12)
+                p.godzina.Text = "12:00"
+                p.sygnatura.Text = "KB.0012.6.2027"
+                p.OK_Button.PerformClick()
+            End Sub)
+
+        Assert.Equal({"Nowe posiedzenie zostało pomyślnie dodane."}, komunikaty)
+        Assert.Contains("$$$6$$$0$$$Posiedzenie Komisji Budżetowej nr 6 z dnia 2027-01-12", getURL("/v7/pobierz_posiedzenia_menu.asp", "kid=7&gid=4"))
+    End Sub
+
+    <Fact>
+    Public Sub UstawieniaOtwartegoPosiedzeniaKomisji_ZmianaGodziny_ZapisanaNaSerwerze()
+        Dim komisja As ToolStripMenuItem = CType(f.menu_komisje.DropDownItems.Find("grupa4", False).Single(), ToolStripMenuItem)
+        Pozycja(komisja, "Posiedzenie Komisji Budżetowej nr 5 z dnia 2026-12-15").PerformClick()
+        Assert.Equal(102, aktywna_sesja)
+
+        Wykonaj(Sub() f.UstawieniaToolStripMenuItem1.PerformClick(),
+            Sub(okno)
+                Dim p As edycja_posiedzenia = CType(okno, edycja_posiedzenia)
+                Assert.Equal("KB.0012.5.2026", p.sygnatura.Text)
+                Assert.Equal("12:00", p.godzina.Text)
+                p.godzina.Text = "13:30"
+                p.OK_Button.PerformClick()
+            End Sub)
+
+        Assert.Equal({"Dane zostały pomyślnie zaktualizowane."}, komunikaty)
+        Assert.EndsWith(vbCrLf & "4" & vbCrLf & "13:30", getURL("/pobierz_posiedzenie.asp", "pid=102"))
+    End Sub
+
+    <Fact>
+    Public Sub NowePosiedzenieZarzadu_ZMenuZarzad_JestWMenuPoZapisaniu()
+        Assert.Contains("Posiedzenie Zarządu nr 3 z dnia 2026-12-16", Teksty(f.ZarządToolStripMenuItem))
+
+        Wykonaj(Sub() Pozycja(f.ZarządToolStripMenuItem, "Nowe posiedzenie zarządu...").PerformClick(),
+            Sub(okno)
+                Dim z As edycja_posiedzenia_zarzadu = CType(okno, edycja_posiedzenia_zarzadu)
+                Assert.Equal("Dodawanie posiedzenia Zarządu", z.Text)
+                Assert.Equal("4", z.numer_sesji.Text)
+                z.termin.Value = New Date(2027, 1, 13)
+                z.godzina.Text = "09:00"
+                z.OK_Button.PerformClick()
+            End Sub)
+
+        Assert.Equal({"Dane zostały pomyślnie zapisane."}, komunikaty)
+        Assert.Contains("Posiedzenie Zarządu nr 4 z dnia 2027-01-13", Teksty(f.ZarządToolStripMenuItem))
+    End Sub
+
+    <Fact>
+    Public Sub PoprzednieINastepnePosiedzenie_WKolejnosciMenuSesje()
+        Pozycja(f.menu_sesje, "Sesja nr 12 z dnia 2026-12-17").PerformClick()
+
+        f.PoprzedniePosiedzenieToolStripMenuItem.PerformClick()
+        Assert.Equal(101, aktywna_sesja)
+        f.NastępnePosiedzenieToolStripMenuItem.PerformClick()
+        Assert.Equal(103, aktywna_sesja)
+    End Sub
+
+    <Fact>
+    Public Sub PokazPosiedzenieWAsystencie_OtwieraSesjalive()
+        f.cmenu_posiedzenia.Tag = 103
+        f.PokażPosiedzenieWAsystencieToolStripMenuItem.PerformClick()
+
+        Assert.True(Okna.sesjalive.Visible)
+        Assert.Equal(103, Okna.sesjalive.sesid)
+    End Sub
+
+    <Fact>
+    Public Sub WybierzPosiedzenie_DrzewoWczytanePoZalogowaniu_WpisujeWybranePosiedzenie()
+        Dim cel As New Label()
+        Dim okno As wybierz_posiedzenie = Okna.wybierz_posiedzenie
+        okno.target = cel
+        okno.Show()
+        Dim grupa As TreeNode = okno.tv.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Komisja Budżetowa")
+        okno.tv.SelectedNode = grupa.Nodes.Cast(Of TreeNode)().First()
+        okno.tvwybierz.PerformClick()
+
+        Assert.Equal(102, cel.Tag)
+        Assert.Equal("Posiedzenie Komisji Budżetowej nr 5 z dnia 2026-12-15", cel.Text)
+    End Sub
+
+    <Fact>
+    Public Sub Przerwa15Minut_PokazujeOdliczanie()
+        f.mp15.PerformClick()
+
+        Assert.Equal(15, przerwa_ile)
+        Assert.True(Okna.fPrzerwa.Visible)
+        Assert.Matches("^1[45]:[0-9]{2}$", Okna.fPrzerwa.licznik.Text)
+    End Sub
+
+    <Fact>
+    Public Sub DowolnyCzasWypowiedzi_OdliczaWpisaneMinuty()
+        f.customczas.Text = "7"
+        f.DowolnyCzasToolStripMenuItem.PerformClick()
+
+        Dim p As przemowienie = Okna.przemowienie
+        Assert.True(p.Visible)
+        Assert.Equal(420, (p.koniec - p.poczatek).TotalSeconds)
+    End Sub
+
+    <Fact>
+    Public Sub ZglosSieDoDyskusji_SerwerZapisujeZgloszenie()
+        f.ZgłośSięDoDyskusjiZrezygnujToolStripMenuItem.PerformClick()
+
+        ' drugie wywołanie (z testu) wycofuje zgłoszenie, które zrobił program
+        Assert.Equal("0", getURL("/v5/dyskutuj.asp", ""))
+    End Sub
+
+    <Fact>
+    Public Sub NagrywaniePosiedzenia_UruchamiaRecordZCzteremaArgumentami()
+        Pozycja(f.menu_sesje, "Sesja nr 12 z dnia 2026-12-17").PerformClick()
+        f.NagrywaniePosiedzeniaToolStripMenuItem.PerformClick()
+
+        Dim pid As Integer = 0
+        For i As Integer = 1 To 50
+            For Each proc As String In Directory.GetDirectories("/proc")
+                Dim polecenie As String = ""
+                Try
+                    polecenie = File.ReadAllText(Path.Combine(proc, "cmdline")).Replace(ChrW(0), " ")
+                Catch ex As IOException
+                Catch ex As UnauthorizedAccessException
+                End Try
+                If polecenie.Contains("Record.exe 101 asdasdasd 21 k3j9x2") Then pid = CInt(Path.GetFileName(proc))
+            Next
+            If pid <> 0 Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.NotEqual(0, pid)
+        Diagnostics.Process.GetProcessById(pid).Kill()
+    End Sub
+
+    <Fact>
+    Public Sub TransmisjaNaZywo_ZapisujeKonfiguracjeIUruchamiaButt()
+        Dim stream As String = Path.Combine(folder, "stream")
+        Directory.CreateDirectory(stream)
+        For Each plik As String In {"butt.exe", "config_source"}
+            File.Copy(Path.Combine(Butt(), plik), Path.Combine(stream, plik), True)
+        Next
+        Try
+            Pozycja(f.menu_sesje, "Sesja nr 12 z dnia 2026-12-17").PerformClick()
+            f.TransmitujNaŻywoToolStripMenuItem.PerformClick()
+
+            Dim log As String = Path.Combine(stream, "butt.log")
+            For i As Integer = 1 To 100
+                If File.Exists(log) AndAlso File.ReadAllText(log).Contains("description") Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Dim zapis As String = File.ReadAllText(log)
+            Assert.StartsWith("-c " & folder & "\stream\butt_config", zapis)
+            Assert.Contains("[r1s101]", zapis)
+            Assert.Contains("password = STREAM_PASSWORD", zapis)
+            Assert.Contains("description = Sesja nr 12 z dnia 2026-12-17", zapis)
+            Assert.Equal("portal.example", File.ReadAllText(Path.Combine(stream, "speaker.txt")))
+        Finally
+            Directory.Delete(stream, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PokazWPrzegladarce_OtwieraStronePosiedzeniaPrzezXdgOpen()
+        Dim bin As String = Path.Combine(Path.GetTempPath(), "ralrero-xdg-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(bin)
+        Dim log As String = Path.Combine(bin, "adresy")
+        File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" >> '" & log & "'" & vbLf)
+        Diagnostics.Process.Start("chmod", "+x " & Path.Combine(bin, "xdg-open")).WaitForExit()
+        Dim sciezka As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", bin & ":" & sciezka)
+        Try
+            f.cmenu_kod = "x4tq8w2z"
+            f.PokażWPrzeglądarceToolStripMenuItem.PerformClick()
+            For i As Integer = 1 To 50
+                If File.Exists(log) Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Assert.Equal("http://api.sessionhost.example/posiedzenie8/x4tq8w2z", File.ReadAllText(log).Trim())
+        Finally
+            Environment.SetEnvironmentVariable("PATH", sciezka)
+            Directory.Delete(bin, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Telefony_PokazujeProsbeOWylaczenie()
+        f.DToolStripMenuItem.PerformClick()
+
+        Assert.True(Okna.telefon.Visible)
+        Assert.Equal("Prosimy wyłączyć telefony komórkowe", Okna.telefon.Text)
+    End Sub
+
+    ' butt.exe stand-inu: obok testów (budowa z --artifacts-path) albo w stubs/butt/bin
+    Private Function Butt() As String
+        Dim obok As String = Path.Combine(folder, "..", "..", "butt", "debug")
+        If File.Exists(Path.Combine(obok, "butt.exe")) Then Return obok
+        Dim dir As String = folder
+        Do Until File.Exists(Path.Combine(dir, "stubs", "butt", "butt.csproj"))
+            dir = Path.GetDirectoryName(dir)
+        Loop
+        Return Path.Combine(dir, "stubs", "butt", "bin", "Debug", "net48")
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Okna.fPrzerwa = Nothing
+        Okna.przemowienie = Nothing
+        Okna.sesjalive = Nothing
+        Okna.telefon = Nothing
+        Okna.wybierz_posiedzenie = Nothing
+        Okna.Form1 = Nothing
+        Okna.Logowanie = Nothing
+        Okna.kontakty = Nothing
+        Net.WebRequest.DefaultWebProxy = poprzedni_proxy
+        Threading.Thread.CurrentThread.CurrentCulture = poprzednia_kultura
+    End Sub
+End Class
