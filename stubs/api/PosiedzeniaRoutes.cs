@@ -2,6 +2,7 @@
 // committee and board meetings, agenda, discussion sign-up and breaks. Form POSTs ending in uid and
 // ukod of the signed-in user (an unknown pair gets "error"); list lines end in CRLF.
 using System.Globalization;
+using System.Net;
 using System.Security.Cryptography;
 using Microsoft.Data.Sqlite;
 
@@ -29,6 +30,47 @@ static class PosiedzeniaRoutes
         // Form1.TransmitujNaŻywo: the session id comes in the query string (getURL's params are empty).
         app.Map("/v7/pobierz_porzadek_nowy.asp", context => DesktopRoutes.Signed(context, open,
             (db, form, rid) => Agenda(db, context.Request.Query["id"].ToString(), rid)));
+        // Pages the program opens in the system browser: the public page of a session by its code
+        // (Form1.PokażWPrzeglądarce) and the agenda as a document (Form1.generuj_porzadek_doc_id,
+        // id, uid and ukod in the query string).
+        app.MapGet("/posiedzenie8/{kod}", (HttpContext context, string kod) => AgendaPage(context, open, "s.code = $key", kod, null));
+        app.MapGet("/v7/porzadek_doc.asp", context => AgendaPage(context, open, "m.id = $key", context.Request.Query["id"].ToString(),
+            (context.Request.Query["uid"].ToString(), context.Request.Query["ukod"].ToString())));
+    }
+
+    // An HTML page of the meeting that key picks (where = its condition): title, time, signature and
+    // the agenda. With a user (uid, ukod) only a meeting of that user's council; "error" otherwise.
+    static async Task AgendaPage(HttpContext context, Func<SqliteConnection> open, string where, string key, (string Uid, string Ukod)? user)
+    {
+        using var db = open();
+        var rid = user is { } u
+            ? DesktopRoutes.Lines(db, "SELECT rid FROM users WHERE uid = $uid AND ukod = $ukod", ("$uid", u.Uid), ("$ukod", u.Ukod)).TrimEnd()
+            : "";
+        if (user is not null && rid == "")
+        {
+            await DesktopRoutes.Reply(context, "error");
+            return;
+        }
+        var meeting = DesktopRoutes.Lines(db, $"""
+            SELECT m.id || char(9) || COALESCE(g.meeting_name, 'Sesja') || ' nr ' || m.number || ' z dnia ' || m.date || char(9) || m.time || char(9) || m.signature
+            FROM meetings m JOIN sessions s ON s.id = m.id LEFT JOIN groups g ON g.gid = m.gid
+            WHERE {where} AND ($rid = '' OR s.rid = $rid)
+            """, ("$key", key), ("$rid", rid)).TrimEnd().Split('\t');
+        if (meeting.Length < 4)
+        {
+            context.Response.StatusCode = StatusCodes.Status404NotFound;
+            return;
+        }
+        var page = new System.Text.StringBuilder();
+        page.Append("<!DOCTYPE html><html><head><meta charset=\"utf-8\"><title>").Append(WebUtility.HtmlEncode(meeting[1])).Append("</title></head><body>");
+        page.Append("<h1>").Append(WebUtility.HtmlEncode(meeting[1])).Append("</h1>");
+        page.Append("<p>godz. ").Append(WebUtility.HtmlEncode(meeting[2])).Append(", ").Append(WebUtility.HtmlEncode(meeting[3])).Append("</p><h2>Porządek obrad</h2><ol>");
+        foreach (var point in DesktopRoutes.Lines(db, "SELECT name FROM agenda_points WHERE session_id = $id ORDER BY position, pid", ("$id", meeting[0]))
+                     .Split("\r\n", StringSplitOptions.RemoveEmptyEntries))
+            page.Append("<li>").Append(WebUtility.HtmlEncode(point)).Append("</li>");
+        page.Append("</ol></body></html>");
+        context.Response.ContentType = "text/html; charset=utf-8";
+        await context.Response.WriteAsync(page.ToString());
     }
 
     // Dates go out as the Polish short date, the text the forms' date pickers take.

@@ -291,7 +291,28 @@ Public Class PosiedzeniaTests
     End Sub
 
     <Fact>
-    Public Sub PokazWPrzegladarce_OtwieraStronePosiedzeniaPrzezXdgOpen()
+    Public Sub PokazWPrzegladarce_OtwieraPublicznaStronePosiedzenia()
+        f.cmenu_kod = "x4tq8w2z"
+        Dim adres As String = W_przegladarce(Sub() f.PokażWPrzeglądarceToolStripMenuItem.PerformClick())
+
+        Assert.Equal("http://api.sessionhost.example/posiedzenie8/x4tq8w2z", adres)
+        Assert.Contains("<h1>Sesja nr 12 z dnia 2026-12-17</h1>", Pobierz(adres))
+    End Sub
+
+    <Fact>
+    Public Sub EksportPorzadku_OtwieraPorzadekObradOtwartegoPosiedzenia()
+        Pozycja(f.menu_sesje, "Sesja nr 12 z dnia 2026-12-17").PerformClick()
+        Dim adres As String = W_przegladarce(Sub() f.EksportPorzadkuToolStripMenuItem.PerformClick())
+
+        Assert.StartsWith("http://api.sessionhost.example/v7/porzadek_doc.asp?id=101&", adres)
+        Assert.Contains("<li>Uchwała w sprawie budżetu miasta na rok 2027</li>", Pobierz(adres))
+    End Sub
+
+    ''' <summary>
+    ''' Adres, który akcja otworzyła w przeglądarce systemowej (xdg-open zastąpiony skryptem, który
+    ''' zapisuje adres).
+    ''' </summary>
+    Private Shared Function W_przegladarce(akcja As Action) As String
         Dim bin As String = Path.Combine(Path.GetTempPath(), "ralrero-xdg-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(bin)
         Dim log As String = Path.Combine(bin, "adresy")
@@ -300,18 +321,23 @@ Public Class PosiedzeniaTests
         Dim sciezka As String = Environment.GetEnvironmentVariable("PATH")
         Environment.SetEnvironmentVariable("PATH", bin & ":" & sciezka)
         Try
-            f.cmenu_kod = "x4tq8w2z"
-            f.PokażWPrzeglądarceToolStripMenuItem.PerformClick()
+            akcja()
             For i As Integer = 1 To 50
                 If File.Exists(log) Then Exit For
                 Threading.Thread.Sleep(100)
             Next
-            Assert.Equal("http://api.sessionhost.example/posiedzenie8/x4tq8w2z", File.ReadAllText(log).Trim())
+            Return File.ReadAllText(log).Trim()
         Finally
             Environment.SetEnvironmentVariable("PATH", sciezka)
             Directory.Delete(bin, True)
         End Try
-    End Sub
+    End Function
+
+    Private Shared Function Pobierz(adres As String) As String
+        Using wc As New Net.WebClient With {.Encoding = Text.Encoding.UTF8}
+            Return wc.DownloadString(adres)
+        End Using
+    End Function
 
     <Fact>
     Public Sub Telefony_PokazujeProsbeOWylaczenie()
@@ -338,6 +364,10 @@ Public Class PosiedzeniaTests
         Okna.sesjalive = Nothing
         Okna.telefon = Nothing
         Okna.wybierz_posiedzenie = Nothing
+        Okna.dodaj_nowa_sesje = Nothing
+        Okna.dodaj_nowe_posiedzenie = Nothing
+        Okna.edycja_posiedzenia = Nothing
+        Okna.edycja_posiedzenia_zarzadu = Nothing
         Okna.Form1 = Nothing
         Okna.Logowanie = Nothing
         Okna.kontakty = Nothing
