@@ -73,3 +73,21 @@ SELECT setval(pg_get_serial_sequence('"Ludzies"', 'Id'), (SELECT max("Id") FROM 
 SELECT setval(pg_get_serial_sequence('"Sesjes"', 'Id'), (SELECT max("Id") FROM "Sesjes"));
 
 SELECT aktualizuj_hasla_uzytkownikow();
+
+-- Głosowanie w punkcie 3 (uchwała budżetowa) z odpowiedziami; grupa tymczasowa gości; kredyty SMS.
+INSERT INTO "Glosowania" ("Id", "Pid", "Status", "Uid", "Nazwa", "Imienne", "Jawne", "Kod", "Wniosek", "Wkod", "Gtyp",
+    "MaxOdpowiedzi", "Dic", "MinOdpowiedzi", "Kworum", "Genesis", "GenesisData", "CzasDodania", "Tryb", "Pin",
+    "SprawdzenieObecnosci", "Kolejnosc", "Ukryte", "Typ", "Zawieszony")
+VALUES (1, 3, 0, 1, 'Głosowanie nad uchwałą w sprawie zmian w budżecie miasta', 1, 1, 'glos1kod', 0, '', 1,
+    1, false, 1, 0, ''::bytea, '', LOCALTIMESTAMP, 1, '', false, 1, false, 1, false);
+INSERT INTO "GlosowaniaOdpowiedzis" ("Gid", "Wybor", "Kod", "Widoczna", "Ile", "Przeciw", "Wstrzymuje", "Waga")
+VALUES (1, 'ZA', 'za', true, 0, 0, 0, 0), (1, 'PRZECIW', 'przeciw', true, 0, 0, 0, 0),
+       (1, 'WSTRZYMUJĘ SIĘ', 'wstrzymuje', true, 0, 0, 0, 0), (1, 'BRAK GŁOSU', 'brak', true, 0, 0, 0, 0);
+SELECT setval(pg_get_serial_sequence('"Glosowania"', 'Id'), (SELECT max("Id") FROM "Glosowania"));
+
+INSERT INTO "LudzieTypies" ("Nazwa", "Typ", "Kid", "Aktywny", "Rejestr", "NumeracjaPosiedzen", "Posiedzenia", "Widoczny",
+    "Numeracja1", "Numeracja2", "Numeracja3", "FormatNumeracjiPosiedzen", "TylkoDlaCzlonkow", "Dyskutanci", "Gtemp",
+    "Popkid", "ArmId", "OwnerId", "RalreroId")
+VALUES ('Goście', 3, 1, true, false, false, false, false, 1, 1, 1, 1, false, true, true, 0, 0, 0, 0);
+
+INSERT INTO "Transakcjes" ("Rid", "Kredyty") VALUES (1, 100);
