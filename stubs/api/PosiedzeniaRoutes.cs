@@ -31,11 +31,46 @@ static class PosiedzeniaRoutes
         app.Map("/v7/pobierz_porzadek_nowy.asp", context => DesktopRoutes.Signed(context, open,
             (db, form, rid) => Agenda(db, context.Request.Query["id"].ToString(), rid)));
         // Pages the program opens in the system browser: the public page of a session by its code
-        // (Form1.PokażWPrzeglądarce) and the agenda as a document (Form1.generuj_porzadek_doc_id,
-        // id, uid and ukod in the query string).
+        // (Form1.PokażWPrzeglądarce), the agenda as a document (Form1.generuj_porzadek_doc_id,
+        // id, uid and ukod in the query string) and the session's recordings (Form1.OdtwórzNagranie).
         app.MapGet("/posiedzenie8/{kod}", (HttpContext context, string kod) => AgendaPage(context, open, "s.code = $key", kod, null));
         app.MapGet("/v7/porzadek_doc.asp", context => AgendaPage(context, open, "m.id = $key", context.Request.Query["id"].ToString(),
             (context.Request.Query["uid"].ToString(), context.Request.Query["ukod"].ToString())));
+        app.MapGet("/soundplayer/demo.asp", context => Recordings(context, open));
+    }
+
+    // Form1.OdtwórzNagranie, in the system browser: id = session; a page of its recordings (sent by
+    // 008_Record) to play, or with plik = recording id the MP3 itself.
+    static async Task Recordings(HttpContext context, Func<SqliteConnection> open)
+    {
+        var id = context.Request.Query["id"].ToString();
+        using var db = open();
+        if (context.Request.Query.ContainsKey("plik"))
+        {
+            using var read = db.CreateCommand();
+            read.CommandText = "SELECT mp3 FROM recordings WHERE id = $plik AND session_id = $id";
+            read.Parameters.AddWithValue("$plik", context.Request.Query["plik"].ToString());
+            read.Parameters.AddWithValue("$id", id);
+            if (read.ExecuteScalar() is not byte[] mp3)
+            {
+                context.Response.StatusCode = StatusCodes.Status404NotFound;
+                return;
+            }
+            context.Response.ContentType = "audio/mpeg";
+            await context.Response.Body.WriteAsync(mp3);
+            return;
+        }
+        var page = new System.Text.StringBuilder("<!DOCTYPE html><html><head><meta charset=\"utf-8\"><title>Nagrania posiedzenia</title></head><body><h1>Nagrania posiedzenia</h1>");
+        foreach (var line in DesktopRoutes.Lines(db, "SELECT id || char(9) || time FROM recordings WHERE session_id = $id ORDER BY time, id", ("$id", id))
+                     .Split("\r\n", StringSplitOptions.RemoveEmptyEntries))
+        {
+            var recording = line.Split('\t');
+            page.Append("<p>").Append(WebUtility.HtmlEncode(recording[1])).Append("<br><audio controls src=\"/soundplayer/demo.asp?id=")
+                .Append(WebUtility.UrlEncode(id)).Append("&amp;plik=").Append(recording[0]).Append("\"></audio></p>");
+        }
+        page.Append("</body></html>");
+        context.Response.ContentType = "text/html; charset=utf-8";
+        await context.Response.WriteAsync(page.ToString());
     }
 
     // An HTML page of the meeting that key picks (where = its condition): title, time, signature and

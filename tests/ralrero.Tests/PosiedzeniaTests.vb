@@ -308,6 +308,23 @@ Public Class PosiedzeniaTests
         Assert.Contains("<li>Uchwała w sprawie budżetu miasta na rok 2027</li>", Pobierz(adres))
     End Sub
 
+    <Fact>
+    Public Sub OdtworzNagranie_StronaZNagraniamiOtwartegoPosiedzenia()
+        ' nagranie wysłane przez Record.exe
+        Dim mp3 As String = Path.GetTempFileName()
+        File.WriteAllBytes(mp3, {&HFF, &HFB, &H90, &H0})
+        Using wc As New Net.WebClient()
+            wc.UploadFile("http://api.meetings.example/admin/upload_recording.asp?id=101&ekod=x4tq8w2z&uid=21&ukod=k3j9x2&time=2026-12-17%2010:00:00", mp3)
+        End Using
+        File.Delete(mp3)
+        Pozycja(f.menu_sesje, "Sesja nr 12 z dnia 2026-12-17").PerformClick()
+
+        Dim adres As String = W_przegladarce(Sub() f.OdtwórzNagranieToolStripMenuItem.PerformClick())
+
+        Assert.Equal("http://api.portal.example/soundplayer/demo.asp?id=101", adres)
+        Assert.Contains("2026-12-17 10:00:00<br><audio controls src=""/soundplayer/demo.asp?id=101&amp;plik=1""", Pobierz(adres))
+    End Sub
+
     ''' <summary>
     ''' Adres, który akcja otworzyła w przeglądarce systemowej (xdg-open zastąpiony skryptem, który
     ''' zapisuje adres).
