@@ -1,3 +1,4 @@
+using Microsoft.Extensions.FileProviders;
 using ralrero.data.DataAccess;
 using ralrero.host;
 
@@ -14,5 +15,14 @@ using (var scope = app.Services.CreateScope())
         throw new InvalidOperationException("Brak połączenia z bazą danych (ConnectionStrings:ralrero)");
     }
 }
+
+// Plansze sesji zapisane w MediaSessionPlaceholderPath są dostępne pod adresem, który
+// PlaceholderService podaje z RequestSessionPlaceholderPath.
+var placeholderPath = Directory.CreateDirectory(app.Configuration["MediaSessionPlaceholderPath"]!).FullName;
+app.UseStaticFiles(new StaticFileOptions
+{
+    FileProvider = new PhysicalFileProvider(placeholderPath),
+    RequestPath = new Uri(app.Configuration["RequestSessionPlaceholderPath"]!).AbsolutePath.TrimEnd('/')
+});
 
 app.Run();

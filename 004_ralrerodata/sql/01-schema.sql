@@ -2573,3 +2573,8 @@ CREATE INDEX "IX_UzytkownicyZadania_Status" ON "UzytkownicyZadania" ("Status");
 CREATE INDEX "IX_UzytkownicyZadania_TaskType" ON "UzytkownicyZadania" ("TaskType");
 
 CREATE INDEX "IX_UzytkownicyZadania_UserId" ON "UzytkownicyZadania" ("UserId");
+
+-- Login porównywany bez rozróżniania wielkości liter, jak w sortowaniu SQL Server (*_CI_AS),
+-- na którym polega wyszukiwanie konta po loginie.
+CREATE COLLATION ralrero_ci (provider = icu, locale = 'und-u-ks-level2', deterministic = false);
+ALTER TABLE uzytkownicy ALTER COLUMN login TYPE character varying(50) COLLATE ralrero_ci;
