@@ -94,6 +94,16 @@ Partial Public Class Form1
 #End Region
 
 #Region "Menu kontekstowe posiedzenia (Tag = numer posiedzenia)"
+    ''' <summary>
+    ''' Prawy przycisk na posiedzeniu w menu Sesje, Komisje lub Zarząd: menu kontekstowe tego posiedzenia.
+    ''' </summary>
+    Friend Sub posiedzenie_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        If e.Button = MouseButtons.Right Then
+            cmenu_posiedzenia.Tag = CType(sender, ToolStripItem).Tag
+            cmenu_posiedzenia.Show(Cursor.Position)
+        End If
+    End Sub
+
     Private Sub PokażPosiedzenieWAsystencieToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PokażPosiedzenieWAsystencieToolStripMenuItem.Click
         sesjalive.Show()
         sesjalive.otworz_posiedzenie(CInt(cmenu_posiedzenia.Tag))

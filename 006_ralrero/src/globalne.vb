@@ -410,6 +410,7 @@ Public Module globalne
     Private Sub dodaj_posiedzenie(ByVal menu As ToolStripMenuItem, ByVal pola() As String)
         Dim pozycja As ToolStripMenuItem = dodaj_pozycje(menu, pola(4), CInt(pola(1)), AddressOf posiedzenie_Click)
         If pola(3) = "1" Then pozycja.Text &= " (robocze)"
+        AddHandler pozycja.MouseDown, AddressOf Form1.posiedzenie_MouseDown
         If upr_eksport Then dodaj_pozycje(pozycja, "Eksportuj załączniki na serwer", CInt(pola(1)), AddressOf eksport.synchronizuj)
         If upr_import Then dodaj_pozycje(pozycja, "Pobierz załączniki z serwera", CInt(pola(1)), AddressOf eksport.importuj)
     End Sub

@@ -181,6 +181,29 @@ Public Class PosiedzeniaTests
     End Sub
 
     <Fact>
+    Public Sub MenuKontekstowePosiedzeniaZarzadu_Ustawienia_ZapisaneNaSerwerze()
+        Dim posiedzenie As ToolStripMenuItem = Pozycja(f.ZarządToolStripMenuItem, "Posiedzenie Zarządu nr 3 z dnia 2026-12-16")
+        ' prawy przycisk myszy na posiedzeniu w menu
+        f.posiedzenie_MouseDown(posiedzenie, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0))
+        Assert.True(f.cmenu_posiedzenia.Visible)
+        f.cmenu_posiedzenia.Close()
+        Assert.Equal(104, f.cmenu_posiedzenia.Tag)
+
+        Wykonaj(Sub() f.cmenu_ustawienia_posiedzenia.PerformClick(),
+            Sub(okno)
+                Dim z As edycja_posiedzenia_zarzadu = CType(okno, edycja_posiedzenia_zarzadu)
+                Assert.Equal("Edycja posiedzenia Zarządu", z.Text)
+                Assert.Equal("ZP.0022.3.2026", z.sygnatura.Text)
+                z.sygnatura.Text = "ZP.0022.3a.2026"
+                z.godzina.Text = "09:00"
+                z.OK_Button.PerformClick()
+            End Sub)
+
+        Assert.Equal({"Dane zostały pomyślnie zapisane."}, komunikaty)
+        Assert.EndsWith(vbCrLf & "ZP.0022.3a.2026" & vbCrLf & "5" & vbCrLf & "09:00", getURL("/pobierz_posiedzenie.asp", "pid=104"))
+    End Sub
+
+    <Fact>
     Public Sub PoprzednieINastepnePosiedzenie_WKolejnosciMenuSesje()
         Pozycja(f.menu_sesje, "Sesja nr 12 z dnia 2026-12-17").PerformClick()
 
