@@ -1182,6 +1182,7 @@ Partial Class Form1
         '
         'bw
         '
+        Me.bw.WorkerReportsProgress = True
         '
         'BackgroundWorkerSMS
         '

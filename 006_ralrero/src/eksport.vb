@@ -268,9 +268,9 @@ Module eksport
     End Sub
     Private Sub pobierz_plik(ByVal sesja As Integer, ByVal plik As String)
         Try
-            ' The trailing backslash makes the check stop at a folder boundary, so with a session
+            ' The trailing separator makes the check stop at a folder boundary, so with a session
             ' folder "12" a path under "123" does not pass as being inside "12".
-            Dim folder_sesji As String = IO.Path.GetFullPath(My.Settings.zalaczniki & "\" & sesja).TrimEnd("\"c) & "\"
+            Dim folder_sesji As String = IO.Path.GetFullPath(My.Settings.zalaczniki & "\" & sesja).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar
             Dim plik_lokal As String = My.Settings.zalaczniki & "\" & sesja & "\" & plik
             ' A server-supplied name such as "..\x" resolves outside the session folder and is
             ' rejected; the exception is caught below and reported like any other failed download.

@@ -38,6 +38,7 @@ foreach (var (path, handler) in routes)
 DesktopRoutes.Map(app, Open);                            // 006 sign-in and the menus after it
 GlosowaniaRoutes.Map(app, Open);                         // 006 votes, polls, resolutions, attendance, quorum
 PosiedzeniaRoutes.Map(app, Open);                        // 006 sessions, meetings, agenda, discussion, breaks
+ZalacznikiRoutes.Map(app, Open);                         // 006 attachments, links, notes, speeches, session files, minutes, repository
 
 app.Run();
 
