@@ -131,15 +131,22 @@ static class DesktopRoutes
 
     internal static string Lines(SqliteConnection db, string sql, params (string Name, object Value)[] parameters)
     {
-        using var command = db.CreateCommand();
-        command.CommandText = sql;
-        foreach (var (name, value) in parameters)
-            command.Parameters.AddWithValue(name, value);
+        using var command = Command(db, sql, parameters);
         using var reader = command.ExecuteReader();
         var body = new System.Text.StringBuilder();
         while (reader.Read())
             body.Append(reader.GetString(0)).Append("\r\n");
         return body.ToString();
+    }
+
+    // A command of the given SQL with its parameters.
+    internal static SqliteCommand Command(SqliteConnection db, string sql, params (string Name, object Value)[] parameters)
+    {
+        var command = db.CreateCommand();
+        command.CommandText = sql;
+        foreach (var (name, value) in parameters)
+            command.Parameters.AddWithValue(name, value);
+        return command;
     }
 
     internal static long Number(IFormCollection form, string key) =>

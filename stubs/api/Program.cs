@@ -39,6 +39,7 @@ DesktopRoutes.Map(app, Open);                            // 006 sign-in and the 
 GlosowaniaRoutes.Map(app, Open);                         // 006 votes, polls, resolutions, attendance, quorum
 PosiedzeniaRoutes.Map(app, Open);                        // 006 sessions, meetings, agenda, discussion, breaks
 ZalacznikiRoutes.Map(app, Open);                         // 006 attachments, links, notes, speeches, session files, minutes, repository
+KontaktyRoutes.Map(app, Open);                           // 006 contacts, groups, user rights, councillor information
 
 app.Run();
 
