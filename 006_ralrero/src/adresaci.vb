@@ -170,7 +170,7 @@ Public Class adresaci
         filtruj()
     End Sub
 
-    Private Sub Button1_Click_1(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub Button1_Click_1(sender As Object, e As EventArgs)
         dodaj()
     End Sub
 

@@ -86,7 +86,8 @@ Public Class kontakty
         Dim lid As Integer = zaznaczony_kontakt()
         If lid = 0 Then Exit Sub
         edytowany_kontakt = lid
-        uprawnienia_globalne.ShowDialog()
+        ' bez ShowDialog: przyciski Zapisz i Zaawansowane mają DialogResult, który zamykałby okno dialogowe
+        uprawnienia_globalne.Show()
     End Sub
 
     Private Sub binformacje_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles binformacje.Click
