@@ -86,6 +86,18 @@ Public Class ZalacznikiTests
         Return komunikaty
     End Function
 
+    ''' <summary>
+    ''' Okno wyboru pliku (pod Mono CommonDialog+DialogForm) okna dialog: wpisuje plik i klika Otwórz.
+    ''' </summary>
+    Private Shared Function Wybor_pliku(dialog As FileDialog, plik As String) As Dictionary(Of Type, Action(Of Form))
+        Dim pole = Function(nazwa As String) GetType(FileDialog).GetField(nazwa, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog)
+        Return New Dictionary(Of Type, Action(Of Form)) From {
+            {GetType(CommonDialog).GetNestedType("DialogForm", BindingFlags.NonPublic), Sub(o)
+                                                                                         CType(pole("fileNameComboBox"), ComboBox).Text = plik
+                                                                                         CType(pole("openSaveButton"), Button).PerformClick()
+                                                                                     End Sub}}
+    End Function
+
     Private Function Sciezka(ParamArray czesci() As String) As String
         Return Path.Combine({Global.ralrero.My.MySettings.Default.zalaczniki}.Concat(czesci).ToArray())
     End Function
@@ -176,7 +188,8 @@ Public Class ZalacznikiTests
         Dim zrodlo As String = Path.Combine(folder, "opinia.txt")
         File.WriteAllText(zrodlo, "Opinia komisji: pozytywna.")
 
-        f.dodaj_zalaczniki(503, {zrodlo})
+        f.cm_pid = 503
+        Z_oknami(Sub() f.cm_punkt_zalacznik.PerformClick(), Wybor_pliku(f.OpenFileDialog1, zrodlo))
         Dim koniec As Date = Now.AddSeconds(30)
         Do While f.bw.IsBusy AndAlso Now < koniec
             Application.DoEvents()
@@ -254,6 +267,28 @@ Public Class ZalacznikiTests
 
         Using wc As New Net.WebClient With {.Encoding = Text.Encoding.UTF8}
             Assert.Contains("Protokół z XII sesji", Net.WebUtility.HtmlDecode(wc.DownloadString(adres_strony("/v4/protokol.asp", "sid=101"))))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Minutes_AddedFile_IsUploadedAndListedOnTheirPage()
+        Directory.CreateDirectory(folder)
+        Dim plik As String = Path.Combine(folder, "protokol_komisji_5.pdf")
+        File.WriteAllText(plik, "%PDF-1.4 protokol")
+        aktywna_sesja = 102
+        f.ProtokółZPosiedzeniaToolStripMenuItem.PerformClick()
+
+        Z_oknami(Sub() Okna.protokoly.OK_Button.PerformClick(), Wybor_pliku(Okna.protokoly.OpenFileDialog1, plik))
+        Dim koniec As Date = Now.AddSeconds(30)
+        Do Until Okna.protokoly.Cancel_Button.Enabled OrElse Now > koniec
+            Application.DoEvents()
+            Thread.Sleep(20)
+        Loop
+
+        Using wc As New Net.WebClient With {.Encoding = Text.Encoding.UTF8}
+            Dim strona As String = wc.DownloadString(adres_strony("/v4/protokol.asp", "sid=102"))
+            Assert.Contains("<li>Protokół: ", strona)
+            Assert.Contains(">protokol_komisji_5.pdf</a>", strona)
         End Using
     End Sub
 
