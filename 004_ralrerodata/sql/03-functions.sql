@@ -278,11 +278,14 @@ LANGUAGE sql STABLE AS $$
      ORDER BY a."Czas" DESC, a."Id" DESC LIMIT 1
 $$;
 
+-- Wiersz listy zgłoszeń i wypowiedzi (wynik GetDiscussionQuestionsVoices).
+CREATE TYPE ralrero_dyskusja_wiersz AS (id integer, typ smallint, pglos boolean, uid integer, imie text, nazwisko text,
+    start timestamp, koniec timestamp, aktywny boolean, sekundy smallint, odliczaj boolean, nazwa text, gong boolean,
+    wylacz boolean, ile_sekund_temu integer, mikrofon integer, kamera integer);
+
 -- Lista zgłoszeń i wypowiedzi sesji danego typu (aktywne: czekające i mówiący).
 CREATE FUNCTION ralrero_lista_dyskusji(p_sid integer, p_typ integer)
-RETURNS TABLE(id integer, typ smallint, pglos boolean, uid integer, imie text, nazwisko text, start timestamp,
-              koniec timestamp, aktywny boolean, sekundy smallint, odliczaj boolean, nazwa text, gong boolean,
-              wylacz boolean, ile_sekund_temu integer, mikrofon integer, kamera integer)
+RETURNS SETOF ralrero_dyskusja_wiersz
 LANGUAGE sql STABLE AS $$
     SELECT d."Id", d."Typ", l."Pglos", d."Uid", l."Imie", l."Nazwisko", d."Start", d."Koniec", d."Aktywny",
            coalesce(t.sekundy, 0)::smallint, coalesce(t.sekundy, 0) > 0, l."Nazwa", coalesce(t.gong, false),
@@ -298,18 +301,14 @@ $$;
 
 -- #14: lista kadencji (sesja prowadzona teraz) dla typu dyskusji.
 CREATE FUNCTION get_dyskusja_pytania_glosy_ro(p_kid integer, p_typ integer)
-RETURNS TABLE(id integer, typ smallint, pglos boolean, uid integer, imie text, nazwisko text, start timestamp,
-              koniec timestamp, aktywny boolean, sekundy smallint, odliczaj boolean, nazwa text, gong boolean,
-              wylacz boolean, ile_sekund_temu integer, mikrofon integer, kamera integer)
+RETURNS SETOF ralrero_dyskusja_wiersz
 LANGUAGE sql STABLE AS $$
     SELECT * FROM ralrero_lista_dyskusji(ralrero_aktywna_sesja(p_kid), p_typ)
 $$;
 
 -- #17: lista widziana przez użytkownika (jego kadencja, sesja prowadzona teraz).
 CREATE FUNCTION get_dyskusja_pytania_glosy(p_uid integer, p_typ integer, p_uzytkownik text)
-RETURNS TABLE(id integer, typ smallint, pglos boolean, uid integer, imie text, nazwisko text, start timestamp,
-              koniec timestamp, aktywny boolean, sekundy smallint, odliczaj boolean, nazwa text, gong boolean,
-              wylacz boolean, ile_sekund_temu integer, mikrofon integer, kamera integer)
+RETURNS SETOF ralrero_dyskusja_wiersz
 LANGUAGE sql STABLE AS $$
     SELECT * FROM ralrero_lista_dyskusji(ralrero_aktywna_sesja((SELECT u.kid FROM uzytkownicy u WHERE u.id = p_uid)), p_typ)
 $$;
