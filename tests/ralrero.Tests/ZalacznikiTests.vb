@@ -293,6 +293,21 @@ Public Class ZalacznikiTests
     End Sub
 
     <Fact>
+    Public Sub Repository_AddedDocument_IsUploadedAndListed()
+        Directory.CreateDirectory(folder)
+        Dim plik As String = Path.Combine(folder, "regulamin_rady.pdf")
+        File.WriteAllText(plik, "%PDF-1.4 regulamin")
+
+        Dim w_oknach = Wybor_pliku(Okna.pliki.OpenFileDialog1, plik)
+        w_oknach.Add(GetType(pliki), Sub(o) CType(o, pliki).Button1.PerformClick())
+        Z_oknami(Sub() f.RepozytoriumToolStripMenuItem.PerformClick(), w_oknach)
+
+        Using wc As New Net.WebClient With {.Encoding = Text.Encoding.UTF8}
+            Assert.Contains(">regulamin_rady</a>", wc.DownloadString(adres_strony("/v11/repozytorium.asp", "")))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Repository_OpensItsPage_AndRenamesADocument()
         Z_oknami(Sub() f.RepozytoriumToolStripMenuItem.PerformClick(), New Dictionary(Of Type, Action(Of Form)) From {
             {GetType(pliki), Sub(o)
