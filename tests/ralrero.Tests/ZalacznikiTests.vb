@@ -20,6 +20,7 @@ Public Class ZalacznikiTests
     Private ReadOnly poprzedni_proxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
     Private ReadOnly poprzedni_kontekst As SynchronizationContext = SynchronizationContext.Current
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "ralrero-zalaczniki-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly poprzednie_foldery() As String = {Global.ralrero.My.MySettings.Default.zalaczniki, Global.ralrero.My.MySettings.Default.notatki}
     Private ReadOnly f As Form1
 
     Public Sub New(serwer As SerwerApi)
@@ -336,6 +337,8 @@ Public Class ZalacznikiTests
         Net.WebRequest.DefaultWebProxy = poprzedni_proxy
         SynchronizationContext.SetSynchronizationContext(poprzedni_kontekst)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
+        Global.ralrero.My.MySettings.Default.zalaczniki = poprzednie_foldery(0)
+        Global.ralrero.My.MySettings.Default.notatki = poprzednie_foldery(1)
         If Directory.Exists(folder) Then Directory.Delete(folder, True)
     End Sub
 End Class
