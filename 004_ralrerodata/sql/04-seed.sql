@@ -75,11 +75,17 @@ SELECT setval(pg_get_serial_sequence('"Sesjes"', 'Id'), (SELECT max("Id") FROM "
 SELECT aktualizuj_hasla_uzytkownikow();
 
 -- Głosowanie w punkcie 3 (uchwała budżetowa) z odpowiedziami; grupa tymczasowa gości; kredyty SMS.
+INSERT INTO "GlosowaniaTrybies" ("Id", "Nazwa", "Podjeto") VALUES
+    (1, 'bez ustalania wyniku', ''),
+    (2, 'zwykłą większością głosów', 'podjęto'),
+    (3, 'bezwzględną większością głosów', 'podjęto'),
+    (4, 'bezwzględną większością ustawowego składu', 'podjęto'),
+    (5, 'większością 3/5 głosów', 'podjęto');
 INSERT INTO "Glosowania" ("Id", "Pid", "Status", "Uid", "Nazwa", "Imienne", "Jawne", "Kod", "Wniosek", "Wkod", "Gtyp",
     "MaxOdpowiedzi", "Dic", "MinOdpowiedzi", "Kworum", "Genesis", "GenesisData", "CzasDodania", "Tryb", "Pin",
     "SprawdzenieObecnosci", "Kolejnosc", "Ukryte", "Typ", "Zawieszony")
 VALUES (1, 3, 0, 1, 'Głosowanie nad uchwałą w sprawie zmian w budżecie miasta', 1, 1, 'glos1kod', 0, '', 1,
-    1, false, 1, 0, ''::bytea, '', LOCALTIMESTAMP, 1, '', false, 1, false, 1, false);
+    1, false, 1, 0, ''::bytea, '', LOCALTIMESTAMP, 2, '', false, 1, false, 1, false);
 INSERT INTO "GlosowaniaOdpowiedzis" ("Gid", "Wybor", "Kod", "Widoczna", "Ile", "Przeciw", "Wstrzymuje", "Waga")
 VALUES (1, 'ZA', 'za', true, 0, 0, 0, 0), (1, 'PRZECIW', 'przeciw', true, 0, 0, 0, 0),
        (1, 'WSTRZYMUJĘ SIĘ', 'wstrzymuje', true, 0, 0, 0, 0), (1, 'BRAK GŁOSU', 'brak', true, 0, 0, 0, 0);
