@@ -1,5 +1,8 @@
 -- Tabele modelu encji warstwy danych (ralrero.data) na PostgreSQL. Pierwsza wersja wygenerowana
--- z modelu (GenerateCreateScript, dostawca Npgsql).
+-- z modelu: ralreroContext tak, jak rejestruje go host (Npgsql, TSqlModelCustomizer),
+-- Database.GenerateCreateScript(), bez kształtów wyników procedur (encje bez klucza, ZalogujResult,
+-- DodajSms, GetSms) i bez zbiorów Widok* (widoki: 02-views.sql). Po zmianie klas encji trzeba ją
+-- odświeżyć tak samo.
 -- Widoki: 02-views.sql, procedury: 03-functions.sql, dane startowe: 04-seed.sql.
 
 CREATE TABLE "Adfs" (
