@@ -346,20 +346,20 @@ static class ZalacznikiRoutes
 
     static long Query(HttpContext context, string key) => long.TryParse(context.Request.Query[key].ToString().Trim(), out var n) ? n : 0;
 
-    static object? Scalar(SqliteConnection db, string sql, params (string Name, object Value)[] parameters)
+    internal static object? Scalar(SqliteConnection db, string sql, params (string Name, object Value)[] parameters)
     {
         using var command = Command(db, sql, parameters);
         var value = command.ExecuteScalar();
         return value is DBNull ? null : value;
     }
 
-    static int Execute(SqliteConnection db, string sql, params (string Name, object Value)[] parameters)
+    internal static int Execute(SqliteConnection db, string sql, params (string Name, object Value)[] parameters)
     {
         using var command = Command(db, sql, parameters);
         return command.ExecuteNonQuery();
     }
 
-    static List<object[]> Rows(SqliteConnection db, string sql, params (string Name, object Value)[] parameters)
+    internal static List<object[]> Rows(SqliteConnection db, string sql, params (string Name, object Value)[] parameters)
     {
         using var command = Command(db, sql, parameters);
         using var reader = command.ExecuteReader();
