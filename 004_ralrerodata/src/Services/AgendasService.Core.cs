@@ -20,7 +20,8 @@ namespace ralrero.data.Services
     {
         public async Task<List<AgendaDTO>> GetAgendaListForSessionId(int sessionId, UserDTO currentUser, bool publicInfo = false)
         {
-            if (!await _ralreRoRepository.Sesjes.AnyAsync(session => session.Id == sessionId && session.Kid == currentUser.Kid))
+            // The public view (GetSessionByCodeForPublic) comes with an empty user.
+            if (!await _ralreRoRepository.Sesjes.AnyAsync(session => session.Id == sessionId && (publicInfo || session.Kid == currentUser.Kid)))
             {
                 throw new NotFoundException();
             }
@@ -54,7 +55,9 @@ namespace ralrero.data.Services
                 throw new NotFoundException("Brak wskazanego punktu");
             }
 
-            var statements = (await _statement.GetByPointId(point.Id)).ToList();
+            // GetByPointId throws for a point without statements.
+            var statements = await _ralreRoRepository.Wypowiedzi.AnyAsync(item => item.Pid == point.Id && item.Status != 0)
+                ? (await _statement.GetByPointId(point.Id)).ToList() : new List<StatementDTO>();
             var exported = await GetExportedVotingsForPoint(sessionId, point.Id);
             var opinions = await _groups.GetOpinionGroupsByAgenda(point.Id, (int)currentUser.Kid!, (int)currentUser.Lid!);
             var responsibles = await _groups.GetResponsibleGroupsByAgenda(point.Id, (int)currentUser.Kid!, (int)currentUser.Lid!);
