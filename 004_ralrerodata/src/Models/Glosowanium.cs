@@ -29,15 +29,15 @@ namespace ralrero.data.Models
         public short MinOdpowiedzi { get; set; }
         public short Kworum { get; set; }
         public DateTime? CzasRozpoczecia { get; set; }
-        public byte[] Genesis { get; set; }
-        public string GenesisData { get; set; }
+        public byte[]? Genesis { get; set; }
+        public string? GenesisData { get; set; }
         public DateTime? GenesisUpdateTime { get; set; }
         public DateTime? CzasDodania { get; set; }
         /// <summary>
         /// Tryb is a byte (0 to 255).
         /// </summary>
         public byte Tryb { get; set; }
-        public string Pin { get; set; }
+        public string? Pin { get; set; }
         public bool SprawdzenieObecnosci { get; set; }
         public int? ImportId { get; set; }
         public int Kolejnosc { get; set; }
