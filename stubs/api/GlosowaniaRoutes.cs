@@ -9,6 +9,7 @@ using System.Security.Cryptography;
 using System.Text;
 using Microsoft.Data.Sqlite;
 using static DesktopRoutes;
+using static ZalacznikiRoutes;
 
 static class GlosowaniaRoutes
 {
@@ -97,7 +98,7 @@ static class GlosowaniaRoutes
                 """, ("$pkt", Number(form, "pkt")), ("$sprawa", subject), ("$j", Number(form, "j")), ("$i", Number(form, "i")),
                 ("$odp", answers))!.ToString()!;
         }
-        var changed = Execute(db, """
+        var changed = ZalacznikiRoutes.Execute(db, """
             UPDATE votes SET subject = $sprawa, open = $j, named = $i, answers = $odp WHERE gid = $gid AND kind = 2 AND state <> 3
             """, ("$gid", gid), ("$sprawa", subject), ("$j", Number(form, "j")), ("$i", Number(form, "i")), ("$odp", answers));
         return changed == 1 ? "ok" : "error";
@@ -115,7 +116,7 @@ static class GlosowaniaRoutes
     {
         if (form["sprawa"].ToString().Trim() == "")
             return "error";
-        var changed = Execute(db, "UPDATE votes SET subject = $sprawa WHERE gid = $gid AND state = 3 AND wkod = $wkod AND wkod <> ''",
+        var changed = ZalacznikiRoutes.Execute(db, "UPDATE votes SET subject = $sprawa WHERE gid = $gid AND state = 3 AND wkod = $wkod AND wkod <> ''",
             ("$gid", Number(form, "gid")), ("$sprawa", form["sprawa"].ToString()), ("$wkod", form["wkod"].ToString()));
         return changed == 1 ? "ok" : "error";
     }
@@ -138,7 +139,7 @@ static class GlosowaniaRoutes
             if (choice < 1 || choice > choices)
                 return "error";
         }
-        Execute(db, "INSERT OR REPLACE INTO ballots (gid, uid, choice, time) VALUES ($gid, $uid, $glos, $time)",
+        ZalacznikiRoutes.Execute(db, "INSERT OR REPLACE INTO ballots (gid, uid, choice, time) VALUES ($gid, $uid, $glos, $time)",
             ("$gid", Number(form, "gid")), ("$uid", uid), ("$glos", Number(form, "glos")), ("$time", Now()));
         return "ok";
     }
@@ -182,7 +183,7 @@ static class GlosowaniaRoutes
             if (taken is not 0L)
                 return "error";
             var full = $"{Roman(meeting.GetInt64(1))}/{number}/{meeting.GetString(2)[..4]}";
-            Execute(db, """
+            ZalacznikiRoutes.Execute(db, """
                 INSERT INTO resolutions (zid, lid, sid, number, full_number, adopted, uid, time) VALUES ($zid, $lid, $sid, $numer, $full, 1, $uid, $time)
                 """, ("$zid", zid), ("$lid", Number(form, "lid")), ("$sid", draft.Value.Sid), ("$numer", number), ("$full", full),
                 ("$uid", uid), ("$time", Now()));
@@ -197,7 +198,7 @@ static class GlosowaniaRoutes
         var draft = ResolutionDraft(db, zid);
         if (draft is null || Scalar(db, "SELECT COUNT(*) FROM resolutions WHERE zid = $zid AND adopted = 1", ("$zid", zid)) is not 0L)
             return "error";
-        Execute(db, "INSERT OR REPLACE INTO resolutions (zid, sid, adopted, uid, time) VALUES ($zid, $sid, 0, $uid, $time)",
+        ZalacznikiRoutes.Execute(db, "INSERT OR REPLACE INTO resolutions (zid, sid, adopted, uid, time) VALUES ($zid, $sid, 0, $uid, $time)",
             ("$zid", zid), ("$sid", draft.Value.Sid), ("$uid", uid), ("$time", Now()));
         return "ok";
     }
@@ -225,14 +226,14 @@ static class GlosowaniaRoutes
         var action = query["akcja"].ToString();
         var message = action switch
         {
-            "start" => Execute(db, """
+            "start" => ZalacznikiRoutes.Execute(db, """
                 UPDATE votes SET state = 2, sid = $sid, gkod = $gkod, hide_results = $ukryj, started_at = $time WHERE gid = $gid AND state = 1
                 """, ("$gid", gid), ("$sid", sid), ("$gkod", Code()), ("$ukryj", Number(query, "ukryj")), ("$time", Now())) == 1
                 ? "Głosowanie rozpoczęte." : "Nie można rozpocząć głosowania.",
-            "wywolaj" => Execute(db, "UPDATE votes SET called_at = $time WHERE gid = $gid AND state = 2", ("$gid", gid), ("$time", Now())) == 1
+            "wywolaj" => ZalacznikiRoutes.Execute(db, "UPDATE votes SET called_at = $time WHERE gid = $gid AND state = 2", ("$gid", gid), ("$time", Now())) == 1
                 ? "Głosowanie wywołane." : "Nie można wywołać głosowania.",
             "anuluj" => CancelVote(db, gid) ? "Głosowanie anulowane." : "Nie można anulować głosowania.",
-            "zapisz" => Execute(db, """
+            "zapisz" => ZalacznikiRoutes.Execute(db, """
                 UPDATE votes SET state = 3, wkod = $wkod, ended_at = $time WHERE gid = $gid AND state = 2
                 """, ("$gid", gid), ("$wkod", Code()), ("$time", Now())) == 1
                 ? "Wynik głosowania zapisany." : "Nie można zapisać wyniku.",
@@ -270,9 +271,9 @@ static class GlosowaniaRoutes
     // A running vote goes back to ready and its ballots are dropped.
     static bool CancelVote(SqliteConnection db, long gid)
     {
-        if (Execute(db, "UPDATE votes SET state = 1, gkod = '', started_at = '', called_at = '' WHERE gid = $gid AND state = 2", ("$gid", gid)) != 1)
+        if (ZalacznikiRoutes.Execute(db, "UPDATE votes SET state = 1, gkod = '', started_at = '', called_at = '' WHERE gid = $gid AND state = 2", ("$gid", gid)) != 1)
             return false;
-        Execute(db, "DELETE FROM ballots WHERE gid = $gid", ("$gid", gid));
+        ZalacznikiRoutes.Execute(db, "DELETE FROM ballots WHERE gid = $gid", ("$gid", gid));
         return true;
     }
 
@@ -322,7 +323,7 @@ static class GlosowaniaRoutes
     {
         var sid = Number(query, "sid");
         if (query.ContainsKey("lid"))
-            Execute(db, $"INSERT OR REPLACE INTO attendance (sid, lid, present, time) SELECT $sid, lid, $obecny, $time FROM ({Members}) WHERE lid = $lid",
+            ZalacznikiRoutes.Execute(db, $"INSERT OR REPLACE INTO attendance (sid, lid, present, time) SELECT $sid, lid, $obecny, $time FROM ({Members}) WHERE lid = $lid",
                 ("$sid", sid), ("$lid", Number(query, "lid")), ("$obecny", Number(query, "obecny") == 1 ? 1 : 0), ("$time", Now()));
         var html = new StringBuilder("<!DOCTYPE html><html><head><meta charset=\"utf-8\"><title>Lista obecności</title></head><body><h1>Lista obecności</h1><table>");
         using var reader = Query(db, $"""
@@ -352,7 +353,7 @@ static class GlosowaniaRoutes
     static string DiscussionPage(SqliteConnection db, IFormCollection query, long uid, long rid)
     {
         if (query["akcja"] == "usun")
-            Execute(db, "UPDATE discussion_requests SET signed_up = 0 WHERE uid = $id", ("$id", Number(query, "id")));
+            ZalacznikiRoutes.Execute(db, "UPDATE discussion_requests SET signed_up = 0 WHERE uid = $id", ("$id", Number(query, "id")));
         var html = new StringBuilder("<!DOCTYPE html><html><head><meta charset=\"utf-8\"><title>Dyskusja</title></head><body><h1>Zgłoszeni do dyskusji</h1><ol>");
         using var reader = Query(db, """
             SELECT u.uid, u.name, d.time FROM discussion_requests d JOIN users u ON u.uid = d.uid
@@ -379,21 +380,6 @@ static class GlosowaniaRoutes
 
     static SqliteDataReader Query(SqliteConnection db, string sql, params (string Name, object Value)[] parameters) =>
         Command(db, sql, parameters).ExecuteReader();
-
-    static object? Scalar(SqliteConnection db, string sql, params (string Name, object Value)[] parameters) =>
-        Command(db, sql, parameters).ExecuteScalar();
-
-    static int Execute(SqliteConnection db, string sql, params (string Name, object Value)[] parameters) =>
-        Command(db, sql, parameters).ExecuteNonQuery();
-
-    static SqliteCommand Command(SqliteConnection db, string sql, (string Name, object Value)[] parameters)
-    {
-        var command = db.CreateCommand();
-        command.CommandText = sql;
-        foreach (var (name, value) in parameters)
-            command.Parameters.AddWithValue(name, value);
-        return command;
-    }
 
     static string[] Lines(string text) =>
         text.Split('\n').Select(l => l.Trim()).Where(l => l != "").ToArray();

@@ -207,15 +207,19 @@ Public Class GlosowaniaTests
     End Sub
 
     <Fact>
-    Public Sub AttendanceMenu_OpensTheList_AndTwoOfThreePresentMakeAQuorum()
+    Public Sub AttendanceMenu_OpensTheList_AndMoreThanHalfPresentMakeAQuorum()
         Okna.Form1.ListaObecnościToolStripMenuItem.PerformClick()
         Assert.True(Okna.obecnosc.Visible)
         Assert.Equal(101, Okna.obecnosc.obecnoscid)
 
+        ' członkowie rady z listy obecności; kworum to więcej niż połowa z nich
         Dim lista As String = adres_strony("/v7/obecnosc.asp", "sid=101")
-        Strona(lista & "&lid=31&obecny=1")
+        Dim lidy As List(Of String) = Text.RegularExpressions.Regex.Matches(Strona(lista), "id=""o(\d+)""").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Groups(1).Value).ToList()
+        For i As Integer = 0 To lidy.Count \ 2 - 1
+            Strona(lista & "&lid=" & lidy(i) & "&obecny=1")
+        Next
         Assert.Contains("<h1 id=""kworum"">Brak kworum</h1>", Strona(adres_strony("/v7/kworum.asp", "sid=101")))
-        Strona(lista & "&lid=32&obecny=1")
+        Strona(lista & "&lid=" & lidy(lidy.Count \ 2) & "&obecny=1")
         Assert.Contains("<h1 id=""kworum"">Jest kworum</h1>", Strona(adres_strony("/v7/kworum.asp", "sid=101")))
     End Sub
 
