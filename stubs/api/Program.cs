@@ -40,6 +40,7 @@ GlosowaniaRoutes.Map(app, Open);                         // 006 votes, polls, re
 PosiedzeniaRoutes.Map(app, Open);                        // 006 sessions, meetings, agenda, discussion, breaks
 ZalacznikiRoutes.Map(app, Open);                         // 006 attachments, links, notes, speeches, session files, minutes, repository
 KontaktyRoutes.Map(app, Open);                           // 006 contacts, groups, user rights, councillor information
+RejestryRoutes.Map(app, Open);                           // 006 interpellations, registers of acts, task schedules
 WiadomosciRoutes.Map(app, Open);                         // 006 SMS, faxes, e-mail, announcements, invitations, printouts, chat
 
 app.Run();
