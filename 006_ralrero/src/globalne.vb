@@ -366,7 +366,9 @@ Public Module globalne
             Dim pola() As String = Split(wiersz, "$$$")
             If UBound(pola) < 2 Then Continue For
             ' typ rejestru w nazwie pozycji
-            dodaj_pozycje(Form1.rejestr, pola(2), CInt(pola(0)), AddressOf rejestr_Click).Name = pola(1)
+            Dim pozycja As ToolStripMenuItem = dodaj_pozycje(Form1.rejestr, pola(2), CInt(pola(0)), AddressOf rejestr_Click)
+            pozycja.Name = pola(1)
+            If upr_zarzadzanie Then AddHandler pozycja.MouseDown, AddressOf Form1.rejestr_MouseDown
         Next
         If upr_zarzadzanie Then dodaj_pozycje(Form1.rejestr, "Nowy rejestr...", 0, AddressOf nowy_rejestr_Click)
     End Sub

@@ -65,6 +65,7 @@ Public Class rejestr_uchwal
 
     Public Sub rejestr_otworz_dokument(ByVal wid As Integer, ByVal rid As Integer)
         If wid <> 0 And rid <> 0 Then
+            rejestr_edytor.dokument_numer = wid
             rejestr_edytor.ShowDialog()
         End If
     End Sub

@@ -78,7 +78,7 @@ Public Class zadanie
         status.Items.Clear()
         tytul.Text = ""
         tresc.Text = ""
-        deadline.Text = Now()
+        deadline.Value = Now()
 
         ' These are the defaults when the task has no matching status: id 3, otherwise the entry
         ' at index 2.
@@ -115,7 +115,7 @@ Public Class zadanie
                 Dim cos() As String = Split(okey, "|##|")
                 Dim div() As String = Split(cos(0), "#$%&")
                 ustatus = div(0)
-                deadline.Text = div(1)
+                deadline.Value = CDate(div(1))
                 tytul.Text = div(2)
                 tresc.Text = div(3)
 
