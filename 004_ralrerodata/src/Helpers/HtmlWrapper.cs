@@ -6,13 +6,14 @@ namespace ralrero.data.Helpers;
 
 /// <summary>
 /// Builds the HTML of the Word exports piece by piece: each method returns the given HTML with
-/// one element appended. Texts are HTML-encoded.
+/// one element appended. Paragraph texts may carry inline markup; other texts are HTML-encoded.
 /// </summary>
 public static class HtmlWrapper
 {
     public static string AddParagraph(string html, string? text, bool bold, bool alignRight, bool underline, int fontSize, string fontFamily)
     {
-        var content = Format(WebUtility.HtmlEncode(text ?? string.Empty), bold, underline, false);
+        // Callers pass markup in the text (the coloured presence state of ExportPresenceListTimeToWord).
+        var content = Format(text ?? string.Empty, bold, underline, false);
         var align = alignRight ? "text-align:right;" : string.Empty;
         return $"{html}<p style=\"{align}{Font(fontSize, fontFamily)}\">{content}</p>{Environment.NewLine}";
     }
