@@ -88,10 +88,7 @@ public class Ludzie
 
     public int Olduid { get; set; }
 
-    /// <summary>
-    /// Tytul is required, even though Imie and Nazwisko are nullable.
-    /// </summary>
-    public string Tytul { get; set; } = null!;
+    public string? Tytul { get; set; }
 
     /// <summary>
     /// A decimal that is 0 on a new instance.

@@ -9,13 +9,13 @@ namespace ralrero.data.Models
         public string Imie { get; set; }
         public string Nazwisko { get; set; }
         public string Login { get; set; }
-        public string Haslo { get; set; }
+        public string? Haslo { get; set; }
         public string HasloNew { get; set; }
         public string Lpass { get; set; }
         public DateTime LpassReset { get; set; }
-        public string Npass { get; set; }
+        public string? Npass { get; set; }
         public string Salt { get; set; }
-        public string Email { get; set; }
+        public string? Email { get; set; }
         public bool? EmailConfirmed { get; set; }
         public int Lid { get; set; }
         public int? Kid { get; set; }
@@ -24,7 +24,7 @@ namespace ralrero.data.Models
         public bool? Aktywny { get; set; }
         public bool Advocem { get; set; }
         public string Autokod { get; set; }
-        public string AutoryzacjaNumer { get; set; }
+        public string? AutoryzacjaNumer { get; set; }
         public bool AutoryzacjaSms { get; set; }
         public string Comet { get; set; }
         public DateTime? CzasDodania { get; set; }
@@ -35,7 +35,7 @@ namespace ralrero.data.Models
         public bool? Import { get; set; }
         public int? ImportId { get; set; }
         public bool Informator { get; set; }
-        public string Ip { get; set; }
+        public string? Ip { get; set; }
         public string Kod { get; set; }
         public bool Komisje { get; set; }
         public bool Komunikator { get; set; }
@@ -45,7 +45,7 @@ namespace ralrero.data.Models
         public DateTime? OstatnieLogowanie { get; set; }
         public DateTime? LastActivity { get; set; }
         public bool Pglos { get; set; }
-        public string Pin { get; set; }
+        public string? Pin { get; set; }
         public string PinNowy { get; set; }
         public bool? PokazWszystkiePosiedzenia { get; set; }
         public bool Przewodniczacy { get; set; }
@@ -64,7 +64,7 @@ namespace ralrero.data.Models
         public bool RemindChangePassword { get; set; }
         public DateTime? LastRemindDate { get; set; }
         public bool? Qrcodelogin { get; set; }
-        public string Qrcode { get; set; }
+        public string? Qrcode { get; set; }
         public virtual Ludzie Person { get; set; }
         public virtual ICollection<SesjePlaceholder> SessionPlaceholders { get; set; } = new HashSet<SesjePlaceholder>();
         public virtual ICollection<Placeholder> Placeholders { get; set; } = new HashSet<Placeholder>();

@@ -1,0 +1,33 @@
+-- Użytkownicy, grupy, ustawienia, wiadomości, interpelacje i rejestry: to, czego te zadania
+-- potrzebują poza schematem z modelu.
+
+-- Druga rada z własną kadencją i pulą licencji z rekordu rady (1 + 0) oraz jej administrator:
+-- login admin2, hasło admin21234, PIN 2222.
+INSERT INTO "RadyMiejskies" ("Id", "Nazwa", "Domena", "Klient", "Licencje", "LicencjeAdmin", "Miasto",
+    "Sms", "Glosowanie", "Informator", "Interpelacje", "Dyskusja", "Biplo", "Dicentis")
+VALUES (2, 'Rada Gminy Małe Przykładowo', '', 1, 1, 0, 'Małe Przykładowo', 1, 1, 1, 1, 1, 0, false);
+INSERT INTO "RadaKadencjes" ("Id", "Rid", "Kod", "RokOd") VALUES (2, 2, 'k2024mpr', 2024);
+SELECT setval(pg_get_serial_sequence('"RadyMiejskies"', 'Id'), (SELECT max("Id") FROM "RadyMiejskies"));
+SELECT setval(pg_get_serial_sequence('"RadaKadencjes"', 'Id'), (SELECT max("Id") FROM "RadaKadencjes"));
+
+INSERT INTO "LudzieTypies" ("Nazwa", "Typ", "Kid", "Aktywny", "Rejestr", "NumeracjaPosiedzen", "Posiedzenia", "Widoczny",
+    "Numeracja1", "Numeracja2", "Numeracja3", "FormatNumeracjiPosiedzen", "TylkoDlaCzlonkow", "Dyskutanci", "Gtemp",
+    "Popkid", "ArmId", "OwnerId", "RalreroId")
+VALUES ('Rada Gminy', 1, 2, true, false, true, true, true, 1, 1, 1, 1, false, true, false, 0, 0, 0, 0);
+
+INSERT INTO "Ludzies" ("Typ", "Imie", "Nazwisko", "Email", "Telefon", "Aktywny", "CzasDodania",
+    "MandatAktywny", "Pglos", "Sid", "Utemp", "Oldid", "Olduid", "Waga", "Tytul")
+VALUES (1, 'Ewa', 'Gminna', 'admin2@ralrero.local', '500000005', true, LOCALTIMESTAMP, false, false, 0, false, 0, 0, 1, '');
+
+INSERT INTO uzytkownicy (imie, nazwisko, login, haslo, haslo_new, npass, lpass, pin, pin_nowy, autoryzacja_numer, ip, qrcode, email, email_confirmed, lid, kid, rid,
+    sid, aktywny, advocem, autoryzacja_sms, eksport, informator, komisje, komunikator, odbieranie_plikow,
+    openvidu_domyslny, pglos, przewodniczacy, sesje, uprawnienia, utemp, wizyty, zarzadzanie,
+    zarzadzanie_glosowaniem, zarzadzanie_interpelacjami, zarzadzanie_kontaktami, remind_change_password)
+SELECT 'Ewa', 'Gminna', 'admin2', '', 'admin21234', '', 'admin21234', '', '2222', '', '', '', 'admin2@ralrero.local', true, l."Id", 2, 2,
+     0, true, false, false, true, true, true, true, true, false, false, false, true, true, false, 0, true,
+     true, true, true, false
+  FROM "Ludzies" l WHERE l."Email" = 'admin2@ralrero.local';
+INSERT INTO "LudzieWTypaches" ("Lid", "Tid")
+SELECT l."Id", t."Id" FROM "Ludzies" l, "LudzieTypies" t WHERE l."Email" = 'admin2@ralrero.local' AND t."Kid" = 2;
+
+SELECT aktualizuj_hasla_uzytkownikow();
