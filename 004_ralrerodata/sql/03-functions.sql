@@ -197,7 +197,7 @@ $$;
 CREATE FUNCTION glosowanie_policz_nieobecnych(p_gid integer) RETURNS TABLE(wynik text)
 LANGUAGE plpgsql AS $$
 BEGIN
-    PERFORM ralrero_policz(p_gid, ARRAY['NIEOBECNI', 'NIEOBECNY', 'BRAK GŁOSU']);
+    PERFORM ralrero_policz(p_gid, ARRAY['NIEOBECNI', 'NIEOBECNY']);
     RETURN QUERY SELECT 'ok'::text;
 END
 $$;

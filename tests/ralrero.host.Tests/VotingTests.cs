@@ -1,6 +1,10 @@
 using Microsoft.Extensions.DependencyInjection;
 using ralrero.common.Exceptions;
 using ralrero.data.DTOs.GlobalDTO;
+using ralrero.data.DTOs.PublicDTO;
+using ralrero.data.DTOs.SessionDTO;
+using ralrero.data.DTOs.VotingDTO;
+using ralrero.data.Enums;
 using ralrero.data.Models;
 using ralrero.data.Services.Interfaces;
 
@@ -80,5 +84,95 @@ public class VotingTests : IClassFixture<HostFixture>
         await votings.DeleteVoting(added.id, p2, user);
         Assert.DoesNotContain(await votings.GetVotingForAgenda(new Punkty { Id = p2 }, user), voting => voting.Id == added.id);
         await Assert.ThrowsAsync<NotFoundException>(() => votings.GetVotingData(user, added.id, p2, sid));
+    }
+
+    [Fact]
+    public async Task Presence_check_voting_counts_the_absent_leaves_out_the_excluded_and_gives_results_and_the_verdict()
+    {
+        var (_, user) = await _host.SignIn("admin", "admin1234");
+        var sid = await SessionData.NewSession(_host, user, "Sesja ze sprawdzeniem obecności");
+        var pid = (await SessionData.AddPoints(_host, user, sid, null, "Sprawdzenie obecności"))[0].id;
+
+        using var scope = _host.Request();
+        var votings = scope.ServiceProvider.GetRequiredService<IVotingService>();
+        var gid = (await votings.AddVoting(pid, Voting(sid, "Głosowanie ze sprawdzeniem obecności", check_presence: true), user)).id;
+        var eligible = (await votings.GetUsersListForExcluted(gid, sid)).ToList();
+        Assert.Equal(new[] { 2, 3, 4 }, eligible.Select(person => person.UserId).Order());
+        eligible.ForEach(person => person.Excluded = person.UserId == 4);
+        Assert.Equal(1, await votings.ExcludeUsersFromVoting(gid, sid, eligible, user));
+
+        await _host.Call<IVotingService>(votings => votings.StartVote(sid, pid, gid, user.Id, 1, 1));
+        await _host.Call<IVotingService>(votings => votings.CancelVote(sid, pid, gid, user.Id, 1, 1));
+        Assert.Equal(VotingInteractiveStatus.NONE, (await _host.Call<IVotingService, VotingInteractiveDTO>(votings => votings.GetVotingDataForInteractive(sid, pid, gid, 1, 1))).Status);
+        var saved = await _host.Call<IVotingService, VotingInteractiveDTO>(async votings =>
+        {
+            await votings.StartVote(sid, pid, gid, user.Id, 1, 1);
+            var za = (await votings.GetVotingAvailableAnswers(gid)).First().Id!.Value;
+            await votings.SendVoteForUserByAdmin(new SendVoteFroUserByAdmin { SessionId = sid, PointId = pid, VotingId = gid, UserId = 2, OptionId = za }, user, "127.0.0.1");
+            return await votings.SaveVote(sid, pid, gid, 1, 1);
+        });
+        Assert.Equal(VotingInteractiveStatus.VoteResults, saved.Status);
+
+        using var later = _host.Request();
+        votings = later.ServiceProvider.GetRequiredService<IVotingService>();
+        // Maria Nowak (3) nie głosowała: nieobecna; Piotr Wiśniewski (4) wyłączony z głosowania.
+        var summary = await votings.GetVotingSummaryResults(gid, 2, true, 1);
+        var counts = summary.options.ToDictionary(option => option.Option!, option => option.Count);
+        Assert.Equal((1, 0, 1, 0), (counts["ZA"], counts["PRZECIW"], counts["NIEOBECNI"], counts["BRAK GŁOSU"]));
+        Assert.Equal("Podjęto zwykłą (względną) większością głosów", summary.msg_result);
+        Assert.Equal(2, summary.statutory_majority);
+        Assert.Equal(4, Assert.Single(summary.excluded_users!).UserId);
+        Assert.Equal((2, (short)VotingAnswerEnum.For), summary.users!.Select(person => (person.UserId, person.Response)).Single());
+
+        var results = (await votings.GetVoteResult(sid, pid, gid, 1, 1)).ToDictionary(person => person.UserId, person => person.Response);
+        Assert.Equal((short)VotingAnswerEnum.For, results[2]);
+        Assert.Equal((short)VotingAnswerEnum.LackVote, results[3]);
+        var block = Assert.Single(await votings.GetPointBlockSummaryResults(pid, sid));
+        Assert.Equal(1, block.results.Single(option => option.Name == "ZA").Count);
+        var publicView = await votings.GetVotingDataForPublic(new PublicTokenDTO { SessionId = sid, PointId = pid, ElemId = gid });
+        Assert.Equal(new[] { "ZA", "PRZECIW", "WSTRZYMUJĘ SIĘ" }, publicView.Options.Select(option => option.Option));
+
+        var present = await later.ServiceProvider.GetRequiredService<IPresenceService>().GetCurrentPresences(sid, user);
+        Assert.Equal(new[] { 2 }, present.Where(person => person.IsPresence).Select(person => person.Id));
+    }
+
+    [Fact]
+    public async Task Secret_voting_hides_the_answers_its_results_go_to_another_sessions_point_and_votings_are_copied()
+    {
+        var (_, user) = await _host.SignIn("admin", "admin1234");
+        var sid = await SessionData.NewSession(_host, user, "Sesja z głosowaniem tajnym");
+        var pid = (await SessionData.AddPoints(_host, user, sid, null, "Wybór przewodniczącego", "Kopia wyboru"))[0].id;
+        var copyPid = (await _host.Call<IAgendasService, List<AgendaDTO>>(agenda => agenda.GetAgendaListForSessionId(sid, user)))[1].id;
+        var sid2 = await SessionData.NewSession(_host, user, "Sesja, do której trafiają wyniki");
+        var pid2 = (await SessionData.AddPoints(_host, user, sid2, null, "Informacja o wynikach głosowań"))[0].id;
+
+        var gid = await _host.Call<IVotingService, int>(async votings =>
+        {
+            Assert.Contains(await votings.GetVotignModesAsync(), mode => mode.Id == 3 && mode.Type == "bezwzględną większością głosów");
+            var id = (await votings.AddVoting(pid, Voting(sid, "Głosowanie tajne", is_public: false), user)).id;
+            await votings.CopyVotings(new List<AgendaCopiedItemDTO> { new() { SourceAgendaId = pid, DestinationAgendaId = copyPid } }, sid, user, CopyElementType.CopyPointInTheSameSession);
+            await votings.StartVote(sid, pid, id, user.Id, 1, 1);
+            return id;
+        });
+        Assert.Equal("Głosowanie tajne", Assert.Single(await _host.Call<IVotingService, List<SessionPointVotingBasicDTO>>(votings => votings.GetVotingForAgenda(new Punkty { Id = copyPid }, user))).Name);
+
+        var result = await _host.Call<IVotingService, IEnumerable<VotingUsers>>(async votings =>
+        {
+            var przeciw = (await votings.GetVotingAvailableAnswers(gid)).Single(option => option.Option == "PRZECIW").Id!.Value;
+            await votings.SendVoteForUserByAdmin(new SendVoteFroUserByAdmin { SessionId = sid, PointId = pid, VotingId = gid, UserId = 3, OptionId = przeciw }, user, "127.0.0.1");
+            await votings.SaveVote(sid, pid, gid, 1, 1);
+            return await votings.GetVoteResult(sid, pid, gid, 1, 1);
+        });
+        Assert.Equal((short)VotingAnswerEnum.LackAwensers, result.Single(person => person.UserId == 3).Response);
+
+        await _host.Call<IVotingService>(async votings =>
+        {
+            Assert.Equal(new[] { "Rada Miejska" }, await votings.GetExportVotingDefaultName(sid, pid, gid, user));
+            await votings.ExportVotingResultsToOtherSelectedSessionPoint(sid, new ExportVotingRresultsToOtherSessionDTO { SidTo = sid2, PointFrom = pid, PointTo = pid2, VotingId = gid, Name = "Wynik wyboru przewodniczącego" }, user);
+        });
+        var exported = Assert.Single((await _host.Call<IAgendasService, AgendaDTO>(agenda => agenda.GetAgendaByIdAndSession(sid2, pid2, user))).exported_votings_results);
+        Assert.Equal(("Wynik wyboru przewodniczącego", gid), (exported.Name, exported.Id));
+        await _host.Call<IVotingService>(votings => votings.RemoveExportedVotingFromSessionPoint(sid2, new RemoveExportedVotingDTO { Id = exported.ElemId, Gid = gid, Pid = pid2, Sid = sid2 }, user));
+        Assert.Empty((await _host.Call<IAgendasService, AgendaDTO>(agenda => agenda.GetAgendaByIdAndSession(sid2, pid2, user))).exported_votings_results);
     }
 }
