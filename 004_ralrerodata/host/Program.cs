@@ -1,9 +1,21 @@
+using Microsoft.AspNetCore.Authentication;
 using Microsoft.Extensions.FileProviders;
 using ralrero.data.DataAccess;
+using ralrero.data.Services;
+using ralrero.data.Services.Interfaces;
 using ralrero.host;
 
 var builder = WebApplication.CreateBuilder(args);
 builder.Services.ralreRoHostConfigure(builder.Configuration);
+
+// API integracji (ralrero.client): token integracji z TokenService, hub sesji, zadania dyskusji
+// powiadamiające hub.
+builder.Services.AddAuthentication(IntegrationAuthenticationHandler.SchemeName)
+    .AddScheme<AuthenticationSchemeOptions, IntegrationAuthenticationHandler>(IntegrationAuthenticationHandler.SchemeName, null);
+builder.Services.AddAuthorization();
+builder.Services.AddSignalR();
+builder.Services.AddScoped<DiscussionService>();
+builder.Services.AddScoped<IDiscussionService, IntegrationDiscussionService>();
 
 var app = builder.Build();
 
@@ -24,5 +36,9 @@ app.UseStaticFiles(new StaticFileOptions
     FileProvider = new PhysicalFileProvider(placeholderPath),
     RequestPath = new Uri(app.Configuration["RequestSessionPlaceholderPath"]!).AbsolutePath.TrimEnd('/')
 });
+
+app.UseAuthentication();
+app.UseAuthorization();
+app.MapIntegrationEndpoints();
 
 app.Run();

@@ -11,18 +11,18 @@ namespace ralrero.data.Models
         public int? KpId { get; set; }
         public int? KId { get; set; }
         public int? TypeId { get; set; }
-        public string Mediaprofile { get; set; }
-        public string Password { get; set; }
-        public string Username { get; set; }
+        public string? Mediaprofile { get; set; }
+        public string? Password { get; set; }
+        public string? Username { get; set; }
         /// <summary>
         /// Timeout and Port arrive as strings, so a bad value only fails when it is parsed later,
         /// not when it is read here.
         /// </summary>
-        public string Timeout { get; set; }
-        public string Port { get; set; }
-        public string CameraIpAddress { get; set; }
-        public string Position { get; set; }
+        public string? Timeout { get; set; }
+        public string? Port { get; set; }
+        public string? CameraIpAddress { get; set; }
+        public string? Position { get; set; }
         public int? Overlay { get; set; }
-        public string PositionName { get; set; }
+        public string? PositionName { get; set; }
     }
 }
