@@ -43,8 +43,8 @@ public class ClientJobsTests : IClassFixture<BackEndFixture>
     [Fact]
     public async Task LoginSSO_exchanges_an_sso_token_for_the_session_it_names()
     {
-        var (id, lid) = await _fixture.Account(BackEndFixture.Login);
-        var ssoToken = await _fixture.BackEndCall<ITokenService, string>(tokens =>
+        var (id, lid) = await _fixture.BackEnd.Account(BackEndFixture.Login);
+        var ssoToken = await _fixture.BackEnd.Call<ITokenService, string>(tokens =>
             Task.FromResult(tokens.CreateSSOToken(id, lid, "kint80", BackEndFixture.Council, DateTime.UtcNow.AddMinutes(5))));
 
         var login = await Service<IeSesjaAuthService>().LoginSSO(ssoToken);

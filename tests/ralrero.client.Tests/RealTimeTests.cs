@@ -27,22 +27,22 @@ public class RealTimeTests : IClassFixture<BackEndFixture>
         realTime.Events.Discussion.VoiceListChanged += (_, e) => listChanged.TrySetResult(e.List);
         realTime.Events.Discussion.StartSpeech += (_, e) => started.TrySetResult(e.Data);
         realTime.Events.Discussion.EndSpeech += (_, e) => ended.TrySetResult(e.Data);
-        var (adminId, _) = await _fixture.Account(BackEndFixture.Login);
-        var (_, speaker) = await _fixture.Account("mowca80");
+        var (adminId, _) = await _fixture.BackEnd.Account(BackEndFixture.Login);
+        var (_, speaker) = await _fixture.BackEnd.Account("mowca80");
 
         await realTime.Connect(BackEndFixture.Council);
         // Join idzie do huba bez czekania na odpowiedź.
         await Task.Delay(500);
 
-        await _fixture.BackEndCall<IDiscussionService, DiscussAskDTO>(discussion => discussion.AddToDiscussionRequestList(speaker, BackEndFixture.Council, BackEndFixture.Council, 1));
+        await _fixture.BackEnd.Call<IDiscussionService, DiscussAskDTO>(discussion => discussion.AddToDiscussionRequestList(speaker, BackEndFixture.Council, BackEndFixture.Council, 1));
         var request = Assert.Single(await listChanged.Task.WaitAsync(Wait));
         Assert.Equal(speaker, request.UserId);
 
-        await _fixture.BackEndCall<IDiscussionService, DiscussEndDTO>(discussion => discussion.GiveUserSpeech(adminId, speaker, request.DiscussionId!.Value, BackEndFixture.Council));
+        await _fixture.BackEnd.Call<IDiscussionService, DiscussEndDTO>(discussion => discussion.GiveUserSpeech(adminId, speaker, request.DiscussionId!.Value, BackEndFixture.Council));
         var speech = await started.Task.WaitAsync(Wait);
         Assert.Equal(("Adam", "127.0.0.80", 3, 2), (speech.Name, speech.CameraIp, speech.CameraPosition, speech.CameraOverlay));
 
-        await _fixture.BackEndCall<IDiscussionService, DiscussEndDTO>(discussion => discussion.EndUserSpeech(adminId, speaker, request.DiscussionId.Value));
+        await _fixture.BackEnd.Call<IDiscussionService, DiscussEndDTO>(discussion => discussion.EndUserSpeech(adminId, speaker, request.DiscussionId.Value));
         Assert.Equal(request.DiscussionId, (await ended.Task.WaitAsync(Wait)).DiscussionId);
 
         await realTime.Disconnect(BackEndFixture.Council);
