@@ -23,7 +23,7 @@ VALUES ('Nowe zasady transmisji obrad', 'Zmiany w transmisjach sesji', 'http://1
         LOCALTIMESTAMP - interval '1 day', 2, NULL, 'Jak przebiega głosowanie imienne.', 'Redakcja'),
        ('Szkic artykułu', 'Nieopublikowany', 'http://127.0.0.1/info/3', 0, LOCALTIMESTAMP, 1, NULL, 'Szkic.', 'Redakcja');
 
--- Zakończona sesja (kod sesja11kod) z przeprowadzonym głosowaniem: raport z głosowań i eksport do BIP.
+-- Odbyta sesja (kod sesja11kod) z przeprowadzonym głosowaniem: raport z głosowań i eksport do BIP.
 -- Ustawienie grupy Rada Miejska dla sesji (LudzieTypyOpiniujacyUstawienia) daje jej grupy metryczce
 -- i eksportowi do BIP; dział BIP grupy i konto usługi BIP rady.
 WITH s AS (
@@ -33,8 +33,8 @@ WITH s AS (
         'Sala sesyjna ratusza', 'XI Sesja Rady Miejskiej', 11, true, 'RM.0002.11.2026', 1, false, LOCALTIMESTAMP, LOCALTIMESTAMP)
     RETURNING "Id"),
 g AS (INSERT INTO "SesjeGrupies" ("Sid", "Lid", "Aktywny", "Czas", "Uid") SELECT "Id", 1, true, LOCALTIMESTAMP, 1 FROM s),
-u AS (INSERT INTO "LudzieTypyOpiniujacyUstawienia" ("LudzieTypyId", "SlownikKadencjiId", "PunktySesjiId", "Liczba")
-      SELECT 1, 1, "Id", 1 FROM s),
+u AS (INSERT INTO "LudzieTypyOpiniujacyUstawienia" ("LudzieTypyId", "SlownikKadencjiId", "PunktSesjiId", "PunktySesjiId", "Liczba")
+      SELECT 1, 1, "Id", "Id", 1 FROM s),
 p AS (
     INSERT INTO "Punkties" ("Sid", "Pid", "Uid", "Temat", "Kolejnosc", "CzasDodania", "Done", "Zdjeto", "Numer", "Ukryty", "ProfilDyskusji", "Czas")
     SELECT "Id", 0, 1, 'Uchwała w sprawie programu współpracy z organizacjami pozarządowymi', 1, LOCALTIMESTAMP, 1, 0, '1', false, 0,

@@ -1097,7 +1097,8 @@ namespace ralrero.data.Services
         };
 
                 var content = new FormUrlEncodedContent(values);
-                var response = await client.PostAsync("https://ssl.example/v13/raport_glosowanie_madkom.asp", content);
+                // Bip:VotingReportUrl points the report at another server (the stand-in in stubs/bip).
+                var response = await client.PostAsync(_configuration["Bip:VotingReportUrl"] ?? "https://ssl.example/v13/raport_glosowanie_madkom.asp", content);
                 var responseString = await response.Content.ReadAsStringAsync();
                 client.Dispose();
                 return responseString;
