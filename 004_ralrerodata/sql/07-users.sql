@@ -31,3 +31,21 @@ INSERT INTO "LudzieWTypaches" ("Lid", "Tid")
 SELECT l."Id", t."Id" FROM "Ludzies" l, "LudzieTypies" t WHERE l."Email" = 'admin2@ralrero.local' AND t."Kid" = 2;
 
 SELECT aktualizuj_hasla_uzytkownikow();
+
+-- Zadania kont (potwierdzenie adresu e-mail, odzyskanie hasła) i ich stany.
+INSERT INTO "UzytkownicyZadaniaTypies" ("Abbr") VALUES ('EMAIL_CHANGED'), ('PASSWORD_RECOVERY');
+INSERT INTO "UzytkownicyZadaniaStatusies" ("Abbr") VALUES ('NEW'), ('NOTIFICATION_SENT'), ('COMPLETED'), ('EXPIRED'), ('CANCELLED');
+
+-- Nowe hasło wpisane jawnym tekstem w npass (zmiana własnego hasła, reset hasła) zapisuje się
+-- jako skrót od razu, jak robi to aktualizuj_hasla_uzytkownikow() z hasłami, które na nią czekają.
+CREATE FUNCTION ralrero_nowe_haslo() RETURNS trigger
+LANGUAGE plpgsql AS $$
+BEGIN
+    NEW.salt := coalesce(nullif(NEW.salt, ''), lower(left(gen_random_uuid()::text, 8)));
+    NEW.haslo := ralrero_skrot(NEW.salt, NEW.npass);
+    NEW.npass := '';
+    RETURN NEW;
+END
+$$;
+CREATE TRIGGER uzytkownicy_npass BEFORE INSERT OR UPDATE OF npass ON uzytkownicy
+    FOR EACH ROW WHEN (coalesce(NEW.npass, '') <> '') EXECUTE FUNCTION ralrero_nowe_haslo();

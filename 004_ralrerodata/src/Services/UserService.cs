@@ -1154,7 +1154,7 @@ public sealed partial class UserService : BaseService, IUserService
                     // task status - expire;
                     // userTask update
                     taskStatus = await _ralreRoRepository.UzytkownicyZadaniaStatusy.SingleAsync(item => item.Abbr == "EXPIRED");
-                    userTask.Status = taskStatus.Id;
+                    userTask.StatusNavigation = taskStatus;
 
                     userTask = await _ralreRoRepository.UzytkownicyZadanium.UpdateAsync(userTask);
 
@@ -1166,7 +1166,7 @@ public sealed partial class UserService : BaseService, IUserService
                 user = await _ralreRoRepository.Uzytkownicies.UpdateAsync(user);
 
                 taskStatus = await _ralreRoRepository.UzytkownicyZadaniaStatusy.SingleAsync(item => item.Abbr == "COMPLETED");
-                userTask.Status = taskStatus.Id;
+                userTask.StatusNavigation = taskStatus;
                 userTask = await _ralreRoRepository.UzytkownicyZadanium.UpdateAsync(userTask);
 
                 transaction.Complete();
@@ -1438,7 +1438,7 @@ public sealed partial class UserService : BaseService, IUserService
                 user = await _ralreRoRepository.Uzytkownicies.UpdateAsync(user);
 
                 taskStatus = await _ralreRoRepository.UzytkownicyZadaniaStatusy.SingleAsync(item => item.Abbr == "COMPLETED");
-                userTask.Status = taskStatus.Id;
+                userTask.StatusNavigation = taskStatus;
                 userTask = await _ralreRoRepository.UzytkownicyZadanium.UpdateAsync(userTask);
 
                 transaction.Complete();
@@ -1458,7 +1458,7 @@ public sealed partial class UserService : BaseService, IUserService
             // task status - expire;
             // userTask update
             UzytkownicyZadaniaStatusy taskStatus = await _ralreRoRepository.UzytkownicyZadaniaStatusy.SingleAsync(item => item.Abbr == "EXPIRED");
-            item.Status = taskStatus.Id;
+            item.StatusNavigation = taskStatus;
 
             item = await _ralreRoRepository.UzytkownicyZadanium.UpdateAsync(item);
 
