@@ -132,6 +132,7 @@ public class AgendaTests : IClassFixture<HostFixture>
         await SessionData.AddPoints(_host, user, sid, top[0].id, "Pytania");
         var other = await SessionData.NewSession(_host, user, "Sesja docelowa kopii");
         var third = await SessionData.NewSession(_host, user, "Druga sesja docelowa kopii");
+        await agenda.UpdateAgendaItem(sid, top[0].id, new AgendaFormDTO { name = "Sprawozdanie", order = 1, is_hidden = false, responsible_group_ids = new() { 1 }, opinion_group_ids = new() { 2 } }, user);
 
         await agenda.CopyAgendaItem(Path.GetTempPath(), sid, top[1].id, 3, user);
         Assert.Equal(new[] { "Sprawozdanie", "Wolne wnioski", "Wolne wnioski" }, await Names(agenda, sid, user));
@@ -139,6 +140,8 @@ public class AgendaTests : IClassFixture<HostFixture>
         await agenda.CopyAgentaItemBetweenSession(Path.GetTempPath(), new CopyAgentItemBetweenSessionDTO { PointId = top[0].id, destinationSessions = new[] { other } }, user);
         var copied = Assert.Single(await agenda.GetAgendaListForSessionId(other, user));
         Assert.Equal(("Sprawozdanie", "Pytania"), (copied.name, Assert.Single(copied.children).name));
+        var groups = await agenda.GetAgendaByIdAndSession(other, copied.id, user);
+        Assert.Equal(("Rada Miejska", "Komisja Budżetu i Finansów"), (Assert.Single(groups.groups_responsible).name, Assert.Single(groups.groups_opinion).name));
 
         await agenda.CopyMultipleAgentaItemsBetweenSession(Path.GetTempPath(), new CopyMultipleAgentItemsBetweenSessionDTO
         {

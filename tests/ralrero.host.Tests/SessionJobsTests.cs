@@ -91,7 +91,11 @@ public class SessionJobsTests : IClassFixture<HostFixture>
         Assert.Contains(found.Items, session => session.id == past);
         Assert.DoesNotContain(found.Items, session => session.id == future);
 
+        var before = (await sessions.GetSessionMetadata(future, user)).Session.last_edit_time;
+        var point = (await SessionData.AddPoints(_host, user, future, null, "Punkt budżetowy"))[0].id;
+        await scope.ServiceProvider.GetRequiredService<ISessionCommonService>().UpdateSessionEditTimeByPoint(point);
         var metadata = await sessions.GetSessionMetadata(future, user);
+        Assert.True(metadata.Session.last_edit_time > before);
         Assert.Equal(("Sala sesyjna ratusza", 20), (metadata.Session.meeting_place, metadata.Session.number));
         Assert.Equal("Rada Miejska w Przykładowie", metadata.CityCouncil.name);
     }
@@ -144,6 +148,7 @@ public class SessionJobsTests : IClassFixture<HostFixture>
 
         await sessions.SetActivePoint(sid, points[0].id, user.Kid!.Value, user.Rid!.Value, true);
         Assert.Equal(points[0].id, (await agenda.GetActiveAgendaPointPublic(sid)).PointId);
+        Assert.Equal("Otwarcie", (await agenda.GetActiveAgendaPoint(sid, user)).Name);
         Assert.Equal(new List<int> { points[0].id }, await sessions.SetEndPointPoint(sid, points[0].id, user.Kid.Value));
         Assert.True((await agenda.GetAgendaByIdAndSession(sid, points[0].id, user)).is_done);
 
