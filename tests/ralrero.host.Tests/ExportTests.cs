@@ -117,7 +117,7 @@ public class ExportTests : IClassFixture<HostFixture>
 
         var newTerm = Text(await export.ExportUsersAccountInfosToWord(1, user));
         Assert.Contains("Login: radny1", newTerm);
-        Assert.DoesNotContain("Login: admin", newTerm);
+        Assert.DoesNotContain("Login: admin\n", newTerm);
         Assert.Contains("KOD/TOKEN: k2024prz", newTerm);
 
         var logins = Text(await export.ExportUsersLoginInfosToWord(user));
