@@ -5,7 +5,7 @@
 -- login admin2, hasło admin21234, PIN 2222.
 INSERT INTO "RadyMiejskies" ("Id", "Nazwa", "Domena", "Klient", "Licencje", "LicencjeAdmin", "Miasto",
     "Sms", "Glosowanie", "Informator", "Interpelacje", "Dyskusja", "Biplo", "Dicentis")
-VALUES (2, 'Rada Gminy Małe Przykładowo', '', 1, 1, 0, 'Małe Przykładowo', 1, 1, 1, 1, 1, 0, false);
+VALUES (2, 'Rada Gminy Małe Przykładowo', 'male-przykladowo.example', 1, 1, 0, 'Małe Przykładowo', 1, 1, 1, 1, 1, 0, false);
 INSERT INTO "RadaKadencjes" ("Id", "Rid", "Kod", "RokOd") VALUES (2, 2, 'k2024mpr', 2024);
 SELECT setval(pg_get_serial_sequence('"RadyMiejskies"', 'Id'), (SELECT max("Id") FROM "RadyMiejskies"));
 SELECT setval(pg_get_serial_sequence('"RadaKadencjes"', 'Id'), (SELECT max("Id") FROM "RadaKadencjes"));
@@ -31,6 +31,12 @@ INSERT INTO "LudzieWTypaches" ("Lid", "Tid")
 SELECT l."Id", t."Id" FROM "Ludzies" l, "LudzieTypies" t WHERE l."Email" = 'admin2@ralrero.local' AND t."Kid" = 2;
 
 SELECT aktualizuj_hasla_uzytkownikow();
+
+-- Mikrofon z kartą NFC administratora drugiej rady (użytkownicy dla integracji).
+INSERT INTO "MikrofonyRadies" ("Mikrofon", "Rid", "Pleft", "Ptop", "Kod", "Serial", "Seatid", "Devicename")
+VALUES (7, 2, 0, 0, 'm7', 'SN-0007', '7', 'Mikrofon 7');
+INSERT INTO "MikrofonyUzytkownicies" ("Mid", "Lid", "Nfc")
+SELECT m."Id", l."Id", '04A1B2C3' FROM "MikrofonyRadies" m, "Ludzies" l WHERE m."Rid" = 2 AND l."Email" = 'admin2@ralrero.local';
 
 -- Zadania kont (potwierdzenie adresu e-mail, odzyskanie hasła) i ich stany.
 INSERT INTO "UzytkownicyZadaniaTypies" ("Abbr") VALUES ('EMAIL_CHANGED'), ('PASSWORD_RECOVERY');

@@ -193,4 +193,110 @@ public class UsersTests : IClassFixture<HostFixture>
         var (response, _) = await _host.SignIn(login, "zresetowane12");
         Assert.False(string.IsNullOrEmpty(response.access_token));
     }
+
+    [Fact]
+    public async Task Council_administrators_licences_invitation_texts_public_info_and_integration_users_are_read_and_saved()
+    {
+        var (_, admin) = await _host.SignIn("admin2", "admin21234");
+
+        Assert.Contains(await Users(_host, users => users.GetClientAdministrators(admin)), administrator => administrator.Login == "admin2");
+        Assert.Equal((1, 0), (await Users(_host, users => users.GetAvailableLicenses(admin)), await Users(_host, users => users.GetAvailableAdminLicenses(admin))));
+
+        var header = Unique("Zaproszenie ");
+        await Users(_host, users => users.SetAdminUserInvitationData(admin, header, "Z poważaniem"));
+        Assert.Equal((header, "Z poważaniem"), await Users(_host, async users => { var data = await users.GetAdminUserInvitationData(admin); return (data.Header, data.Footer); }));
+
+        var info = (await Users(_host, users => users.GetUserPublicInfo(admin.Lid!.Value, admin)))!;
+        info.Club = "Klub Radnych Niezależnych";
+        info.Constituency = Unique("Okręg ");
+        info.Email = "biuro@male-przykladowo.example";
+        await Users(_host, users => users.AddOrUpdateUserPublicInfo(admin.Lid!.Value, info, admin));
+        Assert.Equal(info.Constituency, (await Users(_host, users => users.GetUserPublicInfo(admin.Lid!.Value, admin)))!.Constituency);
+        info.Email = "to nie jest adres";
+        await Assert.ThrowsAsync<FluentValidation.ValidationException>(() => Users(_host, users => users.AddOrUpdateUserPublicInfo(admin.Lid!.Value, info, admin)));
+
+        var integration = Assert.Single(await Users(_host, users => Task.FromResult(users.GetIntegrationUser(admin).ToList())));
+        Assert.Equal((admin.Lid!.Value, (int?)admin.Id, "04A1B2C3", (int?)7), (integration.PersonId, integration.UserId, integration.NfcCode, integration.Microphone!.Id));
+    }
+
+    [Fact]
+    public async Task Account_warnings_reminders_and_mail_settings_follow_the_account()
+    {
+        var (lid, login) = await NewAccount(_host, Unique("ostrzezenia") + "@ralrero.local", "haslo1234");
+        var (_, user) = await _host.SignIn(login, "haslo1234");
+        using (var scope = _host.Request())
+        {
+            var context = scope.ServiceProvider.GetRequiredService<ralreroContext>();
+            (await context.Uzytkownicies.SingleAsync(account => account.Id == user.Id)).LpassReset = DateTime.Now.AddDays(-200);
+            await context.SaveChangesAsync();
+        }
+        async Task<List<UserAccountErrorType?>> Warnings()
+        {
+            using var scope = _host.Request();
+            return (await scope.ServiceProvider.GetRequiredService<IAccountService>().GetAccountErrors(lid, user.Id)).Select(error => error.ErrorType).ToList();
+        }
+
+        Assert.Equal(new UserAccountErrorType?[] { UserAccountErrorType.NoEmailConfirmed, UserAccountErrorType.OldPassword }, await Warnings());
+        await Users(_host, users => users.RemindChangePasswordLater(user));
+        Assert.Equal(new UserAccountErrorType?[] { UserAccountErrorType.NoEmailConfirmed }, await Warnings());
+
+        async Task<T> Settings<T>(Func<IUserSettingsService, Task<T>> job)
+        {
+            using var scope = _host.Request();
+            return await job(scope.ServiceProvider.GetRequiredService<IUserSettingsService>());
+        }
+        async Task<(string?, string?)> Read() => await Settings(async settings => { var read = await settings.GetUserSettings(user.Kid!.Value, user.Id); return (read.UserReplyToEmail, read.UserEmailSenderName); });
+
+        await Assert.ThrowsAsync<NotFoundException>(() => Settings(async settings => { await settings.UpdateUserAccountEmailSettings(new UserEmailAccountSettingsDTO { UserReplyToEmail = "zły adres", UserEmailSenderName = "Biuro" }, user); return 0; }));
+        await Settings(async settings => { await settings.UpdateUserAccountEmailSettings(new UserEmailAccountSettingsDTO { UserReplyToEmail = "biuro@ralrero.local", UserEmailSenderName = "Biuro Rady" }, user); return 0; });
+        Assert.Equal(("biuro@ralrero.local", "Biuro Rady"), await Read());
+        var saved = await Settings(settings => settings.SaveAllUserSettings(new UserSettingsDTO { UserReplyToEmail = "sekretariat@ralrero.local", UserEmailSenderName = "Sekretariat" }, user));
+        Assert.Equal(("sekretariat@ralrero.local", "Sekretariat"), (saved.UserReplyToEmail, saved.UserEmailSenderName));
+        Assert.Equal(("sekretariat@ralrero.local", "Sekretariat"), await Read());
+    }
+
+    [Fact]
+    public async Task Temporary_guest_joins_the_guest_group_and_is_removed()
+    {
+        var lastName = Unique("Gość");
+        using (var scope = _host.Request())
+        {
+            await scope.ServiceProvider.GetRequiredService<IUserService>().AddTemporaryUser("Halina " + lastName, "Prezes spółki miejskiej", 1);
+        }
+        using (var scope = _host.Request())
+        {
+            var context = scope.ServiceProvider.GetRequiredService<ralreroContext>();
+            var guest = await context.Ludzies.AsNoTracking().SingleAsync(person => person.Nazwisko == lastName);
+            Assert.Equal(("Halina", "Prezes spółki miejskiej", true), (guest.Imie, guest.Nazwa, guest.Utemp));
+            Assert.True(await context.LudzieTypies.AnyAsync(group => group.Gtemp && group.Kid == 1 && Groups(scope, guest.Id).Contains(group.Id)));
+
+            await scope.ServiceProvider.GetRequiredService<IUserService>().RemoveRemporaryUser(guest.Id, 1);
+            Assert.Empty(Groups(scope, guest.Id));
+        }
+    }
+
+    [Fact]
+    public async Task Several_persons_are_added_at_once_and_a_group_is_blocked_for_an_account()
+    {
+        var (_, admin) = await _host.SignIn("admin", "admin1234");
+        var withAccount = Unique("Zbiorowy");
+        var email = withAccount.ToLower() + "@ralrero.local";
+        var persons = new List<AddMultiplePersonsDTO>
+        {
+            new() { Name = "Adam", Surname = withAccount, Email = email, Phonenumber = "600-100-200", Groups = new List<int> { 1, 2 }, IsUser = true },
+            new() { Name = "Beata", Surname = Unique("Zbiorowa"), Groups = new List<int> { 2 }, IsUser = false }
+        };
+
+        await Assert.ThrowsAsync<NotFoundException>(() => Users(_host, users => users.AddMultiplePersons(new List<AddMultiplePersonsDTO> { new() { Name = "Bez", Surname = "Adresu", Groups = new List<int> { 1 }, IsUser = true } }, admin)));
+        await Users(_host, users => users.AddMultiplePersons(persons, admin));
+        var found = Assert.Single(await Users(_host, users => users.CheckContactExist(new PeopleFormDTO { first_name = "adam", last_name = withAccount }, admin)));
+        Assert.Empty(await Users(_host, users => users.CheckContactExist(new PeopleFormDTO { first_name = "Beata", last_name = persons[1].Surname }, admin)));
+
+        var (lid, _) = await NewAccount(_host, Unique("grupy") + "@ralrero.local", "haslo1234");
+        await Users(_host, users => users.AddOrEditUserGroupsPermission(lid, new List<PermissionsToUpdateDTO> { new() { Id = 2, Value = false }, new() { Id = 1, Value = true } }, admin));
+        var groups = (await Users(_host, users => users.GetUseeToEdit(lid, admin))).GroupsPermission!;
+        Assert.Equal((true, false), (groups.Single(group => group.Id == 1).Value, groups.Single(group => group.Id == 2).Value));
+        using var scope = _host.Request();
+        Assert.Equal("600100200", (await scope.ServiceProvider.GetRequiredService<ralreroContext>().Ludzies.SingleAsync(person => person.Id == found.id)).Telefon);
+    }
 }
