@@ -13,9 +13,9 @@ using ralrero.data.Services.Interfaces;
 namespace ralrero.host
 {
     /// <summary>
-    /// DiscussionService hosta: zadania dyskusji jak w DiscussionService, a po zmianie mówcy albo listy
-    /// zgłoszeń powiadomienie grupy sesji w IntegrationHub (UserStartSpeech, UserEndSpeech,
-    /// VoiceRequestListChanged).
+    /// DiscussionService hosta: zadania dyskusji jak w DiscussionService, a po nich powiadomienie grupy
+    /// sesji w IntegrationHub: UserStartSpeech / UserEndSpeech, gdy zmienił się mówca, i zawsze
+    /// VoiceRequestListChanged z bieżącą listą zgłoszeń.
     /// </summary>
     public class IntegrationDiscussionService : IDiscussionService
     {
@@ -33,14 +33,14 @@ namespace ralrero.host
         public async Task<DiscussEndDTO> GiveUserSpeech(int currentUser, int requestUserId, int discussionId, int sessionId)
         {
             var result = await _discussion.GiveUserSpeech(currentUser, requestUserId, discussionId, sessionId);
-            await Notify(item => item.Id == discussionId, "UserStartSpeech");
+            await Notify(item => item.Id == discussionId, result.Status == DiscussAskStatus.GiveVoiceFromRequestList ? "UserStartSpeech" : null);
             return result;
         }
 
         public async Task<DiscussEndDTO> GiveUserSpeechFromGuestList(int currentUser, int requestUserId, int cadenceId)
         {
             var result = await _discussion.GiveUserSpeechFromGuestList(currentUser, requestUserId, cadenceId);
-            await Notify(item => item.Uid == requestUserId, "UserStartSpeech");
+            await Notify(item => item.Uid == requestUserId, result.Status == DiscussAskStatus.GiveVoiceFromGuestList ? "UserStartSpeech" : null);
             return result;
         }
 
@@ -50,7 +50,7 @@ namespace ralrero.host
             var discussion = await Discussion(item => item.Id == discussionId);
             var speaker = discussion == null ? null : await _discussion.GetActiveSpeechUser(discussion.Value.CadenceId);
             var result = await _discussion.EndUserSpeech(currentUserId, requestUserId, discussionId);
-            await Notify(item => item.Id == discussionId, "UserEndSpeech", speaker);
+            await Notify(item => item.Id == discussionId, result.Status == DiscussAskStatus.EndUserSpeech ? "UserEndSpeech" : null, speaker);
             return result;
         }
 
