@@ -307,7 +307,7 @@ LANGUAGE sql STABLE AS $$
 $$;
 
 -- #17: lista widziana przez użytkownika (jego kadencja, sesja prowadzona teraz).
-CREATE FUNCTION get_dyskusja_pytania_glosy(p_uid integer, p_typ integer, p_uzytkownik text)
+CREATE FUNCTION get_dyskusja_pytania_glosy(p_uid integer, p_typ integer, p_osoba integer)
 RETURNS SETOF ralrero_dyskusja_wiersz
 LANGUAGE sql STABLE AS $$
     SELECT * FROM ralrero_lista_dyskusji(ralrero_aktywna_sesja((SELECT u.kid FROM uzytkownicy u WHERE u.id = p_uid)), p_typ)
@@ -405,13 +405,14 @@ BEGIN
 END
 $$;
 
--- #15: dodatkowe sekundy dla mówiącego: początek wypowiedzi przesuwa się o p_czas.
+-- #15: dodatkowe sekundy dla mówiącego (wypowiedź p_did, a bez niej trwająca wypowiedź osoby p_guid):
+-- początek wypowiedzi przesuwa się o p_czas.
 CREATE FUNCTION dyskusja_dodaj_czas(p_czas integer, p_uid integer, p_guid integer, p_did integer)
 RETURNS TABLE(wynik text)
 LANGUAGE sql AS $$
     WITH z AS (
         UPDATE "DyskusjaGlosies" d SET "Start" = d."Start" + make_interval(secs => p_czas)
-         WHERE d."Id" = p_did AND d."Aktywny" AND d."Start" IS NOT NULL AND d."Koniec" IS NULL
+         WHERE (d."Id" = p_did OR (p_did = 0 AND d."Uid" = p_guid)) AND d."Aktywny" AND d."Start" IS NOT NULL AND d."Koniec" IS NULL
         RETURNING d."Id")
     SELECT CASE WHEN EXISTS (SELECT 1 FROM z) THEN 'ok' ELSE 'brak wypowiedzi' END::text
 $$;

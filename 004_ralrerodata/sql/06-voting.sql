@@ -16,3 +16,14 @@ BEGIN
 END
 $$;
 CREATE OR REPLACE TRIGGER glosowania_odpowiedzi_kod BEFORE INSERT ON "GlosowaniaOdpowiedzis" FOR EACH ROW EXECUTE FUNCTION ralrero_kod_odpowiedzi();
+
+-- Tryby dyskusji (nazwy jak w DiscussionMappingExtensions) i domyślny profil dyskusji rady
+-- z czasami wypowiedzi w sekundach.
+INSERT INTO "DyskusjaTypies" ("Id", "Nazwa") VALUES
+    (1, 'Brak trybu'), (2, 'Proszę o głos'), (3, 'Ad Vocem'), (4, 'Wniosek formalny');
+SELECT setval(pg_get_serial_sequence('"DyskusjaTypies"', 'Id'), (SELECT max("Id") FROM "DyskusjaTypies"));
+INSERT INTO "DyskusjaProfiles" ("Id", "Nazwa", "Rid", "Domyslny", "Kid", "Usuniety")
+VALUES (1, 'Profil domyślny', 1, true, 1, false);
+SELECT setval(pg_get_serial_sequence('"DyskusjaProfiles"', 'Id'), (SELECT max("Id") FROM "DyskusjaProfiles"));
+INSERT INTO "DyskusjaTrybies" ("ProfileId", "IsBlock", "Wypowiedz1", "Wypowiedz2", "Wypowiedz3", "WypowiedzKolejna", "Typ", "Wylacz", "Gong")
+VALUES (1, false, 300, 180, 60, 60, 2, false, true), (1, false, 60, 60, 60, 60, 3, false, true), (1, false, 120, 60, 60, 60, 4, true, true);

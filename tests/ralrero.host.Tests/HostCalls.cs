@@ -1,5 +1,8 @@
 using Microsoft.Extensions.DependencyInjection;
 
+// Testy dzielą jedną bazę, a kadencja ma jedną sesję prowadzoną (AktywneSesje): jeden test naraz.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
 namespace ralrero.host.Tests;
 
 /// <summary>One service call in a request of its own, as the web host makes each call.</summary>

@@ -290,7 +290,7 @@ namespace ralrero.data.Services
             bool isDicentis = council.Dicentis;
 
             return _ralreRoRepository.GetDiscussionQuestionsVoices
-                .ExecuteStoredProcedure("get_dyskusja_pytania_glosy", currentUser.Id, type, currentUser)
+                .ExecuteStoredProcedure("get_dyskusja_pytania_glosy", currentUser.Id, type, currentUser.Lid)
                 .AsNoTracking()
                 .AsEnumerable()
                 .Select((item) => item.ToDiscussionDTO(isDicentis));
