@@ -13,7 +13,6 @@ namespace ralrero.stubs.SqlServer
         private static readonly Regex ExecCall = new Regex(@"^\s*exec\s+([\w\.]+)\s*(.*?)\s*;?\s*$", RegexOptions.IgnoreCase | RegexOptions.Singleline);
         private readonly DbCommand _inner;
         private readonly TSqlParameterCollection _parameters;
-        private bool _procedure;
 
         public TSqlExecCommand(DbCommand inner)
         {
@@ -31,11 +30,7 @@ namespace ralrero.stubs.SqlServer
         public override string CommandText
         {
             get => _inner.CommandText;
-            set
-            {
-                _procedure = value is not null && ExecCall.IsMatch(value);
-                _inner.CommandText = value is null ? value : Translate(value);
-            }
+            set => _inner.CommandText = value is null ? value : Translate(value);
         }
 
         public override int CommandTimeout { get => _inner.CommandTimeout; set => _inner.CommandTimeout = value; }
@@ -50,40 +45,10 @@ namespace ralrero.stubs.SqlServer
         public override void Prepare() => _inner.Prepare();
         public override int ExecuteNonQuery() => _inner.ExecuteNonQuery();
         public override object? ExecuteScalar() => _inner.ExecuteScalar();
-        protected override DbDataReader ExecuteDbDataReader(CommandBehavior behavior) => Buffer(_inner.ExecuteReader(behavior));
+        protected override DbDataReader ExecuteDbDataReader(CommandBehavior behavior) => _inner.ExecuteReader(behavior);
         public override Task<int> ExecuteNonQueryAsync(CancellationToken cancellationToken) => _inner.ExecuteNonQueryAsync(cancellationToken);
         public override Task<object?> ExecuteScalarAsync(CancellationToken cancellationToken) => _inner.ExecuteScalarAsync(cancellationToken);
-        protected override async Task<DbDataReader> ExecuteDbDataReaderAsync(CommandBehavior behavior, CancellationToken cancellationToken) => Buffer(await _inner.ExecuteReaderAsync(behavior, cancellationToken));
-
-        /// <summary>
-        /// SQL Server (MARS) lets a procedure's rows be read while another command runs on the same
-        /// connection; PostgreSQL does not, so the rows of an exec call are read at once.
-        /// </summary>
-        private DbDataReader Buffer(DbDataReader reader)
-        {
-            if (!_procedure)
-            {
-                return reader;
-            }
-
-            using (reader)
-            {
-                var table = new DataTable();
-                for (var i = 0; i < reader.FieldCount; i++)
-                {
-                    table.Columns.Add(reader.GetName(i), reader.GetFieldType(i));
-                }
-
-                var values = new object[reader.FieldCount];
-                while (reader.Read())
-                {
-                    reader.GetValues(values);
-                    table.Rows.Add(values);
-                }
-
-                return table.CreateDataReader();
-            }
-        }
+        protected override Task<DbDataReader> ExecuteDbDataReaderAsync(CommandBehavior behavior, CancellationToken cancellationToken) => _inner.ExecuteReaderAsync(behavior, cancellationToken);
         protected override DbParameter CreateDbParameter() => _inner.CreateParameter();
 
         protected override void Dispose(bool disposing)

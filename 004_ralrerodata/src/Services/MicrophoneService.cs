@@ -27,7 +27,9 @@ internal class MicrophoneService : BaseService, IMicrophoneService
         {
             // A missing Kid throws here, before any stored procedure runs, and is logged and
             // rethrown by the catch below.
-            var usersMics = _ralreRoRepository.ApiGetMicsUsers.ExecuteStoredProcedure("api_get_mics_users", currentUser.Kid ?? throw new ArgumentNullException("Brak KID")).AsEnumerable();
+            // Read at once: PostgreSQL, unlike SQL Server with MARS, runs no second procedure while
+            // the rows of the first are still being read.
+            var usersMics = _ralreRoRepository.ApiGetMicsUsers.ExecuteStoredProcedure("api_get_mics_users", currentUser.Kid ?? throw new ArgumentNullException("Brak KID")).ToList();
             var mics = _ralreRoRepository.ApiGetMics.ExecuteStoredProcedure("api_get_mics", currentUser.Kid ?? throw new ArgumentNullException("Brak KID"));
 
 
