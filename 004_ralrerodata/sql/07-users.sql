@@ -55,3 +55,17 @@ END
 $$;
 CREATE TRIGGER uzytkownicy_npass BEFORE INSERT OR UPDATE OF npass ON uzytkownicy
     FOR EACH ROW WHEN (coalesce(NEW.npass, '') <> '') EXECUTE FUNCTION ralrero_nowe_haslo();
+
+-- Rodzaje zgłoszeń błędów.
+INSERT INTO "ReportBugTypes" ("Nazwa") VALUES ('Błąd w działaniu'), ('Propozycja zmiany'), ('Pytanie');
+
+-- Każde udane logowanie (zaloguj_new zapisuje jego czas w ostatnie_logowanie) trafia do historii logowań.
+CREATE FUNCTION ralrero_zapisz_logowanie() RETURNS trigger
+LANGUAGE plpgsql AS $$
+BEGIN
+    INSERT INTO "Logowania" ("Uid", "Czas", "Ip") VALUES (NEW.id, NEW.ostatnie_logowanie, coalesce(NEW.ip, ''));
+    RETURN NEW;
+END
+$$;
+CREATE TRIGGER uzytkownicy_logowanie AFTER UPDATE OF ostatnie_logowanie ON uzytkownicy
+    FOR EACH ROW WHEN (NEW.ostatnie_logowanie IS DISTINCT FROM OLD.ostatnie_logowanie) EXECUTE FUNCTION ralrero_zapisz_logowanie();
