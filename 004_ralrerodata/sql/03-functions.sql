@@ -552,8 +552,8 @@ $$;
 
 -- ===== Obecność =====
 
--- Obecność osoby na sesji z zapisów w czasie: obecny na końcu, wyjście (był i wyszedł),
--- spóźnienie (najpierw nieobecny, potem obecny).
+-- Obecność osoby na sesji z zapisów w czasie (Obecnoscs i dziennik zmian ObecnoscCzas, w nim Rid
+-- to osoba): obecny na końcu, wyjście (był i wyszedł), spóźnienie (najpierw nieobecny, potem obecny).
 CREATE FUNCTION ralrero_obecnosc_raport(p_kid integer, p_od integer, p_do integer, p_osoby integer[])
 RETURNS TABLE(id integer, imie text, nazwisko text, no integer, o integer, wyjscie integer, spoznienie integer)
 LANGUAGE sql STABLE AS $$
@@ -561,11 +561,15 @@ LANGUAGE sql STABLE AS $$
         SELECT s."Id" FROM "Sesjes" s
          WHERE s."Kid" = p_kid AND coalesce(s."Aktywny", false) AND NOT s."Szablon"
            AND s."Czas" >= current_date + p_od AND s."Czas" < current_date + p_do + 1),
+    zapisy AS (
+        SELECT b."Sid", b."Lid", b."Obecny", b."Czas", b."Id" FROM "Obecnoscs" b
+        UNION ALL
+        SELECT c."Sid", c."Rid", c."Obecnosc" = 1, c."Czas", c."Id" FROM "ObecnoscCzas" c),
     stan AS (
         SELECT s."Id" AS sid, l."Id" AS lid,
-               (SELECT b."Obecny" FROM "Obecnoscs" b WHERE b."Sid" = s."Id" AND b."Lid" = l."Id" ORDER BY b."Czas" DESC, b."Id" DESC LIMIT 1) AS koniec,
-               (SELECT b."Obecny" FROM "Obecnoscs" b WHERE b."Sid" = s."Id" AND b."Lid" = l."Id" ORDER BY b."Czas", b."Id" LIMIT 1) AS poczatek,
-               EXISTS (SELECT 1 FROM "Obecnoscs" b WHERE b."Sid" = s."Id" AND b."Lid" = l."Id" AND b."Obecny") AS byl
+               (SELECT b."Obecny" FROM zapisy b WHERE b."Sid" = s."Id" AND b."Lid" = l."Id" ORDER BY b."Czas" DESC, b."Id" DESC LIMIT 1) AS koniec,
+               (SELECT b."Obecny" FROM zapisy b WHERE b."Sid" = s."Id" AND b."Lid" = l."Id" ORDER BY b."Czas", b."Id" LIMIT 1) AS poczatek,
+               EXISTS (SELECT 1 FROM zapisy b WHERE b."Sid" = s."Id" AND b."Lid" = l."Id" AND b."Obecny") AS byl
           FROM sesje s, "Ludzies" l WHERE l."Id" = ANY (p_osoby))
     SELECT l."Id", l."Imie", l."Nazwisko",
            count(*) FILTER (WHERE NOT coalesce(st.byl, false))::integer,

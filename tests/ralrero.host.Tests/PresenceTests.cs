@@ -1,0 +1,68 @@
+using ralrero.data.DTOs.GlobalDTO;
+using ralrero.data.DTOs.ToolsDTO;
+using ralrero.data.Services.Interfaces;
+
+namespace ralrero.host.Tests;
+
+public class PresenceTests : IClassFixture<HostFixture>
+{
+    private readonly HostFixture _host;
+
+    public PresenceTests(HostFixture host) => _host = host;
+
+    [Fact]
+    public async Task Presence_is_saved_set_and_removed_kept_in_time_and_counted_in_the_attendance_report()
+    {
+        var (_, user) = await _host.SignIn("admin", "admin1234");
+        var day = DateTime.Today.AddDays(45);
+        var sid = await SessionData.NewSession(_host, user, "Sesja z listą obecności", days: 45);
+
+        await _host.Call<IPresenceService>(async presence =>
+        {
+            Assert.Equal(new[] { 2, 3, 4 }, (await presence.GetUserIdThatMayFormQuorum(sid)).Order());
+            var saved = await presence.SavePresences(sid, new[] { new PresenceItemDTO { Id = 2, IsPresence = true }, new PresenceItemDTO { Id = 3, IsPresence = true }, new PresenceItemDTO { Id = 4, IsPresence = false } }, user);
+            Assert.Equal(new[] { 2, 3 }, saved.Where(person => person.IsPresence).Select(person => person.Id));
+        });
+        // Maria Nowak (3) wychodzi, Piotr Wiśniewski (4) przychodzi później.
+        await _host.Call<IPresenceService>(async presence =>
+        {
+            await presence.DeleteUserPresence(user, sid, 3);
+            await presence.SetUserPresence(user, sid, 4);
+        });
+
+        await _host.Call<IPresenceService>(async presence =>
+        {
+            Assert.Equal(new[] { 2, 4 }, (await presence.GetPresencesForSessionProtocol(sid, user)).Where(person => person.IsPresence).Select(person => person.Id));
+            Assert.Equal(new int?[] { 3 }, await presence.GetSessionUserAbsenceUidsList(sid));
+            var changes = (await presence.GetPresenceListByTime(user, sid)).SelectMany(group => group).Where(change => change.Lid == 3);
+            Assert.Equal(new[] { true, false }, changes.OrderBy(change => change.Id).Select(change => change.IsPresence));
+        });
+
+        var (council, report) = await _host.Call<IToolsService, (string, IEnumerable<UserPresenceDTO>)>(async tools =>
+        {
+            var (rada, data) = await tools.GetUsersPresence(1, 1, new GetPresenceDTO { DateFrom = day, DateTo = day, GroupId = 1 });
+            return (rada, data.ToList());
+        });
+        Assert.Equal("Rada Miejska w Przykładowie", council);
+        Assert.Equal(new[] { ("Kowalski", 1, 0, 0), ("Nowak", 1, 1, 0), ("Wiśniewski", 1, 0, 1) },
+            report.Where(row => row.LastName is "Kowalski" or "Nowak" or "Wiśniewski").Select(row => (row.LastName!, row.Presence, row.Exit, row.Late)).OrderBy(row => row.Item1));
+    }
+
+    [Fact]
+    public async Task Quorum_is_enabled_and_disabled_and_the_partial_result_lists_the_members()
+    {
+        var (_, user) = await _host.SignIn("admin", "admin1234");
+        var sid = await SessionData.NewSession(_host, user, "Sesja z kworum");
+        await _host.Call<IPresenceService>(async presence =>
+        {
+            await presence.EnableQourum(1, 1, sid);
+            await presence.EnableQourum(1, 1, sid);
+            Assert.True(await presence.IsQourumIsActive(1, 1, sid));
+            var partial = await presence.GetPartialPresenceResult(user, sid);
+            Assert.Equal(new[] { "Kowalski", "Nowak", "Wiśniewski" }, partial.Select(person => person.Surname));
+            Assert.DoesNotContain(partial, person => person.IsPresence);
+            await presence.DisableQourum(1, 1, sid);
+            Assert.False(await presence.IsQourumIsActive(1, 1, sid));
+        });
+    }
+}
