@@ -31,7 +31,7 @@ Partial Public Class Form1
         Else
             My.Settings.tryb_niewidzacy = True
             TrybDlaNiedowidzącychToolStripMenuItem.Checked = True
-            tryb_niewidzacy = False
+            tryb_niewidzacy = True
         End If
     End Sub
 
