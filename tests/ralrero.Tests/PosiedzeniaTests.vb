@@ -352,7 +352,7 @@ Public Class PosiedzeniaTests
     ''' Adres, który akcja otworzyła w przeglądarce systemowej (xdg-open zastąpiony skryptem, który
     ''' zapisuje adres).
     ''' </summary>
-    Private Shared Function W_przegladarce(akcja As Action) As String
+    Friend Shared Function W_przegladarce(akcja As Action) As String
         Dim bin As String = Path.Combine(Path.GetTempPath(), "ralrero-xdg-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(bin)
         Dim log As String = Path.Combine(bin, "adresy")
