@@ -69,3 +69,10 @@ END
 $$;
 CREATE TRIGGER uzytkownicy_logowanie AFTER UPDATE OF ostatnie_logowanie ON uzytkownicy
     FOR EACH ROW WHEN (NEW.ostatnie_logowanie IS DISTINCT FROM OLD.ostatnie_logowanie) EXECUTE FUNCTION ralrero_zapisz_logowanie();
+
+-- Kredyty SMS drugiej rady i jedna wysłana wiadomość e-mail w jej dzienniku (Emaile zapisuje
+-- wysyłka poczty z kolejki EmailTemp).
+INSERT INTO "Transakcjes" ("Rid", "Kredyty") VALUES (2, 20);
+INSERT INTO "Emailes" ("Lid", "Email", "Uid", "Czas", "Tytul", "Tresc")
+SELECT l."Id", l."Email", l."Id", LOCALTIMESTAMP, 'Porządek obrad sesji', 'W załączeniu porządek obrad najbliższej sesji.'
+  FROM "Ludzies" l WHERE l."Email" = 'admin2@ralrero.local';

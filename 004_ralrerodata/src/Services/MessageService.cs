@@ -828,14 +828,14 @@ namespace ralrero.data.Services
                     var basePath = _configuration.GetValue<string>("MediaPath");
 
                     var tempFolder = "tempEmails";
-                    basePath += tempFolder;
+                    basePath = Path.Combine(basePath, tempFolder);
 
                     if (!Directory.Exists(basePath))
                     {
                         Directory.CreateDirectory(basePath);
                     }
 
-                    var randomName = "\\" + new string(Guid.NewGuid().ToString().Replace("-", "").Take(10).ToArray());
+                    var randomName = Path.DirectorySeparatorChar + new string(Guid.NewGuid().ToString().Replace("-", "").Take(10).ToArray());
                     if (!Directory.Exists(basePath + randomName))
                     {
                         Directory.CreateDirectory(basePath + randomName);
