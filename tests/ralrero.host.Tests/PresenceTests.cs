@@ -14,8 +14,10 @@ public class PresenceTests : IClassFixture<HostFixture>
     public async Task Presence_is_saved_set_and_removed_kept_in_time_and_counted_in_the_attendance_report()
     {
         var (_, user) = await _host.SignIn("admin", "admin1234");
-        var day = DateTime.Today.AddDays(45);
         var sid = await SessionData.NewSession(_host, user, "Sesja z listą obecności", days: 45);
+        // Raport liczy wszystkie sesje tego dnia, także z wcześniejszych przebiegów: liczy się przyrost.
+        var (council, before) = await Report(DateTime.Today.AddDays(45));
+        Assert.Equal("Rada Miejska w Przykładowie", council);
 
         await _host.Call<IPresenceService>(async presence =>
         {
@@ -38,15 +40,17 @@ public class PresenceTests : IClassFixture<HostFixture>
             Assert.Equal(new[] { true, false }, changes.OrderBy(change => change.Id).Select(change => change.IsPresence));
         });
 
-        var (council, report) = await _host.Call<IToolsService, (string, IEnumerable<UserPresenceDTO>)>(async tools =>
-        {
-            var (rada, data) = await tools.GetUsersPresence(1, 1, new GetPresenceDTO { DateFrom = day, DateTo = day, GroupId = 1 });
-            return (rada, data.ToList());
-        });
-        Assert.Equal("Rada Miejska w Przykładowie", council);
-        Assert.Equal(new[] { ("Kowalski", 1, 0, 0), ("Nowak", 1, 1, 0), ("Wiśniewski", 1, 0, 1) },
-            report.Where(row => row.LastName is "Kowalski" or "Nowak" or "Wiśniewski").Select(row => (row.LastName!, row.Presence, row.Exit, row.Late)).OrderBy(row => row.Item1));
+        var (_, after) = await Report(DateTime.Today.AddDays(45));
+        Assert.Equal(new[] { (1, 0, 0), (1, 1, 0), (1, 0, 1) }, new[] { "Kowalski", "Nowak", "Wiśniewski" }.Select(name =>
+            (after[name].Presence - before[name].Presence, after[name].Exit - before[name].Exit, after[name].Late - before[name].Late)));
     }
+
+    private Task<(string, Dictionary<string, UserPresenceDTO>)> Report(DateTime day) =>
+        _host.Call<IToolsService, (string, Dictionary<string, UserPresenceDTO>)>(async tools =>
+        {
+            var (council, rows) = await tools.GetUsersPresence(1, 1, new GetPresenceDTO { DateFrom = day, DateTo = day, GroupId = 1 });
+            return (council, rows.Where(row => row.LastName is "Kowalski" or "Nowak" or "Wiśniewski").ToDictionary(row => row.LastName!));
+        });
 
     [Fact]
     public async Task Quorum_is_enabled_and_disabled_and_the_partial_result_lists_the_members()
