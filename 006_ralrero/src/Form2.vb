@@ -56,7 +56,11 @@ Public Class Form2
         er.hwnd = Me.Handle
         ' Stop flasher.
         er.dwFlags = FLASHW_STOP
-        FlashWindowEx(er)
+        Try
+            FlashWindowEx(er)
+        Catch ex As EntryPointNotFoundException
+            ' poza Windows nie ma user32.dll: okno nie miga, więc nie ma czego zatrzymywać
+        End Try
     End Sub
 
     Private Sub resetuj()
@@ -97,6 +101,38 @@ Public Class Form2
 
     Private Sub zamknij_click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem3.Click
         Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Wysyła wiadomość do rozmówcy (kontakt = jego numer) i dopisuje ją do rozmowy.
+    ''' </summary>
+    Private Sub send_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles send.Click
+        If message.Text.Trim() = "" Then Exit Sub
+        If getURL("/v7/komunikator_wyslij.asp", "do=" & kontakt & "&tresc=" & Web.HttpUtility.UrlEncode(message.Text)) = "ok" Then
+            dopisz(uzytkownik, message.Text)
+            message.Text = ""
+        Else
+            MsgBox("Nie udało się wysłać wiadomości.", MsgBoxStyle.Critical, "Błąd")
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Enter wysyła wiadomość, Shift+Enter przechodzi do nowego wiersza.
+    ''' </summary>
+    Private Sub message_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles message.KeyDown
+        If e.KeyCode = Keys.Enter And Not e.Shift Then
+            e.SuppressKeyPress = True
+            send.PerformClick()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Dopisuje wypowiedź (kto, godzina, treść) na końcu rozmowy i przewija do niej.
+    ''' </summary>
+    Public Sub dopisz(ByVal kto As String, ByVal tresc As String)
+        If Not history.Document Is Nothing Then
+            history.Document.Write("<div id='p'><span id='u'>" & Web.HttpUtility.HtmlEncode(kto) & "</span><span id='d'>" & Now.ToString("HH:mm") & "</span><br>" & Replace(Web.HttpUtility.HtmlEncode(tresc), vbCrLf, "<br>") & "</div><script language='javascript'>r()</script>")
+        End If
     End Sub
 
  End Class

@@ -240,6 +240,53 @@ Public Class email
 
     End Sub
 
+    ''' <summary>
+    ''' Wysyła wiadomość do adresatów, którzy mają adres e-mail, przez serwer SMTP z ustawień
+    ''' programu (smtp_server, smtp_port, smtp_login, smtp_haslo; nadawca smtp_email, odpowiedzi na
+    ''' smtp_reply) - jedna wiadomość (mail) na adresata.
+    ''' </summary>
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        If tytul.Text = "" Or rtb.Text = "" Then
+            MsgBox("Wpisz tytuł i treść wiadomości.", MsgBoxStyle.Critical, "Błąd")
+            Exit Sub
+        End If
+        Dim wiadomosci As New List(Of mail)
+        For Each lid As String In Split(adresaci_id, ",")
+            For Each kontakt As kontakt2 In kontakty.tkontakty
+                If CStr(kontakt.kid) = lid And kontakt.kemail <> "" Then
+                    wiadomosci.Add(New mail With {.lid = lid, .email = kontakt.kemail, .imie = kontakt.kimie, .nazwisko = kontakt.knazwisko, .temat = tytul.Text, .tresc = rtb.Text})
+                    Exit For
+                End If
+            Next
+        Next
+        If wiadomosci.Count = 0 Then
+            MsgBox("Wybrani adresaci nie mają adresów e-mail.", MsgBoxStyle.Critical, "Błąd")
+            Exit Sub
+        End If
+        If MessageBox.Show("Czy na pewno chcesz wysłać wiadomość?" & vbCr & vbCr & "Liczba adresatów: " & wiadomosci.Count, "Wysyłanie wiadomości e-mail", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> Windows.Forms.DialogResult.Yes Then Exit Sub
+        Try
+            Using klient As New Net.Mail.SmtpClient(My.Settings.smtp_server, CInt(My.Settings.smtp_port))
+                klient.Credentials = New Net.NetworkCredential(My.Settings.smtp_login, My.Settings.smtp_haslo)
+                For Each m As mail In wiadomosci
+                    Using wiadomosc As New Net.Mail.MailMessage(New Net.Mail.MailAddress(My.Settings.smtp_email, rada), New Net.Mail.MailAddress(m.email, m.Name))
+                        wiadomosc.Subject = m.temat
+                        wiadomosc.SubjectEncoding = System.Text.Encoding.UTF8
+                        wiadomosc.Body = m.tresc
+                        wiadomosc.BodyEncoding = System.Text.Encoding.UTF8
+                        If My.Settings.smtp_reply <> "" Then wiadomosc.ReplyToList.Add(My.Settings.smtp_reply)
+                        klient.Send(wiadomosc)
+                    End Using
+                Next
+            End Using
+        Catch ex As Net.Mail.SmtpException
+            MsgBox("Wystąpił błąd podczas wysyłania wiadomości." & vbCr & ex.Message, MsgBoxStyle.Critical, "Błąd")
+            Exit Sub
+        End Try
+        zmiana = False
+        MsgBox("Wiadomość została wysłana pomyślnie", MsgBoxStyle.Information, "Sukces")
+        Me.Close()
+    End Sub
+
     Private Sub tytul_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tytul.TextChanged
         zmiana = True
     End Sub

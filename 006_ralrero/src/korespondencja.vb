@@ -78,7 +78,7 @@ Public Class korespondencja
         ' The page size matches the chosen envelope in millimetres, e.g. DL gives --page-height
         ' 110mm --page-width 220mm. The same size goes to the server as sz and wys, and w=1&k=1
         ' puts one address on each page.
-        Dim parametry As String = "--page-height " & wys & "mm --page-width " & szer & "mm -T 0mm -B 0mm -L 0mm -R 0mm http://" & api_url & "/etykiety.asp?v=" & wersja_aplikacji & "&sz=" & szer & "&wys=" & wys & "&ukod=" & ukod & "&kop=1&kid=" & kadencja & "&uid=" & uid & "&w=1&k=1&typ=" & Typ & "&lidy=" & adresaci_id & " """ & druk & """"
+        Dim parametry As String = "--page-height " & wys & "mm --page-width " & szer & "mm -T 0mm -B 0mm -L 0mm -R 0mm " & api_url & "/etykiety.asp?v=" & wersja_aplikacji & "&sz=" & szer & "&wys=" & wys & "&ukod=" & ukod & "&kop=1&kid=" & kadencja & "&uid=" & uid & "&w=1&k=1&typ=" & Typ & "&lidy=" & adresaci_id & " """ & druk & """"
         ps.Arguments = parametry
         ps.WindowStyle = ProcessWindowStyle.Hidden
         ps.UseShellExecute = True
@@ -113,7 +113,7 @@ Public Class korespondencja
         Dim ps As New ProcessStartInfo With {.FileName = Application.StartupPath & "\wkhtmltopdf.exe", .CreateNoWindow = True}
         ' Labels print on A4 (210x297mm) as a grid of k columns by w rows from the text boxes; the
         ' defaults of 3 by 7 give 21 labels per sheet.
-        Dim parametry As String = "--page-height 297mm --page-width 210mm -T 0mm -B 0mm -L 0mm -R 0mm http://" & api_url & "/etykiety.asp?v=" & wersja_aplikacji & "&ukod=" & ukod & "&kid=" & kadencja & "&uid=" & uid & "&w=" & HttpUtility.UrlEncode(wiersze.Text) & "&k=" & HttpUtility.UrlEncode(kolumny.Text) & "&typ=" & Typ & "&lidy=" & adresaci_id & " """ & druk & """"
+        Dim parametry As String = "--page-height 297mm --page-width 210mm -T 0mm -B 0mm -L 0mm -R 0mm " & api_url & "/etykiety.asp?v=" & wersja_aplikacji & "&ukod=" & ukod & "&kid=" & kadencja & "&uid=" & uid & "&w=" & HttpUtility.UrlEncode(wiersze.Text) & "&k=" & HttpUtility.UrlEncode(kolumny.Text) & "&typ=" & Typ & "&lidy=" & adresaci_id & " """ & druk & """"
         ps.Arguments = parametry
         ps.WindowStyle = ProcessWindowStyle.Hidden
         ps.UseShellExecute = True
@@ -140,7 +140,7 @@ Public Class korespondencja
         Dim druk As String = Environment.GetEnvironmentVariable("Temp") & "\druk_" & ksuf & ".pdf"
 
         Dim ps As New ProcessStartInfo With {.FileName = Application.StartupPath & "\wkhtmltopdf.exe"}
-        Dim parametry As String = "--page-height 297mm --page-width 210mm http://" & api_url & "/print2/0?v=" & wersja_aplikacji & "&c=" & HttpUtility.UrlEncode(czcionka.Text) & "&ukod=" & ukod & "&kid=" & kadencja & "&uid=" & uid & "&sn=" & HttpUtility.UrlEncode(numer_sesji.Text) & "&z=" & HttpUtility.UrlEncode(zaproszenie.Text) & "&typ=" & Typ & "&lidy=" & adresaci_id & " """ & druk & """"
+        Dim parametry As String = "--page-height 297mm --page-width 210mm " & api_url & "/print2/0?v=" & wersja_aplikacji & "&c=" & HttpUtility.UrlEncode(czcionka.Text) & "&ukod=" & ukod & "&kid=" & kadencja & "&uid=" & uid & "&sn=" & HttpUtility.UrlEncode(numer_sesji.Text) & "&z=" & HttpUtility.UrlEncode(zaproszenie.Text) & "&typ=" & Typ & "&lidy=" & adresaci_id & " """ & druk & """"
         ps.Arguments = parametry
         ps.UseShellExecute = True
         Me.Close()

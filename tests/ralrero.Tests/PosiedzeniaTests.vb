@@ -373,7 +373,7 @@ Public Class PosiedzeniaTests
         End Try
     End Function
 
-    Private Shared Function Pobierz(adres As String) As String
+    Friend Shared Function Pobierz(adres As String) As String
         Using wc As New Net.WebClient With {.Encoding = Text.Encoding.UTF8}
             Return wc.DownloadString(adres)
         End Using

@@ -44,16 +44,17 @@ Public NotInheritable Class SerwerApi
         Throw New InvalidOperationException("Stand-in serwera API nie wystartował")
     End Sub
 
-    ' RalreroApi.dll: obok testów (budowa z --artifacts-path) albo w stubs/api/bin
-    Private Shared Function Biblioteka() As String
+    ' <projekt>.dll stand-inu (net10.0) ze stubs/<folder_stubs>: obok testów (budowa z --artifacts-path)
+    ' albo w stubs/<folder_stubs>/bin
+    Friend Shared Function Biblioteka(Optional projekt As String = "RalreroApi", Optional folder_stubs As String = "api") As String
         Dim testy As String = Path.GetDirectoryName(GetType(SerwerApi).Assembly.Location)
-        Dim obok As String = Path.Combine(testy, "..", "..", "RalreroApi", "debug", "RalreroApi.dll")
+        Dim obok As String = Path.Combine(testy, "..", "..", projekt, "debug", projekt & ".dll")
         If File.Exists(obok) Then Return obok
         Dim dir As String = testy
-        Do Until File.Exists(Path.Combine(dir, "stubs", "api", "RalreroApi.csproj"))
+        Do Until File.Exists(Path.Combine(dir, "stubs", folder_stubs, projekt & ".csproj"))
             dir = Path.GetDirectoryName(dir)
         Loop
-        Return Path.Combine(dir, "stubs", "api", "bin", "Debug", "net10.0", "RalreroApi.dll")
+        Return Path.Combine(dir, "stubs", folder_stubs, "bin", "Debug", "net10.0", projekt & ".dll")
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -1,0 +1,350 @@
+Imports System.Diagnostics
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+Imports ralrero
+
+''' <summary>
+''' Korespondencja: SMS, fax i jego archiwum, e-mail (przez serwer SMTP i przez serwer API),
+''' komunikaty z powiadomieniem SMS, zaproszenia, etykiety w PDF (wkhtmltopdf) i komunikator, przez
+''' okna programu po zalogowaniu jako sekretarz, na stand-inach serwera API i serwera SMTP.
+''' </summary>
+<Collection("globalne")>
+Public Class WiadomosciTests
+    Implements IClassFixture(Of SerwerApi), IClassFixture(Of SerwerSmtp), IDisposable
+
+    Private ReadOnly poprzedni_proxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
+    Private ReadOnly smtp As SerwerSmtp
+    Private ReadOnly proxy As String
+    ' odpowiedzi na kolejne komunikaty (MessageBox) i ich treści
+    Private ReadOnly odpowiedzi As New Queue(Of DialogResult)
+    Private ReadOnly komunikaty As New List(Of String)
+
+    Public Sub New(serwer As SerwerApi, smtp As SerwerSmtp)
+        Me.smtp = smtp
+        proxy = serwer.Proxy
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy(serwer.Proxy)
+        apiurl = Global.ralrero.My.MySettings.Default.api_url
+        api_url = apiurl
+        uid = 0
+        Global.ralrero.My.MySettings.Default.uid = 0
+        Global.ralrero.My.MySettings.Default.autoklucz = ""
+        Okna.Form1.Show()
+        Okna.Logowanie.UsernameTextBox.Text = "sekretarz"
+        Okna.Logowanie.PasswordTextBox.Text = "sesja2024"
+        Okna.Logowanie.OK.PerformClick()
+    End Sub
+
+    Private Shared ReadOnly Property Okna As Global.ralrero.My.MyProject.MyForms
+        Get
+            Return Global.ralrero.My.MyProject.Forms
+        End Get
+    End Property
+
+    ' Otwiera okno kontaktów (menu Korespondencja) i zaznacza w nim podane kontakty (w ich pierwszej grupie).
+    Private Shared Function Zaznacz(ParamArray lidy() As Integer) As kontakty
+        Okna.Form1.ZarzadzanieKontaktamiV2ToolStripMenuItem.PerformClick()
+        Application.DoEvents()
+        Dim k As kontakty = Okna.kontakty
+        Dim zaznaczone As New List(Of Integer)
+        For Each pozycja As ListViewItem In k.grupa_lista.Items
+            pozycja.Selected = lidy.Contains(CInt(pozycja.Tag)) AndAlso Not zaznaczone.Contains(CInt(pozycja.Tag))
+            If pozycja.Selected Then zaznaczone.Add(CInt(pozycja.Tag))
+        Next
+        Return k
+    End Function
+
+    ' Wykonuje akcję; komunikaty, które otworzy, dostają po kolei odpowiedzi z kolejki.
+    Private Sub Wykonaj(akcja As Action, ParamArray odpowiedz() As DialogResult)
+        For Each o As DialogResult In odpowiedz
+            odpowiedzi.Enqueue(o)
+        Next
+        Using zegar As New Timer With {.Interval = 100}
+            AddHandler zegar.Tick,
+                Sub()
+                    For Each okno As Form In Application.OpenForms
+                        If okno.GetType().Name = "MessageBoxForm" AndAlso okno.Visible AndAlso odpowiedzi.Count > 0 Then
+                            komunikaty.Add(CStr(okno.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(okno)))
+                            okno.DialogResult = odpowiedzi.Dequeue()
+                            Exit For
+                        End If
+                    Next
+                End Sub
+            zegar.Start()
+            akcja()
+        End Using
+        Assert.Empty(odpowiedzi)
+    End Sub
+
+    Private Shared Iterator Function Kontrolki(rodzic As Control) As IEnumerable(Of Control)
+        For Each c As Control In rodzic.Controls
+            Yield c
+            For Each d As Control In Kontrolki(c)
+                Yield d
+            Next
+        Next
+    End Function
+
+    Private Shared Function Kredyty() As Integer
+        Return CInt(getURL("/pobierz_kredyty.asp", ""))
+    End Function
+
+    <Fact>
+    Public Sub Sms_ZMenuDoZaznaczonychKontaktow_PobieraKredytyIJestWArchiwum()
+        Zaznacz(31, 32)
+        Dim przed As Integer = Kredyty()
+        Okna.Form1.menu_wyslij_sms.PerformClick()
+        Dim okno As fsms = Okna.fsms
+        Assert.Equal(2, okno.email_lv.Items.Count)
+        okno.tresc.Text = "Sesja w czwartek o 10:00"
+
+        Wykonaj(Sub() okno.Button2.PerformClick(), DialogResult.Yes, DialogResult.OK)
+
+        Assert.Equal("Wiadomość została wysłana pomyślnie", komunikaty.Last())
+        ' 2 adresatów x 1 SMS x cena 1
+        Assert.Equal(przed - 2, Kredyty())
+        Assert.Equal(CStr(przed - 2), Okna.Form1.kredyty2.Text)
+        Assert.Contains("<td>Maria Nowak, Piotr Wiśniewski</td><td></td><td>Sesja w czwartek o 10:00</td>", getURL("/v7/archiwum_sms.asp", ""))
+    End Sub
+
+    <Fact>
+    Public Sub Sms_AdresatBezTelefonu_NieJestWysylany()
+        Zaznacz(61)
+        Dim przed As Integer = Kredyty()
+        Okna.Form1.menu_wyslij_sms.PerformClick()
+        Okna.fsms.tresc.Text = "Test"
+
+        Wykonaj(Sub() Okna.fsms.Button2.PerformClick(), DialogResult.OK)
+
+        Assert.Equal("Nie wybrano adresatów lub nie mają oni przypisanych numerów telefonów.", Assert.Single(komunikaty))
+        Assert.Equal(przed, Kredyty())
+    End Sub
+
+    <Fact>
+    Public Sub Fax_PlikPdfDoKontaktuZFaksem_JestWArchiwum()
+        Dim pdf As String = Path.Combine(Path.GetTempPath(), "pismo-" & Guid.NewGuid().ToString("N") & ".pdf")
+        File.WriteAllText(pdf, "%PDF-1.4" & vbLf & "1 0 obj << /Type /Page >> endobj" & vbLf & "2 0 obj << /Type /Page >> endobj" & vbLf & "%%EOF")
+        Try
+            Dim przed As Integer = Kredyty()
+            Zaznacz(61).bfax.PerformClick()
+            Dim okno As efax = Okna.efax
+            okno.tytul.Text = "Zawiadomienie"
+            okno.OpenFileDialog1.FileName = pdf
+            ' okno wyboru pliku (pod Mono okno Windows Forms) z wpisaną nazwą pliku: przycisk Open
+            Using zegar As New Timer With {.Interval = 100}
+                AddHandler zegar.Tick,
+                    Sub()
+                        For Each f As Form In Application.OpenForms
+                            If f.Modal Then
+                                Dim otworz As Button = Kontrolki(f).OfType(Of Button)().First(Function(b) b.Text = "Open")
+                                zegar.Stop()
+                                f.BeginInvoke(New MethodInvoker(AddressOf otworz.PerformClick))
+                                Exit For
+                            End If
+                        Next
+                    End Sub
+                zegar.Start()
+                okno.Button2.PerformClick()
+            End Using
+            Assert.Equal("2", okno.liczba_stron.Text)
+
+            Wykonaj(Sub() okno.wyslij.PerformClick(), DialogResult.Yes, DialogResult.OK)
+
+            Assert.Equal("Fax został wysłany pomyślnie.", komunikaty.Last())
+            ' 1 adresat x 2 strony x cena 2
+            Assert.Equal(przed - 4, Kredyty())
+            Okna.kontakty.barchiwum_fax.PerformClick()
+            Dim wiersz As DataGridViewRow = Okna.archiwum_fax.DataGridView1.Rows(0)
+            Assert.Equal({"Zawiadomienie", "2", "4", "Maria Nowak", "Kancelaria Prawna"}, {2, 3, 4, 5, 6}.Select(Function(i) CStr(wiersz.Cells(i).Value)).ToArray())
+        Finally
+            File.Delete(pdf)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Email_ZOknaKontaktow_WysylaPrzezSerwerSmtp()
+        Global.ralrero.My.MySettings.Default.smtp_server = "127.0.0.1"
+        Global.ralrero.My.MySettings.Default.smtp_port = CStr(smtp.Port)
+        Zaznacz(31, 32).bemail.PerformClick()
+        Dim okno As email = Okna.email
+        Assert.Equal("Maria Nowak, Piotr Wiśniewski", okno.adresat.Text)
+        okno.tytul.Text = "Materiały na sesję"
+        okno.rtb.Text = "W załączeniu porządek obrad."
+
+        Wykonaj(Sub() okno.Button1.PerformClick(), DialogResult.Yes, DialogResult.OK)
+
+        Assert.Equal("Wiadomość została wysłana pomyślnie", komunikaty.Last())
+        Dim maile() As String = smtp.Wiadomosci()
+        Assert.Equal(2, maile.Length)
+        Assert.Contains("X-Auth-User: aplikacja", maile(0))
+        Assert.Contains("X-Mail-From: aplikacja@sessionhost.example", maile(0))
+        Assert.Equal({"maria.nowak@przyklad.pl", "piotr.wisniewski@przyklad.pl"}, maile.Select(Function(m) m.Split({vbCrLf}, StringSplitOptions.None)(2).Substring("X-Rcpt-To: ".Length)).OrderBy(Function(a) a).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub EmailNew_ZMenu_ZapisanyWArchiwumEmail()
+        Zaznacz(33)
+        Dim przed As Integer = Kredyty()
+        Okna.Form1.menu_wyslij_email.PerformClick()
+        Dim okno As email_new = Okna.email_new
+        okno.tytul.Text = "Posiedzenie komisji"
+        okno.tresc.Text = "Zapraszam na posiedzenie."
+
+        Wykonaj(Sub() okno.wyslij.PerformClick(), DialogResult.Yes, DialogResult.OK)
+
+        Assert.Equal(przed - 1, Kredyty())
+        Assert.Contains("<td>Anna Zielińska</td><td>Posiedzenie komisji</td>", getURL("/v7/archiwum_email.asp", ""))
+    End Sub
+
+    <Fact>
+    Public Sub Komunikat_NowyDlaGrupy_ZapisanyIOtwieraSmsZPowiadomieniem()
+        Okna.Form1.KomunikatyToolStripMenuItem.PerformClick()
+        Okna.komunikaty.Button1.PerformClick()
+        Dim okno As komunikat_dodaj = Okna.komunikat_dodaj
+        okno.tytul.Text = "Zmiana terminu sesji"
+        okno.tresc.Text = "Sesja odbędzie się w piątek."
+        okno.lb.Items.Cast(Of ListViewItem)().First(Function(g) g.Text = "Komisja Budżetowa").Checked = True
+        okno.email_lv.Items.Add("Piotr Wiśniewski").Tag = "32"
+        okno.cb_sms.Enabled = True
+        okno.cb_sms.Checked = True
+
+        okno.OK_Button.PerformClick()
+
+        Assert.Equal("Informujemy, że do systemu ralreRo dodano komunikat: Zmiana terminu sesji", Okna.fsms.tresc.Text)
+        Assert.Equal("Piotr Wiśniewski", Okna.fsms.email_lv.Items(0).Text)
+        Dim zapisany As String = getURL("/v7/pobierz_komunikat.asp", "id=2")
+        Assert.StartsWith(String.Join(vbCrLf, "ok", "3", "", "Zmiana terminu sesji", "Sesja odbędzie się w piątek."), zapisany)
+        Assert.Contains("1###4###Komisja Budżetowa###1", zapisany)
+        Assert.EndsWith("2###32###Piotr Wiśniewski###1", zapisany)
+    End Sub
+
+    <Fact>
+    Public Sub Zaproszenia_OtworzWWordzie_ZaproszeniaNaPosiedzenie()
+        Okna.Form1.menu_zaproszenia.PerformClick()
+        Dim okno As edytor_zaproszen = Okna.edytor_zaproszen
+        okno.zaproszenie.Text = "Zapraszam na sesję Rady Miejskiej"
+        okno.labelek.Tag = 101
+        okno.email_lv.Items.Add("Piotr Wiśniewski").Tag = "32"
+
+        Dim adres As String = PosiedzeniaTests.W_przegladarce(Sub() okno.Button3.PerformClick())
+
+        Assert.StartsWith("http://api.sessionhost.example/print_sesja_new2.asp?wd=1&", adres)
+        Dim strona As String = PosiedzeniaTests.Pobierz(adres)
+        Assert.Contains("<b>Piotr Wiśniewski</b></p><p>Zapraszam na sesję Rady Miejskiej</p><h2>Sesja nr 12</h2>", strona)
+    End Sub
+
+    <Fact>
+    Public Sub Etykiety_ZOknaKontaktow_PdfZWkhtmltopdf()
+        Dim temp As String = Path.Combine(Path.GetTempPath(), "ralrero-druk-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(temp)
+        Dim poprzedni As String = Environment.GetEnvironmentVariable("Temp")
+        Environment.SetEnvironmentVariable("Temp", temp)
+        ' wkhtmltopdf sięga do serwera przez http_proxy, jak program uruchomiony z README
+        Dim poprzedni_http_proxy As String = Environment.GetEnvironmentVariable("http_proxy")
+        Environment.SetEnvironmentVariable("http_proxy", proxy)
+        ' program uruchamia wkhtmltopdf.exe z folderu programu (Application.StartupPath), którym w
+        ' testach jest folder programu uruchamiającego testy: kopia stand-inu stojącego obok ralrero.exe
+        Dim wkhtmltopdf As String = Path.Combine(Application.StartupPath, "wkhtmltopdf.exe")
+        Dim kopia As Boolean = Not File.Exists(wkhtmltopdf)
+        If kopia Then File.Copy(Path.Combine(Path.GetDirectoryName(GetType(Form1).Assembly.Location), "wkhtmltopdf.exe"), wkhtmltopdf)
+        Try
+            Zaznacz(31, 32, 33).bkorespondencja.PerformClick()
+            Dim okno As korespondencja = Okna.korespondencja
+            okno.TabControl1.SelectedIndex = 0
+
+            ' PDF powstaje w osobnym wątku, który potem otwiera go przez xdg-open
+            Dim otwarty As String = PosiedzeniaTests.W_przegladarce(
+                Sub()
+                    okno.Button1.PerformClick()
+                    Do While okno.watek5.IsAlive
+                        Application.DoEvents()
+                        Threading.Thread.Sleep(50)
+                    Loop
+                End Sub)
+
+            Dim pdf As String = Assert.Single(Directory.GetFiles(temp, "druk_*.pdf"))
+            Assert.Equal(temp & "\" & Path.GetFileName(pdf), otwarty)
+            Using plik As New StreamReader(pdf)
+                Assert.StartsWith("%PDF", plik.ReadLine())
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("Temp", poprzedni)
+            Environment.SetEnvironmentVariable("http_proxy", poprzedni_http_proxy)
+            If kopia Then File.Delete(wkhtmltopdf)
+            Directory.Delete(temp, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Komunikator_RozmowaZUzytkownikiem_WiadomoscWyslana()
+        Dim f As Form1 = Okna.Form1
+        f.menu_komunikator.PerformClick()
+        Assert.Equal("Dostępny", f.chat_status.Text)
+        Dim radny As ListViewItem = Assert.Single(f.users.Items.Cast(Of ListViewItem)())
+        Assert.Equal("Piotr Wiśniewski", radny.Text)
+        radny.Selected = True
+        GetType(ListView).GetMethod("OnItemActivate", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.users, {EventArgs.Empty})
+        Dim rozmowa As Form2 = Application.OpenForms.OfType(Of Form2)().Single()
+        Assert.Equal("22", rozmowa.kontakt)
+        rozmowa.message.Text = "Dzień dobry"
+
+        rozmowa.send.PerformClick()
+
+        ' wiadomość przyjęta przez serwer: pole wiadomości czyste
+        Assert.Equal("", rozmowa.message.Text)
+        f.wyloguj.PerformClick()
+        Assert.Equal("Niedostępny", f.chat_status.Text)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each okno As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            okno.Dispose()
+        Next
+        Okna.Form1 = Nothing
+        Okna.Logowanie = Nothing
+        Okna.kontakty = Nothing
+        Net.WebRequest.DefaultWebProxy = poprzedni_proxy
+        Global.ralrero.My.MySettings.Default.uid = 0
+        Global.ralrero.My.MySettings.Default.autoklucz = ""
+    End Sub
+End Class
+
+''' <summary>
+''' Stand-in serwera SMTP (stubs/smtp, budowany razem z testami) na wolnym porcie 127.0.0.1;
+''' odebrane wiadomości zapisuje w swoim folderze.
+''' </summary>
+Public NotInheritable Class SerwerSmtp
+    Implements IDisposable
+
+    Public ReadOnly Port As Integer
+    Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "ralrero-smtp-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly smtp As Diagnostics.Process
+
+    Public Sub New()
+        Dim wolny As New TcpListener(IPAddress.Loopback, 0)
+        wolny.Start()
+        Port = CType(wolny.LocalEndpoint, IPEndPoint).Port
+        wolny.Stop()
+        Dim info As New ProcessStartInfo("dotnet", String.Format("""{0}"" --port {1} --dir ""{2}""", SerwerApi.Biblioteka("smtp", "smtp"), Port, folder))
+        info.UseShellExecute = False
+        info.RedirectStandardOutput = True
+        smtp = Diagnostics.Process.Start(info)
+        smtp.StandardOutput.ReadLine()
+    End Sub
+
+    ''' <summary>
+    ''' Odebrane wiadomości w kolejności odbioru.
+    ''' </summary>
+    Public Function Wiadomosci() As String()
+        Return Directory.GetFiles(folder, "*.eml").OrderBy(Function(p) CInt(Path.GetFileNameWithoutExtension(p))).Select(Function(p) File.ReadAllText(p)).ToArray()
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Not smtp.HasExited Then smtp.Kill()
+        smtp.WaitForExit()
+        If Directory.Exists(folder) Then Directory.Delete(folder, True)
+    End Sub
+End Class
