@@ -76,3 +76,6 @@ INSERT INTO "Transakcjes" ("Rid", "Kredyty") VALUES (2, 20);
 INSERT INTO "Emailes" ("Lid", "Email", "Uid", "Czas", "Tytul", "Tresc")
 SELECT l."Id", l."Email", l."Id", LOCALTIMESTAMP, 'Porządek obrad sesji', 'W załączeniu porządek obrad najbliższej sesji.'
   FROM "Ludzies" l WHERE l."Email" = 'admin2@ralrero.local';
+
+-- Rodzaje interpelacji (NazwaLong w dopełniaczu: „Odpowiedź do interpelacji”).
+INSERT INTO "InterpelacjeTypies" ("Nazwa", "NazwaLong") VALUES ('Interpelacja', 'interpelacji'), ('Zapytanie', 'zapytania');
