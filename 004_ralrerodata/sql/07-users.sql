@@ -1,7 +1,8 @@
 -- Użytkownicy, grupy, ustawienia, wiadomości, interpelacje i rejestry: to, czego te zadania
 -- potrzebują poza schematem z modelu.
 
--- Druga rada z własną kadencją i pulą licencji z rekordu rady (1 + 0) oraz jej administrator:
+-- Druga rada z własną kadencją i pulą licencji z rekordu rady (1 + 0), grupą z rejestrem uchwał
+-- oraz jej administrator:
 -- login admin2, hasło admin21234, PIN 2222.
 INSERT INTO "RadyMiejskies" ("Id", "Nazwa", "Domena", "Klient", "Licencje", "LicencjeAdmin", "Miasto",
     "Sms", "Glosowanie", "Informator", "Interpelacje", "Dyskusja", "Biplo", "Dicentis")
@@ -13,7 +14,7 @@ SELECT setval(pg_get_serial_sequence('"RadaKadencjes"', 'Id'), (SELECT max("Id")
 INSERT INTO "LudzieTypies" ("Nazwa", "Typ", "Kid", "Aktywny", "Rejestr", "NumeracjaPosiedzen", "Posiedzenia", "Widoczny",
     "Numeracja1", "Numeracja2", "Numeracja3", "FormatNumeracjiPosiedzen", "TylkoDlaCzlonkow", "Dyskutanci", "Gtemp",
     "Popkid", "ArmId", "OwnerId", "RalreroId")
-VALUES ('Rada Gminy', 1, 2, true, false, true, true, true, 1, 1, 1, 1, false, true, false, 0, 0, 0, 0);
+VALUES ('Rada Gminy', 1, 2, true, true, true, true, true, 1, 1, 1, 1, false, true, false, 0, 0, 0, 0);
 
 INSERT INTO "Ludzies" ("Typ", "Imie", "Nazwisko", "Email", "Telefon", "Aktywny", "CzasDodania",
     "MandatAktywny", "Pglos", "Sid", "Utemp", "Oldid", "Olduid", "Waga", "Tytul")
