@@ -17,13 +17,9 @@ public class InterpellationsTests : IClassFixture<HostFixture>
 
     public InterpellationsTests(HostFixture host) => _host = host;
 
-    private async Task<T> Call<T>(Func<IInterpellationsService, Task<T>> job)
-    {
-        using var scope = _host.Request();
-        return await job(scope.ServiceProvider.GetRequiredService<IInterpellationsService>());
-    }
+    private Task<T> Call<T>(Func<IInterpellationsService, Task<T>> job) => _host.Call(job);
 
-    private Task Call(Func<IInterpellationsService, Task> job) => Call(async service => { await job(service); return 0; });
+    private Task Call(Func<IInterpellationsService, Task> job) => _host.Call(job);
 
     private async Task<(UserDTO Admin, int Id, string Title)> NewInterpellation()
     {

@@ -19,14 +19,6 @@ public class MessagesTests : IClassFixture<HostFixture>
 
     public MessagesTests(HostFixture host) => _host = host;
 
-    private async Task<T> Call<TService, T>(Func<TService, Task<T>> job) where TService : notnull
-    {
-        using var scope = _host.Request();
-        return await job(scope.ServiceProvider.GetRequiredService<TService>());
-    }
-
-    private Task Call<TService>(Func<TService, Task> job) where TService : notnull => Call<TService, int>(async service => { await job(service); return 0; });
-
     private async Task<List<EmailTemp>> Outbox(string subject)
     {
         using var scope = _host.Request();
@@ -47,13 +39,13 @@ public class MessagesTests : IClassFixture<HostFixture>
         var meeting = DateTime.Today.AddDays(3).AddHours(16);
         var request = new AddAnnouncementDTO { Title = title, Description = "Dyżur w biurze rady.", Status = 2, IsInCalendar = true, MeetingDate = meeting, Groups = new List<int>(), Users = new List<int> { admin.Lid!.Value } };
 
-        var id = await Call<IMessageService, int>(messages => messages.AddAnnoucement(request, admin));
-        var read = Assert.Single(await Call<IMessageService, IEnumerable<AnnouncementDTO>>(messages => messages.GetAnnouncementById(id, admin)));
+        var id = await _host.Call<IMessageService, int>(messages => messages.AddAnnoucement(request, admin));
+        var read = Assert.Single(await _host.Call<IMessageService, IEnumerable<AnnouncementDTO>>(messages => messages.GetAnnouncementById(id, admin)));
         Assert.Equal((title, "Ewa Gminna", meeting), (read.Title, read.Author, read.MeetingDate));
-        Assert.Contains(await Call<IMessageService, IEnumerable<AnnouncementDTO>>(messages => messages.GetAnnouncements(1, 50, admin)), item => item.Id == id);
-        var found = await Call<IMessageService, PaginatedDataResponseDTO<AnnouncementDTO>>(messages => messages.SearchAnnouncements(new PaginatedDataRequestDTO<AnnouncementSearchDTO> { Paginated = { Page = 1, ItemsPerPage = 50 }, Data = new AnnouncementSearchDTO { DateFrom = DateTime.Today } }, admin));
+        Assert.Contains(await _host.Call<IMessageService, IEnumerable<AnnouncementDTO>>(messages => messages.GetAnnouncements(1, 50, admin)), item => item.Id == id);
+        var found = await _host.Call<IMessageService, PaginatedDataResponseDTO<AnnouncementDTO>>(messages => messages.SearchAnnouncements(new PaginatedDataRequestDTO<AnnouncementSearchDTO> { Paginated = { Page = 1, ItemsPerPage = 50 }, Data = new AnnouncementSearchDTO { DateFrom = DateTime.Today } }, admin));
         Assert.Contains(found.Items, item => item.Id == id);
-        Assert.Contains(await Call<IMessageService, List<AnnouncementCalendarDTO>>(messages => messages.GetAnnoucementCalendar(DateTime.Today, DateTime.Today.AddDays(7), admin)), item => item.Id == id);
+        Assert.Contains(await _host.Call<IMessageService, List<AnnouncementCalendarDTO>>(messages => messages.GetAnnoucementCalendar(DateTime.Today, DateTime.Today.AddDays(7), admin)), item => item.Id == id);
         using (var scope = _host.Request())
         {
             // Odczyt komunikatu zapisuje ten, kto go wyświetla (poza warstwą danych).
@@ -61,17 +53,17 @@ public class MessagesTests : IClassFixture<HostFixture>
             context.KomunikatyOdczyts.Add(new KomunikatyOdczyt { Uid = admin.Id, Kid = id, Czas = DateTime.Now });
             await context.SaveChangesAsync();
         }
-        Assert.Equal("Ewa Gminna", Assert.Single(await Call<IMessageService, IEnumerable<AnnoLogsDTO>>(messages => messages.GetAnnouncementLogs(id, admin))).User);
+        Assert.Equal("Ewa Gminna", Assert.Single(await _host.Call<IMessageService, IEnumerable<AnnoLogsDTO>>(messages => messages.GetAnnouncementLogs(id, admin))).User);
 
         request.Id = id;
         request.Title = title + " (zmiana godziny)";
         request.IsInCalendar = null;
-        await Call<IMessageService>(messages => messages.UpdateAnnoucement(request, admin));
-        read = Assert.Single(await Call<IMessageService, IEnumerable<AnnouncementDTO>>(messages => messages.GetAnnouncementById(id, admin)));
+        await _host.Call<IMessageService>(messages => messages.UpdateAnnoucement(request, admin));
+        read = Assert.Single(await _host.Call<IMessageService, IEnumerable<AnnouncementDTO>>(messages => messages.GetAnnouncementById(id, admin)));
         Assert.Equal((request.Title, (DateTime?)null), (read.Title, read.MeetingDate));
 
-        await Call<IMessageService>(messages => messages.DeleteAnnouncement(id, admin));
-        await Assert.ThrowsAsync<NotFoundException>(() => Call<IMessageService, IEnumerable<AnnouncementDTO>>(messages => messages.GetAnnouncementById(id, admin)));
+        await _host.Call<IMessageService>(messages => messages.DeleteAnnouncement(id, admin));
+        await Assert.ThrowsAsync<NotFoundException>(() => _host.Call<IMessageService, IEnumerable<AnnouncementDTO>>(messages => messages.GetAnnouncementById(id, admin)));
     }
 
     [Fact]
@@ -79,22 +71,22 @@ public class MessagesTests : IClassFixture<HostFixture>
     {
         var (_, admin) = await _host.SignIn("admin2", "admin21234");
         var lid = admin.Lid!.Value;
-        var credits = await Call<ISmssService, long>(sms => sms.GetCredits(admin));
+        var credits = await _host.Call<ISmssService, long>(sms => sms.GetCredits(admin));
         var text = UsersTests.Unique("Przypomnienie o sesji ");
 
-        await Call<IMessageService>(messages => messages.SendSMSToUsers(new SendMessageDTO { Description = text, ids = new List<int> { lid } }, admin));
-        Assert.Equal(credits - 1, await Call<ISmssService, long>(sms => sms.GetCredits(admin)));
-        Assert.Contains(await Call<IMessageService, IEnumerable<MessageItemDTO>>(messages => messages.GetSMSs(1, 20, admin)), sms => sms.Text == text && sms.To == "Ewa Gminna");
-        var found = await Call<ISmssService, PaginatedDataResponseDTO<MessageItemDTO>>(sms => sms.SearchSMSs(new PaginatedDataRequestDTO<GenericSearchDTO> { Paginated = { Page = 1, ItemsPerPage = 20 }, Data = new GenericSearchDTO { SearchText = text.Split(' ').Last() } }, admin));
+        await _host.Call<IMessageService>(messages => messages.SendSMSToUsers(new SendMessageDTO { Description = text, ids = new List<int> { lid } }, admin));
+        Assert.Equal(credits - 1, await _host.Call<ISmssService, long>(sms => sms.GetCredits(admin)));
+        Assert.Contains(await _host.Call<IMessageService, IEnumerable<MessageItemDTO>>(messages => messages.GetSMSs(1, 20, admin)), sms => sms.Text == text && sms.To == "Ewa Gminna");
+        var found = await _host.Call<ISmssService, PaginatedDataResponseDTO<MessageItemDTO>>(sms => sms.SearchSMSs(new PaginatedDataRequestDTO<GenericSearchDTO> { Paginated = { Page = 1, ItemsPerPage = 20 }, Data = new GenericSearchDTO { SearchText = text.Split(' ').Last() } }, admin));
         Assert.Equal(text, Assert.Single(found.Items).Text);
-        var statistics = await Call<ISmssService, GenericStatisticsDTO>(sms => sms.GetStatistics(admin));
+        var statistics = await _host.Call<ISmssService, GenericStatisticsDTO>(sms => sms.GetStatistics(admin));
         Assert.True(statistics.Today >= 1);
         Assert.Equal(credits - 1, statistics.Available);
 
-        await Assert.ThrowsAsync<ArgumentOutOfRangeException>(() => Call<IMessageService>(messages => messages.SendSMSToUsers(new SendMessageDTO { Description = new string('a', 601), ids = new List<int> { lid } }, admin)));
+        await Assert.ThrowsAsync<ArgumentOutOfRangeException>(() => _host.Call<IMessageService>(messages => messages.SendSMSToUsers(new SendMessageDTO { Description = new string('a', 601), ids = new List<int> { lid } }, admin)));
         // 451–600 znaków: 4 kredyty na wiadomość.
-        await Assert.ThrowsAsync<InsufficientSMSCreditsException>(() => Call<IMessageService>(messages => messages.SendSMSToUsers(new SendMessageDTO { Description = new string('a', 451), ids = Enumerable.Repeat(lid, (int)credits).ToList() }, admin)));
-        Assert.Equal(credits - 1, await Call<ISmssService, long>(sms => sms.GetCredits(admin)));
+        await Assert.ThrowsAsync<InsufficientSMSCreditsException>(() => _host.Call<IMessageService>(messages => messages.SendSMSToUsers(new SendMessageDTO { Description = new string('a', 451), ids = Enumerable.Repeat(lid, (int)credits).ToList() }, admin)));
+        Assert.Equal(credits - 1, await _host.Call<ISmssService, long>(sms => sms.GetCredits(admin)));
     }
 
     [Fact]
@@ -105,15 +97,15 @@ public class MessagesTests : IClassFixture<HostFixture>
         var form = new FormCollection(new Dictionary<string, StringValues> { ["msg"] = "W załączeniu materiały.", ["subject"] = subject, ["ids"] = admin.Lid!.Value.ToString() },
             new FormFileCollection { Attachment("projekt-uchwaly.txt", "Projekt uchwały") });
 
-        Assert.True(await Call<IMessageService, bool>(messages => messages.SendEmailToUsers(form, admin)));
+        Assert.True(await _host.Call<IMessageService, bool>(messages => messages.SendEmailToUsers(form, admin)));
         var mail = Assert.Single(await Outbox(subject));
         Assert.Equal(("admin2@ralrero.local", true), (mail.Email, mail.Files));
         Assert.StartsWith(Path.Combine("media", "tempEmails") + Path.DirectorySeparatorChar, mail.Path);
         Assert.Equal("Projekt uchwały", File.ReadAllText(Path.Combine(mail.Path!, "projekt-uchwaly.txt")));
 
         var regarding = UsersTests.Unique("Posiedzenie komisji ");
-        await Assert.ThrowsAsync<InvalidDataException>(() => Call<IMeetingRegardingSenderService>(sender => sender.SendMeetingRegarding(new SendMeetingRegardingDTO { Subject = regarding, Email = "Treść" }, admin)));
-        await Call<IMeetingRegardingSenderService>(sender => sender.SendMeetingRegarding(new SendMeetingRegardingDTO
+        await Assert.ThrowsAsync<InvalidDataException>(() => _host.Call<IMeetingRegardingSenderService>(sender => sender.SendMeetingRegarding(new SendMeetingRegardingDTO { Subject = regarding, Email = "Treść" }, admin)));
+        await _host.Call<IMeetingRegardingSenderService>(sender => sender.SendMeetingRegarding(new SendMeetingRegardingDTO
         {
             Subject = regarding,
             Email = "Zapraszam na posiedzenie komisji.",
@@ -132,9 +124,9 @@ public class MessagesTests : IClassFixture<HostFixture>
     {
         var (_, admin) = await _host.SignIn("admin2", "admin21234");
 
-        Assert.Contains(await Call<IMessageService, IEnumerable<MessageItemDTO>>(messages => messages.GetEmails(1, 20, admin)), mail => mail.Subject == "Porządek obrad sesji" && mail.To == "Ewa Gminna");
-        Assert.True((await Call<IEmailService, GenericStatisticsDTO>(emails => emails.GetStatistics(admin))).ThisYear >= 1);
-        var found = await Call<IEmailService, PaginatedDataResponseDTO<MessageItemDTO>>(emails => emails.SearchEmails(new PaginatedDataRequestDTO<GenericSearchDTO> { Paginated = { Page = 1, ItemsPerPage = 20 }, Data = new GenericSearchDTO { SearchText = "Porządek" } }, admin));
+        Assert.Contains(await _host.Call<IMessageService, IEnumerable<MessageItemDTO>>(messages => messages.GetEmails(1, 20, admin)), mail => mail.Subject == "Porządek obrad sesji" && mail.To == "Ewa Gminna");
+        Assert.True((await _host.Call<IEmailService, GenericStatisticsDTO>(emails => emails.GetStatistics(admin))).ThisYear >= 1);
+        var found = await _host.Call<IEmailService, PaginatedDataResponseDTO<MessageItemDTO>>(emails => emails.SearchEmails(new PaginatedDataRequestDTO<GenericSearchDTO> { Paginated = { Page = 1, ItemsPerPage = 20 }, Data = new GenericSearchDTO { SearchText = "Porządek" } }, admin));
         Assert.Contains(found.Items, mail => mail.Subject == "Porządek obrad sesji");
     }
 }

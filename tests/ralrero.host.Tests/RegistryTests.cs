@@ -27,14 +27,6 @@ public class RegistryTests : IClassFixture<HostFixture>
 
     public RegistryTests(HostFixture host) => _host = host;
 
-    private async Task<T> Call<TService, T>(Func<TService, Task<T>> job) where TService : notnull
-    {
-        using var scope = _host.Request();
-        return await job(scope.ServiceProvider.GetRequiredService<TService>());
-    }
-
-    private Task Call<TService>(Func<TService, Task> job) where TService : notnull => Call<TService, int>(async service => { await job(service); return 0; });
-
     private static FormCollection Files(string name, string contentType, string text)
     {
         var bytes = System.Text.Encoding.UTF8.GetBytes(text);
@@ -62,20 +54,20 @@ public class RegistryTests : IClassFixture<HostFixture>
         var (_, admin) = await _host.SignIn("admin", "admin1234");
         var (_, point, _) = await NewSession(admin, 1);
 
-        await Assert.ThrowsAsync<InvalidDataException>(() => Call<IRepositoryService, RepoDTO>(repository => repository.AddNewDocument(Repository, Files("plik.exe", "application/x-msdownload", "x"), 1, admin, IPAddress.Loopback)));
-        var document = await Call<IRepositoryService, RepoDTO>(repository => repository.AddNewDocument(Repository, Files("Statut Gminy.pdf", "application/pdf", "Statut"), 1, admin, IPAddress.Loopback));
-        Assert.Contains(await Call<IRepositoryService, IEnumerable<RepoDTO>>(repository => repository.GetDocuments(1, 1, 100, admin)), item => item.Id == document.Id && item.Name == document.Name);
-        var (read, stream, _) = await Call<IRepositoryService, (RepoDTO, Stream, string)>(repository => repository.DownloadDocument(Repository, document.Id, admin));
+        await Assert.ThrowsAsync<InvalidDataException>(() => _host.Call<IRepositoryService, RepoDTO>(repository => repository.AddNewDocument(Repository, Files("plik.exe", "application/x-msdownload", "x"), 1, admin, IPAddress.Loopback)));
+        var document = await _host.Call<IRepositoryService, RepoDTO>(repository => repository.AddNewDocument(Repository, Files("Statut Gminy.pdf", "application/pdf", "Statut"), 1, admin, IPAddress.Loopback));
+        Assert.Contains(await _host.Call<IRepositoryService, IEnumerable<RepoDTO>>(repository => repository.GetDocuments(1, 1, 100, admin)), item => item.Id == document.Id && item.Name == document.Name);
+        var (read, stream, _) = await _host.Call<IRepositoryService, (RepoDTO, Stream, string)>(repository => repository.DownloadDocument(Repository, document.Id, admin));
         Assert.Equal((document.Name, "Statut"), (read.Name, Read(stream)));
 
-        await Call<IRepositoryService>(repository => repository.ChangeDocumentName(new ChangeDocumentNameDTO { Id = document.Id, Name = "statut-gminy-2026.pdf" }, admin));
-        await Call<IToolsService>(tools => tools.AssignDocumentToSession(new addSessionAttachementFromRepositoryDTO { DocumentId = document.Id, PointId = point }, admin));
+        await _host.Call<IRepositoryService>(repository => repository.ChangeDocumentName(new ChangeDocumentNameDTO { Id = document.Id, Name = "statut-gminy-2026.pdf" }, admin));
+        await _host.Call<IToolsService>(tools => tools.AssignDocumentToSession(new addSessionAttachementFromRepositoryDTO { DocumentId = document.Id, PointId = point }, admin));
         var attachment = Assert.Single(await PointAttachments(point, admin));
         Assert.Equal(("statut-gminy-2026.pdf", 5), (attachment.name, attachment.type_id));
-        Assert.Equal("Statut", Read((await Call<IRepositoryService, (NoteDTO, Stream, string)>(repository => repository.DownloadAttachment(Attachments, point, attachment.id!.Value))).Item2));
+        Assert.Equal("Statut", Read((await _host.Call<IRepositoryService, (NoteDTO, Stream, string)>(repository => repository.DownloadAttachment(Attachments, point, attachment.id!.Value))).Item2));
 
-        await Call<IRepositoryService>(repository => repository.RemoveDocument(new ChangeDocumentNameDTO { Id = document.Id }, admin));
-        await Assert.ThrowsAsync<NotFoundException>(() => Call<IRepositoryService, (RepoDTO, Stream, string)>(repository => repository.DownloadDocument(Repository, document.Id, admin)));
+        await _host.Call<IRepositoryService>(repository => repository.RemoveDocument(new ChangeDocumentNameDTO { Id = document.Id }, admin));
+        await Assert.ThrowsAsync<NotFoundException>(() => _host.Call<IRepositoryService, (RepoDTO, Stream, string)>(repository => repository.DownloadDocument(Repository, document.Id, admin)));
     }
 
     private async Task<List<AttachmentDTO>> PointAttachments(int point, UserDTO admin)
@@ -91,36 +83,36 @@ public class RegistryTests : IClassFixture<HostFixture>
         var (_, admin) = await _host.SignIn("admin", "admin1234");
         var (session, first, second) = await NewSession(admin, 1);
 
-        await Call<IRepositoryService>(repository => repository.AddAttachements(Attachments, first, Files("Projekt uchwały.docx", "application/vnd.openxmlformats-officedocument.wordprocessingml.document", "Projekt"), admin));
+        await _host.Call<IRepositoryService>(repository => repository.AddAttachements(Attachments, first, Files("Projekt uchwały.docx", "application/vnd.openxmlformats-officedocument.wordprocessingml.document", "Projekt"), admin));
         var attachment = Assert.Single(await PointAttachments(first, admin));
-        await Call<IRepositoryService>(repository => repository.UpdateAttachemnt(first, attachment.id!.Value, new NoteDTO { Name = "projekt-uchwaly-v2.docx", Description = "Po opinii komisji", IsPublic = true }, admin));
+        await _host.Call<IRepositoryService>(repository => repository.UpdateAttachemnt(first, attachment.id!.Value, new NoteDTO { Name = "projekt-uchwaly-v2.docx", Description = "Po opinii komisji", IsPublic = true }, admin));
         attachment = Assert.Single(await PointAttachments(first, admin));
         Assert.Equal(("projekt-uchwaly-v2.docx", (short?)1, 2), (attachment.name, attachment.Public, attachment.type_id));
 
-        await Call<IRepositoryService>(repository => repository.CopyAttachments(Attachments, new[] { new AgendaCopiedItemDTO { SourceAgendaId = first, DestinationAgendaId = second } }, session, admin));
+        await _host.Call<IRepositoryService>(repository => repository.CopyAttachments(Attachments, new[] { new AgendaCopiedItemDTO { SourceAgendaId = first, DestinationAgendaId = second } }, session, admin));
         var copy = Assert.Single(await PointAttachments(second, admin));
         Assert.Equal("projekt-uchwaly-v2.docx", copy.name);
 
-        await Call<IRepositoryService>(repository => repository.RemoveAttachment(Attachments, first, attachment.id!.Value, admin));
+        await _host.Call<IRepositoryService>(repository => repository.RemoveAttachment(Attachments, first, attachment.id!.Value, admin));
         Assert.Empty(await PointAttachments(first, admin));
-        await Assert.ThrowsAsync<NotFoundException>(() => Call<IRepositoryService, (NoteDTO, Stream, string)>(repository => repository.DownloadAttachment(Attachments, first, attachment.id!.Value)));
-        Assert.Equal("Projekt", Read((await Call<IRepositoryService, (NoteDTO, Stream, string)>(repository => repository.DownloadAttachment(Attachments, second, copy.id!.Value))).Item2));
+        await Assert.ThrowsAsync<NotFoundException>(() => _host.Call<IRepositoryService, (NoteDTO, Stream, string)>(repository => repository.DownloadAttachment(Attachments, first, attachment.id!.Value)));
+        Assert.Equal("Projekt", Read((await _host.Call<IRepositoryService, (NoteDTO, Stream, string)>(repository => repository.DownloadAttachment(Attachments, second, copy.id!.Value))).Item2));
     }
 
     [Fact]
     public async Task Announcement_attachment_is_uploaded_downloaded_described_and_removed()
     {
         var (_, admin) = await _host.SignIn("admin2", "admin21234");
-        var announcement = await Call<IMessageService, int>(messages => messages.AddAnnoucement(new AddAnnouncementDTO { Title = UsersTests.Unique("Harmonogram "), Description = "W załączniku.", Status = 2, Groups = new List<int>(), Users = new List<int>() }, admin));
+        var announcement = await _host.Call<IMessageService, int>(messages => messages.AddAnnoucement(new AddAnnouncementDTO { Title = UsersTests.Unique("Harmonogram "), Description = "W załączniku.", Status = 2, Groups = new List<int>(), Users = new List<int>() }, admin));
 
-        var file = Assert.Single(await Call<IRepositoryService, IEnumerable<AnnoFilesDTO>>(repository => repository.AddAnnouncementAttachment(Attachments, announcement, Files("Harmonogram.pdf", "application/pdf", "Harmonogram"), admin)));
+        var file = Assert.Single(await _host.Call<IRepositoryService, IEnumerable<AnnoFilesDTO>>(repository => repository.AddAnnouncementAttachment(Attachments, announcement, Files("Harmonogram.pdf", "application/pdf", "Harmonogram"), admin)));
         Assert.Equal((".pdf", "harmonogrampdf"), (file.Roz, file.Name));
-        await Call<IRepositoryService>(repository => repository.UpdateAnnouncementAttachment(announcement, file.Id!.Value, new NoteDTO { Description = "Harmonogram posiedzeń" }));
-        var (read, stream, _) = await Call<IRepositoryService, (AnnoFilesDTO, Stream, string)>(repository => repository.DownloadAnnouncementAttachment(Attachments, announcement, file.Id!.Value, admin));
+        await _host.Call<IRepositoryService>(repository => repository.UpdateAnnouncementAttachment(announcement, file.Id!.Value, new NoteDTO { Description = "Harmonogram posiedzeń" }));
+        var (read, stream, _) = await _host.Call<IRepositoryService, (AnnoFilesDTO, Stream, string)>(repository => repository.DownloadAnnouncementAttachment(Attachments, announcement, file.Id!.Value, admin));
         Assert.Equal(("Harmonogram posiedzeń", "Harmonogram"), (read.Description, Read(stream)));
 
-        await Call<IRepositoryService>(repository => repository.RemoveAnnouncementAttachment(Attachments, announcement, file.Id!.Value, admin));
-        await Assert.ThrowsAsync<NotFoundException>(() => Call<IRepositoryService, (AnnoFilesDTO, Stream, string)>(repository => repository.DownloadAnnouncementAttachment(Attachments, announcement, file.Id!.Value, admin)));
+        await _host.Call<IRepositoryService>(repository => repository.RemoveAnnouncementAttachment(Attachments, announcement, file.Id!.Value, admin));
+        await Assert.ThrowsAsync<NotFoundException>(() => _host.Call<IRepositoryService, (AnnoFilesDTO, Stream, string)>(repository => repository.DownloadAnnouncementAttachment(Attachments, announcement, file.Id!.Value, admin)));
     }
 
     [Fact]
@@ -133,7 +125,7 @@ public class RegistryTests : IClassFixture<HostFixture>
             group = await scope.ServiceProvider.GetRequiredService<ralreroContext>().LudzieTypies.Where(type => type.Kid == 2 && type.Nazwa == "Rada Gminy").Select(type => type.Id).SingleAsync();
         }
         var (session, point, _) = await NewSession(admin, group);
-        await Call<IRepositoryService>(repository => repository.AddAttachements(Attachments, point, Files("Uchwała budżetowa.pdf", "application/pdf", "Uchwała"), admin));
+        await _host.Call<IRepositoryService>(repository => repository.AddAttachements(Attachments, point, Files("Uchwała budżetowa.pdf", "application/pdf", "Uchwała"), admin));
         var attachment = Assert.Single(await PointAttachments(point, admin)).id!.Value;
         using (var scope = _host.Request())
         {
@@ -143,20 +135,20 @@ public class RegistryTests : IClassFixture<HostFixture>
             await context.SaveChangesAsync();
         }
 
-        await Call<IRegistryService>(registry => registry.SaveRegistry(attachment, point, session, new addAttachementToRegisterDTO { Name = "Uchwała nr XX/120/2026", IsPass = true, Number = 120 }, admin));
-        var saved = await Call<IRegistryService, addAttachementToRegisterDTO>(registry => registry.GetRegistryByIdAndAttachment(attachment, point));
+        await _host.Call<IRegistryService>(registry => registry.SaveRegistry(attachment, point, session, new addAttachementToRegisterDTO { Name = "Uchwała nr XX/120/2026", IsPass = true, Number = 120 }, admin));
+        var saved = await _host.Call<IRegistryService, addAttachementToRegisterDTO>(registry => registry.GetRegistryByIdAndAttachment(attachment, point));
         Assert.Equal(("Uchwała nr XX/120/2026", true, (int?)120), (saved.Name, saved.IsPass, saved.Number));
 
-        await Call<IRegistryService>(registry => registry.UpdateRegistry(attachment, point, new AttaRegisterDTO { Number = 120, LegalBasis = "art. 18 ust. 2 pkt 4 ustawy o samorządzie gminnym", Desc = "Budżet gminy", Valid = true, From = DateTime.Today }));
-        var details = await Call<IRegistryService, AttaRegisterDTO>(registry => registry.GetRegistryById(attachment));
+        await _host.Call<IRegistryService>(registry => registry.UpdateRegistry(attachment, point, new AttaRegisterDTO { Number = 120, LegalBasis = "art. 18 ust. 2 pkt 4 ustawy o samorządzie gminnym", Desc = "Budżet gminy", Valid = true, From = DateTime.Today }));
+        var details = await _host.Call<IRegistryService, AttaRegisterDTO>(registry => registry.GetRegistryById(attachment));
         Assert.Equal(("art. 18 ust. 2 pkt 4 ustawy o samorządzie gminnym", (bool?)true), (details.LegalBasis, details.Valid));
 
-        Assert.Equal("Podjęcie uchwały budżetowej", Assert.Single(await Call<IRegistryService, IEnumerable<RegisterItemDTO>>(registry => registry.GetRegistriesForSession(session))).PointName);
-        Assert.Contains(await Call<IRegistryService, IEnumerable<SimpleSessionListDTO>>(registry => registry.GetSessionForRegister(admin)), item => item.Id == session);
-        var found = await Call<IRegistryService, RegisterSearchResultDTO>(registry => registry.SearchRegistries(new PaginatedDataRequestDTO<RegisterSearchDTO> { Paginated = { Page = 1, ItemsPerPage = 20 }, Data = new RegisterSearchDTO { Session = session, SearchText = "budżetowej" } }, admin));
+        Assert.Equal("Podjęcie uchwały budżetowej", Assert.Single(await _host.Call<IRegistryService, IEnumerable<RegisterItemDTO>>(registry => registry.GetRegistriesForSession(session))).PointName);
+        Assert.Contains(await _host.Call<IRegistryService, IEnumerable<SimpleSessionListDTO>>(registry => registry.GetSessionForRegister(admin)), item => item.Id == session);
+        var found = await _host.Call<IRegistryService, RegisterSearchResultDTO>(registry => registry.SearchRegistries(new PaginatedDataRequestDTO<RegisterSearchDTO> { Paginated = { Page = 1, ItemsPerPage = 20 }, Data = new RegisterSearchDTO { Session = session, SearchText = "budżetowej" } }, admin));
         Assert.Equal(point, Assert.Single(found.Items).PointId);
 
-        await Call<IRegistryService>(registry => registry.SaveRegistry(attachment, point, session, new addAttachementToRegisterDTO { IsPass = false }, admin));
-        Assert.False((await Call<IRegistryService, addAttachementToRegisterDTO>(registry => registry.GetRegistryByIdAndAttachment(attachment, point))).IsPass);
+        await _host.Call<IRegistryService>(registry => registry.SaveRegistry(attachment, point, session, new addAttachementToRegisterDTO { IsPass = false }, admin));
+        Assert.False((await _host.Call<IRegistryService, addAttachementToRegisterDTO>(registry => registry.GetRegistryByIdAndAttachment(attachment, point))).IsPass);
     }
 }

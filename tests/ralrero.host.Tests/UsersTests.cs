@@ -52,6 +52,13 @@ public class UsersTests : IClassFixture<HostFixture>
     public static async Task<(int Lid, string Login)> NewAccount(HostFixture host, string email, string password)
     {
         var (_, admin) = await host.SignIn("admin", "admin1234");
+        using (var cleanup = host.Request())
+        {
+            // Konta z wcześniejszych przebiegów na tej samej bazie zwalniają licencje rady.
+            await cleanup.ServiceProvider.GetRequiredService<ralreroContext>().Uzytkownicies
+                .Where(account => account.Rid == 1 && account.Aktywny == true && (account.Nazwisko == "Konto" || account.Nazwisko.StartsWith("Zbiorowy")))
+                .ExecuteUpdateAsync(setters => setters.SetProperty(account => account.Aktywny, false));
+        }
         var lid = await NewContact(host, Unique("Konto"), email, 1);
         var login = Unique("konto");
         using var scope = host.Request();
@@ -240,11 +247,7 @@ public class UsersTests : IClassFixture<HostFixture>
         await Users(_host, users => users.RemindChangePasswordLater(user));
         Assert.Equal(new UserAccountErrorType?[] { UserAccountErrorType.NoEmailConfirmed }, await Warnings());
 
-        async Task<T> Settings<T>(Func<IUserSettingsService, Task<T>> job)
-        {
-            using var scope = _host.Request();
-            return await job(scope.ServiceProvider.GetRequiredService<IUserSettingsService>());
-        }
+        Task<T> Settings<T>(Func<IUserSettingsService, Task<T>> job) => _host.Call(job);
         async Task<(string?, string?)> Read() => await Settings(async settings => { var read = await settings.GetUserSettings(user.Kid!.Value, user.Id); return (read.UserReplyToEmail, read.UserEmailSenderName); });
 
         await Assert.ThrowsAsync<NotFoundException>(() => Settings(async settings => { await settings.UpdateUserAccountEmailSettings(new UserEmailAccountSettingsDTO { UserReplyToEmail = "zły adres", UserEmailSenderName = "Biuro" }, user); return 0; }));
