@@ -5,6 +5,17 @@
 ALTER TABLE "Glosowania" ALTER COLUMN "Genesis" DROP NOT NULL, ALTER COLUMN "GenesisData" DROP NOT NULL,
     ALTER COLUMN "Pin" DROP NOT NULL;
 
+-- Komisja Rewizyjna (radni 2, 3, 4): grupa sesji i głosowań testów tych zadań, której skład
+-- nie zmienia się w innych testach.
+INSERT INTO "LudzieTypies" ("Id", "Nazwa", "Typ", "Kid", "Aktywny", "Kolor", "Rejestr", "NazwaPosiedzenia",
+    "SygnaturaDomyslna", "MiejscePosiedzenia", "NumeracjaPosiedzen", "Posiedzenia", "Widoczny", "Kod",
+    "Numeracja1", "Numeracja2", "Numeracja3", "FormatNumeracjiPosiedzen", "TylkoDlaCzlonkow", "Dyskutanci",
+    "Gtemp", "Popkid", "ArmId", "OwnerId", "RalreroId")
+VALUES (18, 'Komisja Rewizyjna', 2, 1, true, '#375623', false, 'Posiedzenie Komisji Rewizyjnej', 'KR', 'Sala nr 12',
+    true, true, true, 'kr', 1, 1, 1, 1, false, true, false, 0, 0, 0, 0);
+INSERT INTO "LudzieWTypaches" ("Lid", "Tid") VALUES (2, 18), (3, 18), (4, 18);
+SELECT setval(pg_get_serial_sequence('"LudzieTypies"', 'Id'), (SELECT max("Id") FROM "LudzieTypies"));
+
 -- Kod odpowiedzi głosowania: baza nadaje go, gdy zapis go nie podaje (AddMultipleVotings).
 CREATE OR REPLACE FUNCTION ralrero_kod_odpowiedzi() RETURNS trigger
 LANGUAGE plpgsql AS $$
@@ -27,3 +38,14 @@ VALUES (1, 'Profil domyślny', 1, true, 1, false);
 SELECT setval(pg_get_serial_sequence('"DyskusjaProfiles"', 'Id'), (SELECT max("Id") FROM "DyskusjaProfiles"));
 INSERT INTO "DyskusjaTrybies" ("ProfileId", "IsBlock", "Wypowiedz1", "Wypowiedz2", "Wypowiedz3", "WypowiedzKolejna", "Typ", "Wylacz", "Gong")
 VALUES (1, false, 300, 180, 60, 60, 2, false, true), (1, false, 60, 60, 60, 60, 3, false, true), (1, false, 120, 60, 60, 60, 4, true, true);
+
+-- Typy kamer, mikrofony rady na pulpitach radnych z przypisanymi osobami i kartami NFC.
+INSERT INTO "KameraTypies" ("Id", "Manufactur", "Model", "Description") VALUES
+    (1, 'ONVIF', 'PTZ', 'Kamera obrotowa ONVIF'), (2, 'ONVIF', 'Stała', 'Kamera stała ONVIF');
+SELECT setval(pg_get_serial_sequence('"KameraTypies"', 'Id'), (SELECT max("Id") FROM "KameraTypies"));
+INSERT INTO "MikrofonyRadies" ("Id", "Mikrofon", "Rid", "Pleft", "Ptop", "Kod", "Serial", "Seatid", "Devicename", "Nfc", "Glosowanie", "Priorytet")
+VALUES (1, 1, 1, 0, 0, 'mik1', 'SN-0001', '1', 'Pulpit przewodniczącego', true, true, true),
+       (2, 2, 1, 0, 0, 'mik2', 'SN-0002', '2', 'Pulpit delegata', true, true, false),
+       (3, 3, 1, 0, 0, 'mik3', 'SN-0003', '3', 'Pulpit delegata', false, false, false);
+SELECT setval(pg_get_serial_sequence('"MikrofonyRadies"', 'Id'), (SELECT max("Id") FROM "MikrofonyRadies"));
+INSERT INTO "MikrofonyUzytkownicies" ("Mid", "Lid", "Nfc") VALUES (1, 2, 'nfc0002'), (2, 3, 'nfc0003');

@@ -14,7 +14,7 @@ public class PresenceTests : IClassFixture<HostFixture>
     public async Task Presence_is_saved_set_and_removed_kept_in_time_and_counted_in_the_attendance_report()
     {
         var (_, user) = await _host.SignIn("admin", "admin1234");
-        var sid = await SessionData.NewSession(_host, user, "Sesja z listą obecności", days: 45);
+        var sid = await SessionData.NewSession(_host, user, "Sesja z listą obecności", days: 45, group: 18);
         // Raport liczy wszystkie sesje tego dnia, także z wcześniejszych przebiegów: liczy się przyrost.
         var (council, before) = await Report(DateTime.Today.AddDays(45));
         Assert.Equal("Rada Miejska w Przykładowie", council);
@@ -48,7 +48,7 @@ public class PresenceTests : IClassFixture<HostFixture>
     private Task<(string, Dictionary<string, UserPresenceDTO>)> Report(DateTime day) =>
         _host.Call<IToolsService, (string, Dictionary<string, UserPresenceDTO>)>(async tools =>
         {
-            var (council, rows) = await tools.GetUsersPresence(1, 1, new GetPresenceDTO { DateFrom = day, DateTo = day, GroupId = 1 });
+            var (council, rows) = await tools.GetUsersPresence(1, 1, new GetPresenceDTO { DateFrom = day, DateTo = day, GroupId = 18 });
             return (council, rows.Where(row => row.LastName is "Kowalski" or "Nowak" or "Wiśniewski").ToDictionary(row => row.LastName!));
         });
 
@@ -56,7 +56,7 @@ public class PresenceTests : IClassFixture<HostFixture>
     public async Task Quorum_is_enabled_and_disabled_and_the_partial_result_lists_the_members()
     {
         var (_, user) = await _host.SignIn("admin", "admin1234");
-        var sid = await SessionData.NewSession(_host, user, "Sesja z kworum");
+        var sid = await SessionData.NewSession(_host, user, "Sesja z kworum", group: 18);
         await _host.Call<IPresenceService>(async presence =>
         {
             await presence.EnableQourum(1, 1, sid);

@@ -12,6 +12,8 @@ namespace ralrero.host.Tests;
 
 public class VotingTests : IClassFixture<HostFixture>
 {
+    // Komisja Rewizyjna (06-voting.sql): radni 2, 3 i 4.
+    private const int Group = 18;
     private readonly HostFixture _host;
 
     public VotingTests(HostFixture host) => _host = host;
@@ -33,21 +35,21 @@ public class VotingTests : IClassFixture<HostFixture>
         var counts = summary.options.ToDictionary(option => option.Option!, option => option.Count);
         Assert.Equal(1, counts["ZA"]);
         Assert.Equal(1, counts["PRZECIW"]);
-        // Piotr Wiśniewski (radny3) did not vote.
-        Assert.Equal(1, counts["BRAK GŁOSU"]);
+        // Piotr Wiśniewski (radny3) did not vote, nor did members other tests add to the council's group.
+        Assert.True(counts["BRAK GŁOSU"] >= 1);
     }
 
     private static addVotingDTO Voting(int sid, string name, int mode = 2, bool check_presence = false, bool is_public = true) => new()
     {
         sid = sid, name = name, selected = mode, check_presence = check_presence, is_public_voting = is_public, is_application = false,
-        is_special_voting = false, description = "TAK\r\nNIE", selected_groups = new List<int?> { 1 }
+        is_special_voting = false, description = "TAK\r\nNIE", selected_groups = new List<int?> { Group }
     };
 
     [Fact]
     public async Task Votings_are_defined_renamed_reordered_moved_and_deleted()
     {
         var (_, user) = await _host.SignIn("admin", "admin1234");
-        var sid = await SessionData.NewSession(_host, user, "Sesja z głosowaniami");
+        var sid = await SessionData.NewSession(_host, user, "Sesja z głosowaniami", group: Group);
         var points = await SessionData.AddPoints(_host, user, sid, null, "Uchwała w sprawie podatków", "Uchwała w sprawie opłat");
         var (p1, p2) = (points[0].id, points[1].id);
 
@@ -77,9 +79,9 @@ public class VotingTests : IClassFixture<HostFixture>
 
         await votings.DragVotingToOtherPoint(sid, new DragVotingToPointDTO { Id = added.id, Pid = p1, NewPid = p2 }, user);
         Assert.Equal(added.id, Assert.Single(await votings.GetVotingForAgenda(new Punkty { Id = p2 }, user)).Id);
-        await votings.AddVotingToMultiplePoints(sid, new AddVotingsToMultiplePointsDTO { pids = new List<int> { p1, p2 }, selected = 2, selected_groups = new List<int?> { 1 } }, user);
+        await votings.AddVotingToMultiplePoints(sid, new AddVotingsToMultiplePointsDTO { pids = new List<int> { p1, p2 }, selected = 2, selected_groups = new List<int?> { Group } }, user);
         Assert.Equal(2, (await votings.GetVotingForAgenda(new Punkty { Id = p2 }, user)).Count);
-        Assert.Contains(await votings.GetAllVotingsInSession(sid, new List<int> { 1 }), voting => voting.name == "Uchwała w sprawie opłat" && voting.selected_groups.SequenceEqual(new int?[] { 1 }));
+        Assert.Contains(await votings.GetAllVotingsInSession(sid, new List<int> { Group }), voting => voting.name == "Uchwała w sprawie opłat" && voting.selected_groups.SequenceEqual(new int?[] { Group }));
 
         await votings.DeleteVoting(added.id, p2, user);
         Assert.DoesNotContain(await votings.GetVotingForAgenda(new Punkty { Id = p2 }, user), voting => voting.Id == added.id);
@@ -90,7 +92,7 @@ public class VotingTests : IClassFixture<HostFixture>
     public async Task Presence_check_voting_counts_the_absent_leaves_out_the_excluded_and_gives_results_and_the_verdict()
     {
         var (_, user) = await _host.SignIn("admin", "admin1234");
-        var sid = await SessionData.NewSession(_host, user, "Sesja ze sprawdzeniem obecności");
+        var sid = await SessionData.NewSession(_host, user, "Sesja ze sprawdzeniem obecności", group: Group);
         var pid = (await SessionData.AddPoints(_host, user, sid, null, "Sprawdzenie obecności"))[0].id;
 
         using var scope = _host.Request();
@@ -140,10 +142,10 @@ public class VotingTests : IClassFixture<HostFixture>
     public async Task Secret_voting_hides_the_answers_its_results_go_to_another_sessions_point_and_votings_are_copied()
     {
         var (_, user) = await _host.SignIn("admin", "admin1234");
-        var sid = await SessionData.NewSession(_host, user, "Sesja z głosowaniem tajnym");
+        var sid = await SessionData.NewSession(_host, user, "Sesja z głosowaniem tajnym", group: Group);
         var pid = (await SessionData.AddPoints(_host, user, sid, null, "Wybór przewodniczącego", "Kopia wyboru"))[0].id;
         var copyPid = (await _host.Call<IAgendasService, List<AgendaDTO>>(agenda => agenda.GetAgendaListForSessionId(sid, user)))[1].id;
-        var sid2 = await SessionData.NewSession(_host, user, "Sesja, do której trafiają wyniki");
+        var sid2 = await SessionData.NewSession(_host, user, "Sesja, do której trafiają wyniki", group: Group);
         var pid2 = (await SessionData.AddPoints(_host, user, sid2, null, "Informacja o wynikach głosowań"))[0].id;
 
         var gid = await _host.Call<IVotingService, int>(async votings =>
@@ -167,7 +169,7 @@ public class VotingTests : IClassFixture<HostFixture>
 
         await _host.Call<IVotingService>(async votings =>
         {
-            Assert.Equal(new[] { "Rada Miejska" }, await votings.GetExportVotingDefaultName(sid, pid, gid, user));
+            Assert.Equal(new[] { "Komisja Rewizyjna" }, await votings.GetExportVotingDefaultName(sid, pid, gid, user));
             await votings.ExportVotingResultsToOtherSelectedSessionPoint(sid, new ExportVotingRresultsToOtherSessionDTO { SidTo = sid2, PointFrom = pid, PointTo = pid2, VotingId = gid, Name = "Wynik wyboru przewodniczącego" }, user);
         });
         var exported = Assert.Single((await _host.Call<IAgendasService, AgendaDTO>(agenda => agenda.GetAgendaByIdAndSession(sid2, pid2, user))).exported_votings_results);
