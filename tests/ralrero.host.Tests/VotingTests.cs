@@ -82,6 +82,9 @@ public class VotingTests : IClassFixture<HostFixture>
         await votings.AddVotingToMultiplePoints(sid, new AddVotingsToMultiplePointsDTO { pids = new List<int> { p1, p2 }, selected = 2, selected_groups = new List<int?> { Group } }, user);
         Assert.Equal(2, (await votings.GetVotingForAgenda(new Punkty { Id = p2 }, user)).Count);
         Assert.Contains(await votings.GetAllVotingsInSession(sid, new List<int> { Group }), voting => voting.name == "Uchwała w sprawie opłat" && voting.selected_groups.SequenceEqual(new int?[] { Group }));
+        Assert.Equal(new int?[] { 1, 2 }, (await votings.GetVotingsMetadata(new[] { p2 })).Select(voting => voting.Mode!.Id).Order());
+        await votings.UpdateVotingsGroupsForSession(new List<int> { 2 }, sid);
+        Assert.All(await votings.GetAllVotingsInSession(sid, new List<int> { 2 }), voting => Assert.Equal(new int?[] { 2 }, voting.selected_groups));
 
         await votings.DeleteVoting(added.id, p2, user);
         Assert.DoesNotContain(await votings.GetVotingForAgenda(new Punkty { Id = p2 }, user), voting => voting.Id == added.id);
