@@ -18,7 +18,7 @@ VALUES ('Rada Gminy', 1, 2, true, true, true, true, true, 1, 1, 1, 1, false, tru
 
 INSERT INTO "Ludzies" ("Typ", "Imie", "Nazwisko", "Email", "Telefon", "Aktywny", "CzasDodania",
     "MandatAktywny", "Pglos", "Sid", "Utemp", "Oldid", "Olduid", "Waga", "Tytul")
-VALUES (1, 'Ewa', 'Gminna', 'admin2@ralrero.local', '500000005', true, LOCALTIMESTAMP, false, false, 0, false, 0, 0, 1, '');
+VALUES (1, 'Ewa', 'Gminna', 'admin2@ralrero.local', '500000005', true, LOCALTIMESTAMP - interval '1 day', false, false, 0, false, 0, 0, 1, '');
 
 INSERT INTO uzytkownicy (imie, nazwisko, login, haslo, haslo_new, npass, lpass, pin, pin_nowy, autoryzacja_numer, ip, qrcode, email, email_confirmed, lid, kid, rid,
     sid, aktywny, advocem, autoryzacja_sms, eksport, informator, komisje, komunikator, odbieranie_plikow,

@@ -58,7 +58,7 @@ public class InterpellationsTests : IClassFixture<HostFixture>
         Assert.Equal(("Piotr Wiśniewski", "zapytania", "Treść poprawiona."), (listed.Author, listed.TypeName, listed.Body));
 
         await Call(interpellations => interpellations.DeleteInterpellation(id));
-        Assert.DoesNotContain((await Call(interpellations => interpellations.GetAllInterpellationsAsync(1, admin))).Interpellations!, item => item.Id == id);
+        Assert.DoesNotContain((await Call(interpellations => interpellations.GetAllInterpellationsAsync(1, admin))).Interpellations ?? new List<InterpellationItemDTO>(), item => item.Id == id);
         await Assert.ThrowsAsync<InvalidDataException>(() => Call(interpellations => interpellations.DeleteInterpellation(id)));
     }
 
@@ -66,6 +66,12 @@ public class InterpellationsTests : IClassFixture<HostFixture>
     public async Task Attachment_is_uploaded_downloaded_and_removed()
     {
         var (admin, id, _) = await NewInterpellation();
+        var folder = Path.Combine(BasePath, "interpelacje", "1", id.ToString());
+        if (Directory.Exists(folder))
+        {
+            // Pliki po bazie wczytanej od nowa, której interpelacje mają te same numery.
+            Directory.Delete(folder, true);
+        }
         var bytes = System.Text.Encoding.UTF8.GetBytes("Zdjęcia uszkodzonych latarni");
         var files = new FormFileCollection { new FormFile(new MemoryStream(bytes), 0, bytes.Length, "files", "latarnie ul. Lipowa.pdf") };
 
@@ -83,7 +89,6 @@ public class InterpellationsTests : IClassFixture<HostFixture>
 
         await Call(interpellations => interpellations.RemoveInterpellationAttachment(BasePath, id, attachment.Id, admin));
         Assert.Empty(await Call(interpellations => interpellations.GetInterpellationAttachments(id)));
-        var folder = Path.Combine(BasePath, "interpelacje", "1", id.ToString());
         Assert.EndsWith(".pdf.removed", Assert.Single(Directory.GetFiles(folder)));
     }
 }
