@@ -169,6 +169,10 @@ public class UsersTests : IClassFixture<HostFixture>
         Assert.Equal((true, 300), (settings.AutolockEnable, settings.AutolockInterval));
         Assert.Equal(300, (await Users(_host, users => users.GetUserAccountSettings(lid))).AutolockInterval);
 
+        Assert.Equal(8, (await Users(_host, users => users.GetUserCode(user))).Length);
+        Assert.True(await _host.Call<IGroupsService, bool>(groups => groups.UpdateUserAvatar(new ImageDTO { Image = "data:image/jpeg;base64,/9j/2wBD" }, user)));
+        Assert.Equal(Convert.FromBase64String("/9j/2wBD"), File.ReadAllBytes(Path.Combine("media", "users", lid + ".jpg")));
+
         var (_, again) = await _host.SignIn(login, "nowe12345");
         using var scope = _host.Request();
         Assert.True(await scope.ServiceProvider.GetRequiredService<IAuthService>().UnlockApplication("4321", again));
