@@ -1,12 +1,12 @@
 -- Użytkownicy, grupy, ustawienia, wiadomości, interpelacje i rejestry: to, czego te zadania
 -- potrzebują poza schematem z modelu.
 
--- Druga rada z własną kadencją i pulą licencji z rekordu rady (1 + 0), grupą z rejestrem uchwał
+-- Druga rada z własną kadencją i pulą licencji z rekordu rady (2 + 0), grupą z rejestrem uchwał
 -- oraz jej administrator:
 -- login admin2, hasło admin21234, PIN 2222.
 INSERT INTO "RadyMiejskies" ("Id", "Nazwa", "Domena", "Klient", "Licencje", "LicencjeAdmin", "Miasto",
     "Sms", "Glosowanie", "Informator", "Interpelacje", "Dyskusja", "Biplo", "Dicentis")
-VALUES (2, 'Rada Gminy Małe Przykładowo', 'male-przykladowo.example', 1, 1, 0, 'Małe Przykładowo', 1, 1, 1, 1, 1, 0, false);
+VALUES (2, 'Rada Gminy Małe Przykładowo', 'male-przykladowo.example', 1, 2, 0, 'Małe Przykładowo', 1, 1, 1, 1, 1, 0, false);
 INSERT INTO "RadaKadencjes" ("Id", "Rid", "Kod", "RokOd") VALUES (2, 2, 'k2024mpr', 2024);
 SELECT setval(pg_get_serial_sequence('"RadyMiejskies"', 'Id'), (SELECT max("Id") FROM "RadyMiejskies"));
 SELECT setval(pg_get_serial_sequence('"RadaKadencjes"', 'Id'), (SELECT max("Id") FROM "RadaKadencjes"));

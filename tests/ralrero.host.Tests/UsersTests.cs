@@ -113,7 +113,7 @@ public class UsersTests : IClassFixture<HostFixture>
     [Fact]
     public async Task Login_account_is_refused_past_the_council_licence_pool_until_an_account_is_switched_off()
     {
-        // Rada Gminy Małe Przykładowo: 1 + 0 licencji, konto admin2. Liczba kont jest brana przed dodaniem.
+        // Rada Gminy Małe Przykładowo: 2 + 0 licencji, konto admin2 i jedno nowe.
         var (_, admin) = await _host.SignIn("admin2", "admin21234");
         int group;
         using (var scope = _host.Request())
@@ -130,7 +130,7 @@ public class UsersTests : IClassFixture<HostFixture>
             var users = scope.ServiceProvider.GetRequiredService<IUserService>();
             var firstAccount = await users.AddOrEditUserLoginData(first, Account(first), admin);
             var refused = await Assert.ThrowsAsync<LicenceExceededException>(() => users.AddOrEditUserLoginData(second, Account(second), admin));
-            Assert.Equal(2, refused.AvailableLicence);
+            Assert.Equal(3, refused.AvailableLicence);
 
             // Konto wyłączone w uprawnieniach zwalnia licencję.
             var edit = await users.GetUseeToEdit(first, admin);
@@ -211,7 +211,7 @@ public class UsersTests : IClassFixture<HostFixture>
         var (_, admin) = await _host.SignIn("admin2", "admin21234");
 
         Assert.Contains(await Users(_host, users => users.GetClientAdministrators(admin)), administrator => administrator.Login == "admin2");
-        Assert.Equal((1, 0), (await Users(_host, users => users.GetAvailableLicenses(admin)), await Users(_host, users => users.GetAvailableAdminLicenses(admin))));
+        Assert.Equal((2, 0), (await Users(_host, users => users.GetAvailableLicenses(admin)), await Users(_host, users => users.GetAvailableAdminLicenses(admin))));
 
         var header = Unique("Zaproszenie ");
         await Users(_host, users => users.SetAdminUserInvitationData(admin, header, "Z poważaniem"));

@@ -200,12 +200,12 @@ namespace ralrero.data.Services
 
         /// <summary>
         /// The same check as UserService.AddUserLoginData: the active accounts of the cadence
-        /// before the new one, against the council's licences.
+        /// with the new one, against the council's licences.
         /// </summary>
         private async Task CheckLicence(int kid, int rid)
         {
             var currentAllUsers = await _ralreRoRepository.Uzytkownicies.CountAsyncWithoutServiceUsers(kid, rid);
-            await _licenses.ValidateAvailableLicenses(currentAllUsers, rid);
+            await _licenses.ValidateAvailableLicenses(currentAllUsers + 1, rid);
         }
 
         private async Task CopyTemplate(int templateId, int oldKid, int newKid, Dictionary<int, int> groupMap)

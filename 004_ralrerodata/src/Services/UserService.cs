@@ -568,7 +568,7 @@ public sealed partial class UserService : BaseService, IUserService
         int currentAllUsers = await _ralreRoRepository.Uzytkownicies
             .CountAsyncWithoutServiceUsers((int)currentUser.Kid, (int)currentUser.Rid);
 
-        await _licenses.ValidateAvailableLicenses(currentAllUsers, (int)currentUser.Rid);
+        await _licenses.ValidateAvailableLicenses(currentAllUsers + 1, (int)currentUser.Rid);
 
         string userFromLudzieEmail = await _ralreRoRepository.Ludzies.Where(x => x.Id == userId && x.Aktywny.Value)
             .Select(x => x.Email)
