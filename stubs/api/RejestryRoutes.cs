@@ -419,7 +419,7 @@ static class RejestryRoutes
     // CRLF-ended lines as one "#$%&"-separated list.
     static string List(string lines) => string.Join(Field, lines.Split("\r\n", StringSplitOptions.RemoveEmptyEntries));
 
-    static string Enc(object? text) => WebUtility.HtmlEncode(Convert.ToString(text, CultureInfo.InvariantCulture));
+    static string Enc(object? text) => WebUtility.HtmlEncode(Convert.ToString(text, CultureInfo.InvariantCulture) ?? "");
 
     static string Js(object text) => ((string)text).Replace("\\", "\\\\").Replace("'", "\\'");
 
