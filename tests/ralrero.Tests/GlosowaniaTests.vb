@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports Xunit
 Imports ralrero
@@ -10,67 +9,16 @@ Imports ralrero
 ''' </summary>
 <Collection("globalne")>
 Public Class GlosowaniaTests
-    Implements IClassFixture(Of SerwerApi), IDisposable
-
-    Private ReadOnly poprzedni_proxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
+    Inherits Wspolne
 
     Public Sub New(serwer As SerwerApi)
-        Net.WebRequest.DefaultWebProxy = New Net.WebProxy(serwer.Proxy)
-        apiurl = Global.ralrero.My.MySettings.Default.api_url
-        api_url = apiurl
-        tryb_niewidzacy = False
-        Global.ralrero.My.MySettings.Default.uid = 0
-        Global.ralrero.My.MySettings.Default.autoklucz = ""
-        uid = 0
-        Okna.Form1.Show()
-        Application.DoEvents()
-        Okna.Logowanie.UsernameTextBox.Text = "sekretarz"
-        Okna.Logowanie.PasswordTextBox.Text = "sesja2024"
-        Okna.Logowanie.OK.PerformClick()
+        MyBase.New(serwer)
         Okna.Form1.otworz_posiedzenie(101)
     End Sub
 
-    Private Shared ReadOnly Property Okna As Global.ralrero.My.MyProject.MyForms
-        Get
-            Return Global.ralrero.My.MyProject.Forms
-        End Get
-    End Property
-
-    ''' <summary>
-    ''' Uruchamia dzialanie; okno o podanej nazwie typu, gdy się pokaże (okno modalne, komunikat),
-    ''' dostaje akcję. Zwraca treść komunikatu (MessageBox), jeśli to był komunikat.
-    ''' </summary>
-    Private Shared Function Gdy_okno(nazwa As String, akcja As Action(Of Form), dzialanie As Action) As String
-        Dim komunikat As String = Nothing
-        Using zegar As New Timer With {.Interval = 100}
-            AddHandler zegar.Tick,
-                Sub()
-                    For Each okno As Form In Application.OpenForms
-                        If okno.GetType().Name = nazwa AndAlso okno.Visible Then
-                            zegar.Stop()
-                            Dim pole As FieldInfo = okno.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                            If pole IsNot Nothing Then komunikat = CStr(pole.GetValue(okno))
-                            akcja(okno)
-                            Exit For
-                        End If
-                    Next
-                End Sub
-            zegar.Start()
-            dzialanie()
-        End Using
-        Return komunikat
-    End Function
-
-    ' strona serwera pobrana tak, jak pobrałaby ją przeglądarka okna
-    Private Shared Function Strona(adres As String) As String
-        Using wc As New Net.WebClient With {.Encoding = Text.Encoding.UTF8}
-            Return wc.DownloadString(adres)
-        End Using
-    End Function
-
     ' adres strony serwera z danymi zalogowanego użytkownika, jak buduje go panel głosowania
     Private Shared Function Glosuj3(params As String) As String
-        Return Strona(apiurl & "/v7/glosuj3.asp?" & params & "&v=" & wersja_aplikacji & "&ukod=" & ukod & "&kid=" & kadencja & "&uid=" & uid)
+        Return Pobierz(apiurl & "/v7/glosuj3.asp?" & params & "&v=" & wersja_aplikacji & "&ukod=" & ukod & "&kid=" & kadencja & "&uid=" & uid)
     End Function
 
     <Fact>
@@ -105,9 +53,7 @@ Public Class GlosowaniaTests
         Assert.True(panel.bRozpocznij.Enabled)
         Glosuj3("akcja=start&gid=2&sid=101&ukryj=0&astart=0&azamykanie=1")
 
-        Dim komunikat As String = Gdy_okno("MessageBoxForm", Sub(okno) okno.DialogResult = DialogResult.Yes,
-                                           Sub() f.GłosowanieToolStripMenuItem1.PerformClick())
-        Assert.StartsWith("Tak - głos za", komunikat)
+        Assert.StartsWith("Tak - głos za", Assert.Single(Z_oknami(Sub() f.GłosowanieToolStripMenuItem1.PerformClick())))
 
         Dim wynik As String = Glosuj3("akcja=zapisz&gid=2&sid=101&ukryj=0&azamykanie=1")
         Assert.Contains("<td id=""wynik1"">1</td>", wynik)
@@ -117,24 +63,23 @@ Public Class GlosowaniaTests
 
     <Fact>
     Public Sub OwnVote_WithoutARunningVote_SaysThereIsNone()
-        Dim komunikat As String = Gdy_okno("MessageBoxForm", Sub(okno) okno.DialogResult = DialogResult.OK,
-                                           Sub() Okna.Form1.GłosowanieToolStripMenuItem1.PerformClick())
-        Assert.Equal("Brak aktywnych głosowań.", komunikat)
+        Assert.Equal({"Brak aktywnych głosowań."}, Z_oknami(Sub() Okna.Form1.GłosowanieToolStripMenuItem1.PerformClick(), odpowiedz:=DialogResult.OK))
     End Sub
 
     <Fact>
     Public Sub VoteMenu_OnASavedVote_RenamesIt()
         Dim f As Form1 = Okna.Form1
         f.cm_zid = 1
-        Gdy_okno("glosowanie_zakonczone_ustawienia",
-                 Sub(okno)
-                     Dim u As glosowanie_zakonczone_ustawienia = CType(okno, glosowanie_zakonczone_ustawienia)
-                     Assert.Equal("2026-12-17 10:07:00", u.czas_zakonczenia.Text)
-                     u.nazwa.Text = "Przyjęcie zmienionego porządku obrad"
-                     u.Button1.PerformClick()
-                 End Sub,
-                 Sub() f.cmenu_glosowanie.PerformClick())
+        Dim czas As String = Nothing
+        Z_oknami(Sub() f.cmenu_glosowanie.PerformClick(), New Dictionary(Of Type, Action(Of Form)) From {
+            {GetType(glosowanie_zakonczone_ustawienia), Sub(o)
+                                                             Dim u As glosowanie_zakonczone_ustawienia = CType(o, glosowanie_zakonczone_ustawienia)
+                                                             czas = u.czas_zakonczenia.Text
+                                                             u.nazwa.Text = "Przyjęcie zmienionego porządku obrad"
+                                                             u.Button1.PerformClick()
+                                                         End Sub}})
 
+        Assert.Equal("2026-12-17 10:07:00", czas)
         Assert.StartsWith("Przyjęcie zmienionego porządku obrad" & vbCrLf, getURL("/v10/otworz_glosowanie_zakonczone.asp", "gid=1"))
     End Sub
 
@@ -158,14 +103,13 @@ Public Class GlosowaniaTests
         Dim f As Form1 = Okna.Form1
         f.cm_zid = 902
         Dim punkt As String = Nothing
-        Gdy_okno("uchwala_numer",
-                 Sub(okno)
-                     Dim u As uchwala_numer = CType(okno, uchwala_numer)
-                     punkt = u.nazwa_punktu.Text & " / " & u.nazwa_zalacznika.Text & " / " & u.numer_uchwaly.Text
-                     u.OK_Button.PerformClick()
-                     u.Cancel_Button.PerformClick()
-                 End Sub,
-                 Sub() f.cmenu_zatwierdz_uchwale.PerformClick())
+        Z_oknami(Sub() f.cmenu_zatwierdz_uchwale.PerformClick(), New Dictionary(Of Type, Action(Of Form)) From {
+            {GetType(uchwala_numer), Sub(o)
+                                          Dim u As uchwala_numer = CType(o, uchwala_numer)
+                                          punkt = u.nazwa_punktu.Text & " / " & u.nazwa_zalacznika.Text & " / " & u.numer_uchwaly.Text
+                                          u.OK_Button.PerformClick()
+                                          u.Cancel_Button.PerformClick()
+                                      End Sub}})
 
         Assert.Equal("Uchwała w sprawie budżetu miasta na rok 2027 / Projekt uchwały budżetowej / 1", punkt)
         ' zatwierdzonej uchwały nie można zatwierdzić ponownie ani oznaczyć jako niepodjętej
@@ -203,7 +147,7 @@ Public Class GlosowaniaTests
         f.zarzadzanie_dyskusja.PerformClick()
 
         Assert.Contains(Application.OpenForms.Cast(Of Form)(), Function(okno) okno.Text = "Zarządzanie dyskusją")
-        Assert.Contains("<li id=""d21"">Maria Nowak", Strona(adres_strony("/v7/dyskusja.asp", "sid=101")))
+        Assert.Contains("<li id=""d21"">Maria Nowak", Pobierz(adres_strony("/v7/dyskusja.asp", "sid=101")))
     End Sub
 
     <Fact>
@@ -214,21 +158,12 @@ Public Class GlosowaniaTests
 
         ' członkowie rady z listy obecności; kworum to więcej niż połowa z nich
         Dim lista As String = adres_strony("/v7/obecnosc.asp", "sid=101")
-        Dim lidy As List(Of String) = Text.RegularExpressions.Regex.Matches(Strona(lista), "id=""o(\d+)""").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Groups(1).Value).ToList()
+        Dim lidy As List(Of String) = Text.RegularExpressions.Regex.Matches(Pobierz(lista), "id=""o(\d+)""").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Groups(1).Value).ToList()
         For i As Integer = 0 To lidy.Count \ 2 - 1
-            Strona(lista & "&lid=" & lidy(i) & "&obecny=1")
+            Pobierz(lista & "&lid=" & lidy(i) & "&obecny=1")
         Next
-        Assert.Contains("<h1 id=""kworum"">Brak kworum</h1>", Strona(adres_strony("/v7/kworum.asp", "sid=101")))
-        Strona(lista & "&lid=" & lidy(lidy.Count \ 2) & "&obecny=1")
-        Assert.Contains("<h1 id=""kworum"">Jest kworum</h1>", Strona(adres_strony("/v7/kworum.asp", "sid=101")))
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each okno As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If okno IsNot Okna.Form1 Then okno.Close()
-        Next
-        Okna.Form1 = Nothing
-        Okna.Logowanie = Nothing
-        Net.WebRequest.DefaultWebProxy = poprzedni_proxy
+        Assert.Contains("<h1 id=""kworum"">Brak kworum</h1>", Pobierz(adres_strony("/v7/kworum.asp", "sid=101")))
+        Pobierz(lista & "&lid=" & lidy(lidy.Count \ 2) & "&obecny=1")
+        Assert.Contains("<h1 id=""kworum"">Jest kworum</h1>", Pobierz(adres_strony("/v7/kworum.asp", "sid=101")))
     End Sub
 End Class

@@ -1,5 +1,4 @@
 Imports System.Diagnostics
-Imports System.Reflection
 Imports System.Runtime.ExceptionServices
 Imports System.Windows.Forms
 Imports Xunit
@@ -12,9 +11,8 @@ Imports ralrero
 ''' </summary>
 <Collection("globalne")>
 Public Class KontaktyTests
-    Implements IClassFixture(Of SerwerApi), IDisposable
+    Inherits Wspolne
 
-    Private ReadOnly poprzedni_proxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
     ' kroki w oknach modalnych: warunek na okno i akcja w nim, po kolei
     Private ReadOnly kroki As New Queue(Of KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form)))
     Private ReadOnly bledy As New List(Of ExceptionDispatchInfo)
@@ -22,22 +20,8 @@ Public Class KontaktyTests
     Private w_toku As Integer = 0
 
     Public Sub New(serwer As SerwerApi)
-        Net.WebRequest.DefaultWebProxy = New Net.WebProxy(serwer.Proxy)
-        apiurl = Global.ralrero.My.MySettings.Default.api_url
-        uid = 0
-        Global.ralrero.My.MySettings.Default.uid = 0
-        Global.ralrero.My.MySettings.Default.autoklucz = ""
-        Okna.Form1.Show()
-        Okna.Logowanie.UsernameTextBox.Text = "sekretarz"
-        Okna.Logowanie.PasswordTextBox.Text = "sesja2024"
-        Okna.Logowanie.OK.PerformClick()
+        MyBase.New(serwer)
     End Sub
-
-    Private Shared ReadOnly Property Okna As Global.ralrero.My.MyProject.MyForms
-        Get
-            Return Global.ralrero.My.MyProject.Forms
-        End Get
-    End Property
 
     ' Okno kontaktów z menu Korespondencja głównego okna.
     Private Shared Function Otworz_kontakty() As kontakty
@@ -62,7 +46,7 @@ Public Class KontaktyTests
         kroki.Enqueue(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(
             Function(f) f.GetType().Name = "MessageBoxForm",
             Sub(f)
-                komunikaty.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                komunikaty.Add(Tresc(f))
                 f.DialogResult = odpowiedz
             End Sub))
     End Sub
@@ -295,25 +279,5 @@ Public Class KontaktyTests
         Dim tytuly = Application.OpenForms.Cast(Of Form)().Select(Function(f) f.Text).ToList()
         Assert.Contains("Aktywność użytkowników", tytuly)
         Assert.Contains("Raporty obecności", tytuly)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        ' najpierw okna dialogowe, także ukryte: ich właścicielem jest okno, które je otworzyło
-        Okna.edycja_kontaktu = Nothing
-        Okna.ludzie_grupy = Nothing
-        Okna.edycja_grupy = Nothing
-        Okna.nowagrupa = Nothing
-        Okna.uprawnienia_globalne = Nothing
-        Okna.Dialog1 = Nothing
-        Okna.adresaci = Nothing
-        For Each okno As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            okno.Dispose()
-        Next
-        Okna.Form1 = Nothing
-        Okna.Logowanie = Nothing
-        Okna.kontakty = Nothing
-        Net.WebRequest.DefaultWebProxy = poprzedni_proxy
-        Global.ralrero.My.MySettings.Default.uid = 0
-        Global.ralrero.My.MySettings.Default.autoklucz = ""
     End Sub
 End Class

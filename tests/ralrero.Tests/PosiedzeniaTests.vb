@@ -11,39 +11,22 @@ Imports ralrero
 ''' </summary>
 <Collection("globalne")>
 Public Class PosiedzeniaTests
-    Implements IClassFixture(Of SerwerApi), IDisposable
+    Inherits Wspolne
 
-    Private ReadOnly poprzedni_proxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
     Private ReadOnly poprzednia_kultura As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
     Private ReadOnly komunikaty As New List(Of String)
     Private ReadOnly folder As String = Path.GetDirectoryName(GetType(Form1).Assembly.Location)
 
     Public Sub New(serwer As SerwerApi)
+        MyBase.New(serwer, False)
         ' polski użytkownik: pola dat (DateTimePicker) przyjmują krótką datę dd.MM.yyyy
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("pl-PL")
         ' folder programu (My.Application.Info) to folder ralrero.exe, nie programu uruchamiającego testy
         GetType(Microsoft.VisualBasic.ApplicationServices.ApplicationBase).GetField("m_AssemblyInfo", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(
             Global.ralrero.My.MyProject.Application, New Microsoft.VisualBasic.ApplicationServices.AssemblyInfo(GetType(Form1).Assembly))
-        Net.WebRequest.DefaultWebProxy = New Net.WebProxy(serwer.Proxy)
-        apiurl = Global.ralrero.My.MySettings.Default.api_url
-        api_url = apiurl
-        tryb_niewidzacy = False
-        Global.ralrero.My.MySettings.Default.uid = 0
-        Global.ralrero.My.MySettings.Default.autoklucz = ""
-        uid = 0
         Okna.Form1.Show()
-        With Okna.Logowanie
-            .UsernameTextBox.Text = "sekretarz"
-            .PasswordTextBox.Text = "sesja2024"
-            .OK.PerformClick()
-        End With
+        Zaloguj("sekretarz", "sesja2024")
     End Sub
-
-    Private Shared ReadOnly Property Okna As Global.ralrero.My.MyProject.MyForms
-        Get
-            Return Global.ralrero.My.MyProject.Forms
-        End Get
-    End Property
 
     Private Shared ReadOnly Property f As Form1
         Get
@@ -52,38 +35,14 @@ Public Class PosiedzeniaTests
     End Property
 
     ''' <summary>
-    ''' Wykonuje akcję; okno modalne, które przy tym się otworzy, dostaje obsługa, a komunikaty
-    ''' (MessageBox) trafiają do listy komunikaty i są zamykane.
+    ''' Wykonuje akcję; okno typu T, które przy tym się otworzy, dostaje obsługa (nieudana obsługa
+    ''' zamyka okno, żeby test się nie zawiesił), a komunikaty (MessageBox) trafiają do listy komunikaty
+    ''' i są zamykane.
     ''' </summary>
-    Private Sub Wykonaj(akcja As Action, Optional obsluga As Action(Of Form) = Nothing)
-        Dim obsluzone As New HashSet(Of Form)
-        Dim blad As Exception = Nothing
-        Using zegar As New Timer With {.Interval = 100}
-            AddHandler zegar.Tick,
-                Sub()
-                    For Each okno As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                        If okno.GetType().Name = "MessageBoxForm" AndAlso obsluzone.Add(okno) Then
-                            komunikaty.Add(CStr(okno.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(okno)))
-                            okno.DialogResult = DialogResult.OK
-                        ElseIf okno.Modal AndAlso obsluga IsNot Nothing AndAlso obsluzone.Add(okno) Then
-                            ' poza zdarzeniem zegara, bo okno pokaże własne komunikaty; nieudana
-                            ' obsługa zamyka okno, żeby test się nie zawiesił
-                            okno.BeginInvoke(New MethodInvoker(
-                                Sub()
-                                    Try
-                                        obsluga(okno)
-                                    Catch ex As Exception
-                                        blad = ex
-                                        okno.Close()
-                                    End Try
-                                End Sub))
-                        End If
-                    Next
-                End Sub
-            zegar.Start()
-            akcja()
-        End Using
-        If blad IsNot Nothing Then Throw New Xunit.Sdk.XunitException("Obsługa okna: " & blad.Message)
+    Private Sub Wykonaj(Of T As Form)(akcja As Action, obsluga As Action(Of T))
+        Dim bledy As New List(Of Exception)
+        komunikaty.AddRange(Z_oknami(akcja, New Dictionary(Of Type, Action(Of Form)) From {{GetType(T), Sub(okno) obsluga(CType(okno, T))}}, bledy, DialogResult.OK))
+        If bledy.Count > 0 Then Throw New Xunit.Sdk.XunitException("Obsługa okna: " & bledy(0).Message)
     End Sub
 
     Private Shared Function Pozycja(menu As ToolStripMenuItem, tekst As String) As ToolStripMenuItem
@@ -96,9 +55,8 @@ Public Class PosiedzeniaTests
 
     <Fact>
     Public Sub NowaSesja_ZapisanaNaSerwerze_JestWMenuSesje()
-        Wykonaj(Sub() Pozycja(f.menu_sesje, "Nowa sesja...").PerformClick(),
-            Sub(okno)
-                Dim s As dodaj_nowa_sesje = CType(okno, dodaj_nowa_sesje)
+        Wykonaj(Of dodaj_nowa_sesje)(Sub() Pozycja(f.menu_sesje, "Nowa sesja...").PerformClick(),
+            Sub(s)
                 Assert.Equal("Dodawanie sesji", s.Text)
                 Assert.Equal("14", s.numer_sesji.Text)
                 s.termin.Value = New Date(2027, 2, 18)
@@ -113,9 +71,8 @@ Public Class PosiedzeniaTests
 
     <Fact>
     Public Sub NowaSesja_ZajetyNumer_MowiOTym_IOknoZostaje()
-        Wykonaj(Sub() Pozycja(f.menu_sesje, "Nowa sesja...").PerformClick(),
-            Sub(okno)
-                Dim s As dodaj_nowa_sesje = CType(okno, dodaj_nowa_sesje)
+        Wykonaj(Of dodaj_nowa_sesje)(Sub() Pozycja(f.menu_sesje, "Nowa sesja...").PerformClick(),
+            Sub(s)
                 s.numer_sesji.Text = "12"
                 s.OK_Button.PerformClick()
                 Assert.True(s.Visible)
@@ -129,9 +86,8 @@ Public Class PosiedzeniaTests
     <Fact>
     Public Sub NowePosiedzenieKomisji_ZapisaneNaSerwerze()
         Dim komisja As ToolStripMenuItem = CType(f.menu_komisje.DropDownItems.Find("grupa4", False).Single(), ToolStripMenuItem)
-        Wykonaj(Sub() Pozycja(komisja, "Nowe posiedzenie...").PerformClick(),
-            Sub(okno)
-                Dim p As dodaj_nowe_posiedzenie = CType(okno, dodaj_nowe_posiedzenie)
+        Wykonaj(Of dodaj_nowe_posiedzenie)(Sub() Pozycja(komisja, "Nowe posiedzenie...").PerformClick(),
+            Sub(p)
                 Assert.Equal("Komisja Budżetowa", p.komisja.Text)
                 p.termin.Value = New Date(2027, 1, 12)
                 p.godzina.Text = "12:00"
@@ -149,9 +105,8 @@ Public Class PosiedzeniaTests
         Pozycja(komisja, "Posiedzenie Komisji Budżetowej nr 5 z dnia 2026-12-15").PerformClick()
         Assert.Equal(102, aktywna_sesja)
 
-        Wykonaj(Sub() f.UstawieniaToolStripMenuItem1.PerformClick(),
-            Sub(okno)
-                Dim p As edycja_posiedzenia = CType(okno, edycja_posiedzenia)
+        Wykonaj(Of edycja_posiedzenia)(Sub() f.UstawieniaToolStripMenuItem1.PerformClick(),
+            Sub(p)
                 Assert.Equal("KB.0012.5.2026", p.sygnatura.Text)
                 Assert.Equal("12:00", p.godzina.Text)
                 p.godzina.Text = "13:30"
@@ -166,9 +121,8 @@ Public Class PosiedzeniaTests
     Public Sub NowePosiedzenieZarzadu_ZMenuZarzad_JestWMenuPoZapisaniu()
         Assert.Contains("Posiedzenie Zarządu nr 3 z dnia 2026-12-16", Teksty(f.ZarządToolStripMenuItem))
 
-        Wykonaj(Sub() Pozycja(f.ZarządToolStripMenuItem, "Nowe posiedzenie zarządu...").PerformClick(),
-            Sub(okno)
-                Dim z As edycja_posiedzenia_zarzadu = CType(okno, edycja_posiedzenia_zarzadu)
+        Wykonaj(Of edycja_posiedzenia_zarzadu)(Sub() Pozycja(f.ZarządToolStripMenuItem, "Nowe posiedzenie zarządu...").PerformClick(),
+            Sub(z)
                 Assert.Equal("Dodawanie posiedzenia Zarządu", z.Text)
                 Assert.Equal("4", z.numer_sesji.Text)
                 z.termin.Value = New Date(2027, 1, 13)
@@ -189,9 +143,8 @@ Public Class PosiedzeniaTests
         f.cmenu_posiedzenia.Close()
         Assert.Equal(104, f.cmenu_posiedzenia.Tag)
 
-        Wykonaj(Sub() f.cmenu_ustawienia_posiedzenia.PerformClick(),
-            Sub(okno)
-                Dim z As edycja_posiedzenia_zarzadu = CType(okno, edycja_posiedzenia_zarzadu)
+        Wykonaj(Of edycja_posiedzenia_zarzadu)(Sub() f.cmenu_ustawienia_posiedzenia.PerformClick(),
+            Sub(z)
                 Assert.Equal("Edycja posiedzenia Zarządu", z.Text)
                 Assert.Equal("ZP.0022.3.2026", z.sygnatura.Text)
                 z.sygnatura.Text = "ZP.0022.3a.2026"
@@ -348,37 +301,6 @@ Public Class PosiedzeniaTests
         Assert.Contains("2026-12-17 10:00:00<br><audio controls src=""/soundplayer/demo.asp?id=101&amp;plik=1""", Pobierz(adres))
     End Sub
 
-    ''' <summary>
-    ''' Adres, który akcja otworzyła w przeglądarce systemowej (xdg-open zastąpiony skryptem, który
-    ''' zapisuje adres).
-    ''' </summary>
-    Friend Shared Function W_przegladarce(akcja As Action) As String
-        Dim bin As String = Path.Combine(Path.GetTempPath(), "ralrero-xdg-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(bin)
-        Dim log As String = Path.Combine(bin, "adresy")
-        File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" >> '" & log & "'" & vbLf)
-        Diagnostics.Process.Start("chmod", "+x " & Path.Combine(bin, "xdg-open")).WaitForExit()
-        Dim sciezka As String = Environment.GetEnvironmentVariable("PATH")
-        Environment.SetEnvironmentVariable("PATH", bin & ":" & sciezka)
-        Try
-            akcja()
-            For i As Integer = 1 To 50
-                If File.Exists(log) Then Exit For
-                Threading.Thread.Sleep(100)
-            Next
-            Return File.ReadAllText(log).Trim()
-        Finally
-            Environment.SetEnvironmentVariable("PATH", sciezka)
-            Directory.Delete(bin, True)
-        End Try
-    End Function
-
-    Friend Shared Function Pobierz(adres As String) As String
-        Using wc As New Net.WebClient With {.Encoding = Text.Encoding.UTF8}
-            Return wc.DownloadString(adres)
-        End Using
-    End Function
-
     <Fact>
     Public Sub Telefony_PokazujeProsbeOWylaczenie()
         f.DToolStripMenuItem.PerformClick()
@@ -398,20 +320,8 @@ Public Class PosiedzeniaTests
         Return Path.Combine(dir, "stubs", "butt", "bin", "Debug", "net48")
     End Function
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Okna.fPrzerwa = Nothing
-        Okna.przemowienie = Nothing
-        Okna.sesjalive = Nothing
-        Okna.telefon = Nothing
-        Okna.wybierz_posiedzenie = Nothing
-        Okna.dodaj_nowa_sesje = Nothing
-        Okna.dodaj_nowe_posiedzenie = Nothing
-        Okna.edycja_posiedzenia = Nothing
-        Okna.edycja_posiedzenia_zarzadu = Nothing
-        Okna.Form1 = Nothing
-        Okna.Logowanie = Nothing
-        Okna.kontakty = Nothing
-        Net.WebRequest.DefaultWebProxy = poprzedni_proxy
+    Public Overrides Sub Dispose()
+        MyBase.Dispose()
         Threading.Thread.CurrentThread.CurrentCulture = poprzednia_kultura
     End Sub
 End Class

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports Xunit
 Imports ralrero
@@ -9,46 +8,15 @@ Imports ralrero
 ''' </summary>
 <Collection("globalne")>
 Public Class StartTests
-    Implements IClassFixture(Of SerwerApi), IDisposable
-
-    Private ReadOnly poprzedni_proxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
+    Inherits Wspolne
 
     Public Sub New(serwer As SerwerApi)
-        ' program zostaje przy swoim adresie serwera i łączy się przez proxy, jak z http_proxy
-        Net.WebRequest.DefaultWebProxy = New Net.WebProxy(serwer.Proxy)
-        apiurl = Global.ralrero.My.MySettings.Default.api_url
-        api_url = apiurl
-        uid = 0
-        ukod = ""
-        tryb_niewidzacy = False
-        Global.ralrero.My.MySettings.Default.uid = 0
-        Global.ralrero.My.MySettings.Default.autoklucz = ""
-        Zamknij_okna()
-    End Sub
-
-    Private Shared ReadOnly Property Okna As Global.ralrero.My.MyProject.MyForms
-        Get
-            Return Global.ralrero.My.MyProject.Forms
-        End Get
-    End Property
-
-    Private Shared Sub Zamknij_okna()
-        Okna.Form1 = Nothing
-        Okna.Logowanie = Nothing
-        Okna.kontakty = Nothing
+        MyBase.New(serwer, False)
     End Sub
 
     Private Shared Sub Uruchom()
         Okna.Form1.Show()
         Application.DoEvents()
-    End Sub
-
-    Private Shared Sub Zaloguj(login As String, haslo As String, zapamietaj As Boolean)
-        Dim okno As Logowanie = Okna.Logowanie
-        okno.UsernameTextBox.Text = login
-        okno.PasswordTextBox.Text = haslo
-        okno.save.Checked = zapamietaj
-        okno.OK.PerformClick()
     End Sub
 
     <Fact>
@@ -82,22 +50,7 @@ Public Class StartTests
     <Fact>
     Public Sub SignIn_WrongPassword_ShowsTheErrorMessage_AndClearsTheFields()
         Uruchom()
-        Dim komunikat As String = Nothing
-        Using zegar As New Timer With {.Interval = 100}
-            AddHandler zegar.Tick,
-                Sub()
-                    For Each okno As Form In Application.OpenForms
-                        If okno.GetType().Name = "MessageBoxForm" Then
-                            komunikat = okno.Text & ": " & CStr(okno.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(okno))
-                            okno.DialogResult = DialogResult.OK
-                            zegar.Stop()
-                            Exit For
-                        End If
-                    Next
-                End Sub
-            zegar.Start()
-            Zaloguj("sekretarz", "zlehaslo", False)
-        End Using
+        Dim komunikat As String = Assert.Single(Z_oknami(Sub() Zaloguj("sekretarz", "zlehaslo", False), odpowiedz:=DialogResult.OK, z_tytulem:=True))
 
         Assert.Equal("Błąd logowania!: Błędny login lub hasło. Popraw dane i spróbuj ponownie", komunikat)
         Assert.Equal("", Okna.Logowanie.UsernameTextBox.Text)
@@ -118,12 +71,5 @@ Public Class StartTests
 
         Assert.Equal(21, uid)
         Assert.StartsWith("Maria Nowak (21)", Okna.Form1.status_zalogowany.Text)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Zamknij_okna()
-        Net.WebRequest.DefaultWebProxy = poprzedni_proxy
-        Global.ralrero.My.MySettings.Default.uid = 0
-        Global.ralrero.My.MySettings.Default.autoklucz = ""
     End Sub
 End Class

@@ -14,9 +14,9 @@ Imports ralrero
 ''' </summary>
 <Collection("globalne")>
 Public Class WiadomosciTests
-    Implements IClassFixture(Of SerwerApi), IClassFixture(Of SerwerSmtp), IDisposable
+    Inherits Wspolne
+    Implements IClassFixture(Of SerwerSmtp)
 
-    Private ReadOnly poprzedni_proxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
     Private ReadOnly smtp As SerwerSmtp
     Private ReadOnly proxy As String
     ' odpowiedzi na kolejne komunikaty (MessageBox) i ich treści
@@ -24,25 +24,10 @@ Public Class WiadomosciTests
     Private ReadOnly komunikaty As New List(Of String)
 
     Public Sub New(serwer As SerwerApi, smtp As SerwerSmtp)
+        MyBase.New(serwer)
         Me.smtp = smtp
         proxy = serwer.Proxy
-        Net.WebRequest.DefaultWebProxy = New Net.WebProxy(serwer.Proxy)
-        apiurl = Global.ralrero.My.MySettings.Default.api_url
-        api_url = apiurl
-        uid = 0
-        Global.ralrero.My.MySettings.Default.uid = 0
-        Global.ralrero.My.MySettings.Default.autoklucz = ""
-        Okna.Form1.Show()
-        Okna.Logowanie.UsernameTextBox.Text = "sekretarz"
-        Okna.Logowanie.PasswordTextBox.Text = "sesja2024"
-        Okna.Logowanie.OK.PerformClick()
     End Sub
-
-    Private Shared ReadOnly Property Okna As Global.ralrero.My.MyProject.MyForms
-        Get
-            Return Global.ralrero.My.MyProject.Forms
-        End Get
-    End Property
 
     ' Otwiera okno kontaktów (menu Korespondencja) i zaznacza w nim podane kontakty (w ich pierwszej grupie).
     Private Shared Function Zaznacz(ParamArray lidy() As Integer) As kontakty
@@ -67,7 +52,7 @@ Public Class WiadomosciTests
                 Sub()
                     For Each okno As Form In Application.OpenForms
                         If okno.GetType().Name = "MessageBoxForm" AndAlso okno.Visible AndAlso odpowiedzi.Count > 0 Then
-                            komunikaty.Add(CStr(okno.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(okno)))
+                            komunikaty.Add(Tresc(okno))
                             okno.DialogResult = odpowiedzi.Dequeue()
                             Exit For
                         End If
@@ -78,15 +63,6 @@ Public Class WiadomosciTests
         End Using
         Assert.Empty(odpowiedzi)
     End Sub
-
-    Private Shared Iterator Function Kontrolki(rodzic As Control) As IEnumerable(Of Control)
-        For Each c As Control In rodzic.Controls
-            Yield c
-            For Each d As Control In Kontrolki(c)
-                Yield d
-            Next
-        Next
-    End Function
 
     Private Shared Function Kredyty() As Integer
         Return CInt(getURL("/pobierz_kredyty.asp", ""))
@@ -125,30 +101,16 @@ Public Class WiadomosciTests
 
     <Fact>
     Public Sub Fax_PlikPdfDoKontaktuZFaksem_JestWArchiwum()
-        Dim pdf As String = Path.Combine(Path.GetTempPath(), "pismo-" & Guid.NewGuid().ToString("N") & ".pdf")
+        ' we własnym folderze: okno wyboru pliku czyta cały folder
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "ralrero-fax-" & Guid.NewGuid().ToString("N"))
+        Dim pdf As String = Path.Combine(Directory.CreateDirectory(folder).FullName, "pismo.pdf")
         File.WriteAllText(pdf, "%PDF-1.4" & vbLf & "1 0 obj << /Type /Page >> endobj" & vbLf & "2 0 obj << /Type /Page >> endobj" & vbLf & "%%EOF")
         Try
             Dim przed As Integer = Kredyty()
             Zaznacz(61).bfax.PerformClick()
             Dim okno As efax = Okna.efax
             okno.tytul.Text = "Zawiadomienie"
-            okno.OpenFileDialog1.FileName = pdf
-            ' okno wyboru pliku (pod Mono okno Windows Forms) z wpisaną nazwą pliku: przycisk Open
-            Using zegar As New Timer With {.Interval = 100}
-                AddHandler zegar.Tick,
-                    Sub()
-                        For Each f As Form In Application.OpenForms
-                            If f.Modal Then
-                                Dim otworz As Button = Kontrolki(f).OfType(Of Button)().First(Function(b) b.Text = "Open")
-                                zegar.Stop()
-                                f.BeginInvoke(New MethodInvoker(AddressOf otworz.PerformClick))
-                                Exit For
-                            End If
-                        Next
-                    End Sub
-                zegar.Start()
-                okno.Button2.PerformClick()
-            End Using
+            Z_oknami(Sub() okno.Button2.PerformClick(), Wybor_pliku(okno.OpenFileDialog1, pdf))
             Assert.Equal("2", okno.liczba_stron.Text)
 
             Wykonaj(Sub() okno.wyslij.PerformClick(), DialogResult.Yes, DialogResult.OK)
@@ -160,7 +122,7 @@ Public Class WiadomosciTests
             Dim wiersz As DataGridViewRow = Okna.archiwum_fax.DataGridView1.Rows(0)
             Assert.Equal({"Zawiadomienie", "2", "4", "Maria Nowak", "Kancelaria Prawna"}, {2, 3, 4, 5, 6}.Select(Function(i) CStr(wiersz.Cells(i).Value)).ToArray())
         Finally
-            File.Delete(pdf)
+            Directory.Delete(folder, True)
         End Try
     End Sub
 
@@ -229,10 +191,10 @@ Public Class WiadomosciTests
         okno.labelek.Tag = 101
         okno.email_lv.Items.Add("Piotr Wiśniewski").Tag = "32"
 
-        Dim adres As String = PosiedzeniaTests.W_przegladarce(Sub() okno.Button3.PerformClick())
+        Dim adres As String = W_przegladarce(Sub() okno.Button3.PerformClick())
 
         Assert.StartsWith("http://api.sessionhost.example/print_sesja_new2.asp?wd=1&", adres)
-        Dim strona As String = PosiedzeniaTests.Pobierz(adres)
+        Dim strona As String = Pobierz(adres)
         Assert.Contains("<b>Piotr Wiśniewski</b></p><p>Zapraszam na sesję Rady Miejskiej</p><h2>Sesja nr 12</h2>", strona)
     End Sub
 
@@ -256,7 +218,7 @@ Public Class WiadomosciTests
             okno.TabControl1.SelectedIndex = 0
 
             ' PDF powstaje w osobnym wątku, który potem otwiera go przez xdg-open
-            Dim otwarty As String = PosiedzeniaTests.W_przegladarce(
+            Dim otwarty As String = W_przegladarce(
                 Sub()
                     okno.Button1.PerformClick()
                     Do While okno.watek5.IsAlive
@@ -297,18 +259,6 @@ Public Class WiadomosciTests
         Assert.Equal("", rozmowa.message.Text)
         f.wyloguj.PerformClick()
         Assert.Equal("Niedostępny", f.chat_status.Text)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each okno As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            okno.Dispose()
-        Next
-        Okna.Form1 = Nothing
-        Okna.Logowanie = Nothing
-        Okna.kontakty = Nothing
-        Net.WebRequest.DefaultWebProxy = poprzedni_proxy
-        Global.ralrero.My.MySettings.Default.uid = 0
-        Global.ralrero.My.MySettings.Default.autoklucz = ""
     End Sub
 End Class
 

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 Imports System.Threading
 Imports System.Windows.Forms
 Imports Xunit
@@ -15,21 +14,15 @@ Imports ralrero
 ''' </summary>
 <Collection("globalne")>
 Public Class ZalacznikiTests
-    Implements IClassFixture(Of SerwerApi), IDisposable
+    Inherits Wspolne
 
-    Private ReadOnly poprzedni_proxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
     Private ReadOnly poprzedni_kontekst As SynchronizationContext = SynchronizationContext.Current
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "ralrero-zalaczniki-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly poprzednie_foldery() As String = {Global.ralrero.My.MySettings.Default.zalaczniki, Global.ralrero.My.MySettings.Default.notatki}
     Private ReadOnly f As Form1
 
     Public Sub New(serwer As SerwerApi)
-        Net.WebRequest.DefaultWebProxy = New Net.WebProxy(serwer.Proxy)
-        apiurl = Global.ralrero.My.MySettings.Default.api_url
-        api_url = apiurl
-        uid = 0
-        tryb_niewidzacy = False
-        Global.ralrero.My.MySettings.Default.autoklucz = ""
+        MyBase.New(serwer, False)
         Global.ralrero.My.MySettings.Default.zalaczniki = Path.Combine(folder, "zalaczniki")
         Global.ralrero.My.MySettings.Default.notatki = Path.Combine(folder, "notatki")
         ' %APPDATA% programu (eksport wymaga w nim folderu ralreRo)
@@ -39,65 +32,9 @@ Public Class ZalacznikiTests
 
         f = Okna.Form1
         f.Show()
-        Okna.Logowanie.UsernameTextBox.Text = "sekretarz"
-        Okna.Logowanie.PasswordTextBox.Text = "sesja2024"
-        Okna.Logowanie.OK.PerformClick()
+        Zaloguj("sekretarz", "sesja2024")
         Application.DoEvents()
     End Sub
-
-    Private Shared ReadOnly Property Okna As Global.ralrero.My.MyProject.MyForms
-        Get
-            Return Global.ralrero.My.MyProject.Forms
-        End Get
-    End Property
-
-    ''' <summary>
-    ''' Wykonuje akcja; w tym czasie zegar odpowiada odpowiedz na każdy komunikat (jego tekst trafia do
-    ''' wyniku) i raz wykonuje dla każdego pokazanego okna typu z w_oknach jego akcję; okno modalne,
-    ''' które potem zostało otwarte, zamyka. Wyjątki akcji okien trafiają do bledy.
-    ''' </summary>
-    Private Shared Function Z_oknami(akcja As Action, Optional w_oknach As Dictionary(Of Type, Action(Of Form)) = Nothing, Optional bledy As List(Of Exception) = Nothing, Optional odpowiedz As DialogResult = DialogResult.Yes) As List(Of String)
-        Dim komunikaty As New List(Of String)
-        Dim obsluzone As New HashSet(Of Type)
-        Using zegar As New System.Windows.Forms.Timer With {.Interval = 100}
-            AddHandler zegar.Tick,
-                Sub()
-                    For Each okno As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                        If okno.GetType().Name = "MessageBoxForm" AndAlso okno.Visible Then
-                            komunikaty.Add(CStr(okno.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(okno)))
-                            okno.DialogResult = odpowiedz
-                        ElseIf w_oknach IsNot Nothing AndAlso w_oknach.ContainsKey(okno.GetType()) AndAlso okno.Visible AndAlso obsluzone.Add(okno.GetType()) Then
-                            ' poza obsługą zegara, który nie tyka, dopóki ona trwa (komunikaty otwarte przez akcję)
-                            Dim w_oknie As Form = okno
-                            w_oknie.BeginInvoke(New MethodInvoker(
-                                Sub()
-                                    Try
-                                        w_oknach(w_oknie.GetType())(w_oknie)
-                                    Catch ex As Exception
-                                        bledy?.Add(ex)
-                                    End Try
-                                    If w_oknie.Visible AndAlso w_oknie.Modal Then w_oknie.Close()
-                                End Sub))
-                        End If
-                    Next
-                End Sub
-            zegar.Start()
-            akcja()
-        End Using
-        Return komunikaty
-    End Function
-
-    ''' <summary>
-    ''' Okno wyboru pliku (pod Mono CommonDialog+DialogForm) okna dialog: wpisuje plik i klika Otwórz.
-    ''' </summary>
-    Private Shared Function Wybor_pliku(dialog As FileDialog, plik As String) As Dictionary(Of Type, Action(Of Form))
-        Dim pole = Function(nazwa As String) GetType(FileDialog).GetField(nazwa, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog)
-        Return New Dictionary(Of Type, Action(Of Form)) From {
-            {GetType(CommonDialog).GetNestedType("DialogForm", BindingFlags.NonPublic), Sub(o)
-                                                                                         CType(pole("fileNameComboBox"), ComboBox).Text = plik
-                                                                                         CType(pole("openSaveButton"), Button).PerformClick()
-                                                                                     End Sub}}
-    End Function
 
     Private Function Sciezka(ParamArray czesci() As String) As String
         Return Path.Combine({Global.ralrero.My.MySettings.Default.zalaczniki}.Concat(czesci).ToArray())
@@ -266,9 +203,7 @@ Public Class ZalacznikiTests
                                            CType(o, protokol_nazwa).OK_Button.PerformClick()
                                        End Sub}})
 
-        Using wc As New Net.WebClient With {.Encoding = Text.Encoding.UTF8}
-            Assert.Contains("Protokół z XII sesji", Net.WebUtility.HtmlDecode(wc.DownloadString(adres_strony("/v4/protokol.asp", "sid=101"))))
-        End Using
+        Assert.Contains("Protokół z XII sesji", Net.WebUtility.HtmlDecode(Pobierz(adres_strony("/v4/protokol.asp", "sid=101"))))
     End Sub
 
     <Fact>
@@ -286,11 +221,9 @@ Public Class ZalacznikiTests
             Thread.Sleep(20)
         Loop
 
-        Using wc As New Net.WebClient With {.Encoding = Text.Encoding.UTF8}
-            Dim strona As String = wc.DownloadString(adres_strony("/v4/protokol.asp", "sid=102"))
-            Assert.Contains("<li>Protokół: ", strona)
-            Assert.Contains(">protokol_komisji_5.pdf</a>", strona)
-        End Using
+        Dim strona As String = Pobierz(adres_strony("/v4/protokol.asp", "sid=102"))
+        Assert.Contains("<li>Protokół: ", strona)
+        Assert.Contains(">protokol_komisji_5.pdf</a>", strona)
     End Sub
 
     <Fact>
@@ -303,9 +236,7 @@ Public Class ZalacznikiTests
         w_oknach.Add(GetType(pliki), Sub(o) CType(o, pliki).Button1.PerformClick())
         Z_oknami(Sub() f.RepozytoriumToolStripMenuItem.PerformClick(), w_oknach)
 
-        Using wc As New Net.WebClient With {.Encoding = Text.Encoding.UTF8}
-            Assert.Contains(">regulamin_rady</a>", wc.DownloadString(adres_strony("/v11/repozytorium.asp", "")))
-        End Using
+        Assert.Contains(">regulamin_rady</a>", Pobierz(adres_strony("/v11/repozytorium.asp", "")))
     End Sub
 
     <Fact>
@@ -320,21 +251,11 @@ Public Class ZalacznikiTests
                                              CType(o, repo_zmien_nazwe).OK_Button.PerformClick()
                                          End Sub}})
 
-        Using wc As New Net.WebClient With {.Encoding = Text.Encoding.UTF8}
-            Assert.Contains("Statut gminy (tekst jednolity)", wc.DownloadString(adres_strony("/v11/repozytorium.asp", "")))
-        End Using
+        Assert.Contains("Statut gminy (tekst jednolity)", Pobierz(adres_strony("/v11/repozytorium.asp", "")))
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Okna.edytor = Nothing
-        Okna.edytor_wypowiedzi = Nothing
-        Okna.protokoly = Nothing
-        Okna.Form1 = Nothing
-        Okna.Logowanie = Nothing
-        Okna.kontakty = Nothing
-        aktywna_sesja = 0
-        uid = 0
-        Net.WebRequest.DefaultWebProxy = poprzedni_proxy
+    Public Overrides Sub Dispose()
+        MyBase.Dispose()
         SynchronizationContext.SetSynchronizationContext(poprzedni_kontekst)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
         Global.ralrero.My.MySettings.Default.zalaczniki = poprzednie_foldery(0)
