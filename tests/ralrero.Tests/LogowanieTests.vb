@@ -8,6 +8,7 @@ Imports ralrero
 ''' </summary>
 <Collection("globalne")>
 Public Class LogowanieTests
+    Implements IDisposable
 
     Private Const Odpowiedz_OK As String = "OK" & vbCrLf & "5.2.1" & vbCrLf & "" & vbCrLf & "Jan Kowalski" & vbCrLf & "Rada Miejska X" & vbCrLf &
         "7,K2024" & vbCrLf & "15,a8f3k2" & vbCrLf & "100" & vbCrLf & "1" & vbCrLf & "2" & vbCrLf & "1" & vbCrLf & "1,1,1,1,1,1,1,0" & vbCrLf &
@@ -69,5 +70,11 @@ Public Class LogowanieTests
             Assert.Equal("", Global.ralrero.My.MySettings.Default.autoklucz)
             tryb_niewidzacy = False
         End Using
+    End Sub
+
+    ' okna, które logowanie otworzyło (Form1, kontakty), i zapamiętany klucz nie zostają dla następnych testów
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Wspolne.Zamknij_okna()
+        Global.ralrero.My.MySettings.Default.autoklucz = ""
     End Sub
 End Class

@@ -178,7 +178,7 @@ Public MustInherit Class Wspolne
 
     ' Zamyka okna programu: najpierw okna dialogowe, także ukryte (ich właścicielem jest okno, które je
     ' otworzyło), na końcu główne okno; potem okna spoza My.Forms (np. rozmowy komunikatora).
-    Protected Shared Sub Zamknij_okna()
+    Friend Shared Sub Zamknij_okna()
         Dim moje As Object = Okna
         For Each m As FieldInfo In moje.GetType().GetFields().Where(Function(p) p.Name.StartsWith("m_")).OrderBy(Function(p) p.Name = "m_Form1")
             If m.GetValue(moje) IsNot Nothing Then moje.GetType().GetProperty(m.Name.Substring(2)).SetValue(moje, Nothing)
