@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 Imports System.Threading
 Imports System.Windows.Forms
 Imports Xunit
@@ -14,73 +13,27 @@ Imports ralrero
 ''' </summary>
 <Collection("globalne")>
 Public Class RejestryTests
-    Implements IClassFixture(Of SerwerApi), IDisposable
+    Inherits Wspolne
 
-    Private ReadOnly poprzedni_proxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
     Private ReadOnly poprzedni_kontekst As SynchronizationContext = SynchronizationContext.Current
     Private ReadOnly poprzednia_kultura As Globalization.CultureInfo = Thread.CurrentThread.CurrentCulture
     Private ReadOnly f As Form1
 
     Public Sub New(serwer As SerwerApi)
+        MyBase.New(serwer, False)
         ' polski użytkownik: termin zadania to krótka data dd.MM.yyyy
         Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("pl-PL")
-        Net.WebRequest.DefaultWebProxy = New Net.WebProxy(serwer.Proxy)
-        apiurl = Global.ralrero.My.MySettings.Default.api_url
-        api_url = apiurl
-        uid = 0
-        tryb_niewidzacy = False
-        Global.ralrero.My.MySettings.Default.autoklucz = ""
         ' jak w działającym programie: BackgroundWorker kończy pracę w wątku okien
         SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         f = Okna.Form1
         f.Show()
-        Okna.Logowanie.UsernameTextBox.Text = "sekretarz"
-        Okna.Logowanie.PasswordTextBox.Text = "sesja2024"
-        Okna.Logowanie.OK.PerformClick()
+        Zaloguj("sekretarz", "sesja2024")
         Application.DoEvents()
     End Sub
 
-    Private Shared ReadOnly Property Okna As Global.ralrero.My.MyProject.MyForms
-        Get
-            Return Global.ralrero.My.MyProject.Forms
-        End Get
-    End Property
-
-    ''' <summary>
-    ''' Wykonuje akcję; okno modalne, które się przy tym otworzy, dostaje obsługę (potem jest zamykane,
-    ''' jeśli zostało otwarte), komunikaty dostają odpowiedź, a ich teksty są wynikiem.
-    ''' </summary>
-    Private Shared Function Wykonaj(akcja As Action, Optional obsluga As Action(Of Form) = Nothing, Optional odpowiedz As DialogResult = DialogResult.Yes) As List(Of String)
-        Dim komunikaty As New List(Of String)
-        Dim obsluzone As New HashSet(Of Form)
-        Dim blad As Exception = Nothing
-        Using zegar As New System.Windows.Forms.Timer With {.Interval = 100}
-            AddHandler zegar.Tick,
-                Sub()
-                    For Each okno As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                        If Not okno.Visible OrElse Not obsluzone.Add(okno) Then Continue For
-                        If okno.GetType().Name = "MessageBoxForm" Then
-                            komunikaty.Add(CStr(okno.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(okno)))
-                            okno.DialogResult = odpowiedz
-                        ElseIf okno.Modal AndAlso obsluga IsNot Nothing Then
-                            Dim w_oknie As Form = okno
-                            w_oknie.BeginInvoke(New MethodInvoker(
-                                Sub()
-                                    Try
-                                        obsluga(w_oknie)
-                                    Catch ex As Exception
-                                        blad = ex
-                                    End Try
-                                    If w_oknie.Visible Then w_oknie.Close()
-                                End Sub))
-                        End If
-                    Next
-                End Sub
-            zegar.Start()
-            akcja()
-        End Using
-        If blad IsNot Nothing Then Throw New Xunit.Sdk.XunitException("Obsługa okna: " & blad.Message)
-        Return komunikaty
+    ' okno modalne typu T: obsluga, potem zamknięte
+    Private Shared Function W_oknie(Of T As Form)(obsluga As Action(Of T)) As Dictionary(Of Type, Action(Of Form))
+        Return New Dictionary(Of Type, Action(Of Form)) From {{GetType(T), Sub(o) obsluga(CType(o, T))}}
     End Function
 
     Private Shared Sub Czekaj(warunek As Func(Of Boolean))
@@ -92,9 +45,7 @@ Public Class RejestryTests
     End Sub
 
     Private Shared Function Strona(sciezka As String, parametry As String) As String
-        Using wc As New Net.WebClient With {.Encoding = Text.Encoding.UTF8}
-            Return wc.DownloadString(adres_strony(sciezka, parametry))
-        End Using
+        Return Pobierz(adres_strony(sciezka, parametry))
     End Function
 
     Private Shared Function Okno(Of T As Form)() As T
@@ -116,32 +67,27 @@ Public Class RejestryTests
         Dim pg As interpelacja = Okno(Of interpelacja)()
         Assert.Equal("Zapytanie #2", pg.Label6.Text)
         pg.tresc.Text = "Remont rozpocznie się w lipcu 2027 r."
-        Assert.Equal({"Odpowiedź została pomyślnie wysłana."}, Wykonaj(Sub() pg.Button1.PerformClick()))
+        Assert.Equal({"Odpowiedź została pomyślnie wysłana."}, Z_oknami(Sub() pg.Button1.PerformClick()))
 
         Czekaj(Function() f.interpelacje_button.Text <> "Interpelacje i zapytania (" & nowe & ")")
         Assert.Equal(If(nowe = 1, "Interpelacje i zapytania", "Interpelacje i zapytania (" & (nowe - 1) & ")"), f.interpelacje_button.Text)
         Assert.Contains("Remont rozpocznie się w lipcu 2027 r.", Strona("/v5/interpelacja.asp", "ikod=c5e8a1d7f3b9&iid=2"))
-        pg.Close()
     End Sub
 
     <Fact>
     Public Sub Interpelacja_OdpowiedzWPliku_JestNaStronie_AUsunietaOdpowiedzZnika()
-        Dim plik As String = Path.Combine(Path.GetTempPath(), "odpowiedz_" & Guid.NewGuid().ToString("N") & ".txt")
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "ralrero-interpelacja-" & Guid.NewGuid().ToString("N"))
+        Dim plik As String = Path.Combine(Directory.CreateDirectory(folder).FullName, "odpowiedz.txt")
         File.WriteAllText(plik, "Oświetlenie naprawiono 20 grudnia.")
         Dim pg As New interpelacja With {.iid = 1, .kod = "a7c3e9f1b2d4"}
         pg.Show()
-        Wykonaj(Sub() pg.OK_Button.PerformClick(), Sub(okno)
-                                                     Dim pole = Function(nazwa As String) GetType(FileDialog).GetField(nazwa, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(pg.OpenFileDialog1)
-                                                     CType(pole("fileNameComboBox"), ComboBox).Text = plik
-                                                     CType(pole("openSaveButton"), Button).PerformClick()
-                                                 End Sub)
+        Z_oknami(Sub() pg.OK_Button.PerformClick(), Wybor_pliku(pg.OpenFileDialog1, plik))
         Czekaj(Function() pg.Cancel_Button.Enabled)
         Assert.Contains(">" & Path.GetFileName(plik) & "</a>", Strona("/v5/interpelacja.asp", "ikod=a7c3e9f1b2d4&iid=1"))
 
-        Assert.Equal({"Czy na pewno chcesz usunąć tę odpowiedź?"}, Wykonaj(Sub() pg.usunodp(1, "a7c3e9f1b2d4")))
+        Assert.Equal({"Czy na pewno chcesz usunąć tę odpowiedź?"}, Z_oknami(Sub() pg.usunodp(1, "a7c3e9f1b2d4")))
         Assert.DoesNotContain("id=""o1""", Strona("/v5/interpelacja.asp", "ikod=a7c3e9f1b2d4&iid=1"))
-        pg.Close()
-        File.Delete(plik)
+        Directory.Delete(folder, True)
     End Sub
 
     <Fact>
@@ -154,10 +100,10 @@ Public Class RejestryTests
         ed.temat.Text = "Przejście dla pieszych przy szkole"
         ed.numer.Text = "4/2026"
 
-        Assert.Equal({"Pole treść nie może być puste. Uzupełnij je i spróbuj ponownie."}, Wykonaj(Sub() ed.Cancel_Button.PerformClick()))
+        Assert.Equal({"Pole treść nie może być puste. Uzupełnij je i spróbuj ponownie."}, Z_oknami(Sub() ed.Cancel_Button.PerformClick()))
         Assert.True(ed.Visible)
         ed.tresc.Text = "Proszę o wyznaczenie przejścia dla pieszych przy Szkole Podstawowej nr 1."
-        Assert.Empty(Wykonaj(Sub() ed.Cancel_Button.PerformClick()))
+        Assert.Empty(Z_oknami(Sub() ed.Cancel_Button.PerformClick()))
 
         Assert.False(ed.Visible)
         Assert.Contains("<td>Interpelacja 4/2026</td><td>Przejście dla pieszych przy szkole</td>", Strona("/v5/interpelacje.asp", ""))
@@ -176,28 +122,28 @@ Public Class RejestryTests
 
         Okna.interpelacje.edycja(3, "e2b6d9a4c8f1", "Zapytanie")
         ed = Okno(Of edycja)()
-        Assert.Equal({"Czy na pewno chcesz usunąć to zapytanie?"}, Wykonaj(Sub() ed.bt_usun.PerformClick()))
+        Assert.Equal({"Czy na pewno chcesz usunąć to zapytanie?"}, Z_oknami(Sub() ed.bt_usun.PerformClick()))
         Assert.Equal("error", getURL("/v11/interpelacja_edycja.asp", "id=3&ikod=e2b6d9a4c8f1"))
     End Sub
 
     <Fact>
     Public Sub NowyRejestr_JestWMenu_AUsunietyZnika()
-        Wykonaj(Sub() f.rejestr.DropDownItems.OfType(Of ToolStripMenuItem)().Single(Function(p) p.Text = "Nowy rejestr...").PerformClick(),
-            Sub(okno)
-                Dim r As rejestr_edycja = CType(okno, rejestr_edycja)
+        Z_oknami(Sub() f.rejestr.DropDownItems.OfType(Of ToolStripMenuItem)().Single(Function(p) p.Text = "Nowy rejestr...").PerformClick(),
+            W_oknie(Of rejestr_edycja)(
+            Sub(r)
                 r.rnazwa.Text = "Rejestr zarządzeń"
                 r.rsymbol.Text = "Z"
                 r.Button1.PerformClick()
-            End Sub)
+            End Sub))
         Dim pozycja As ToolStripMenuItem = f.rejestr.DropDownItems.OfType(Of ToolStripMenuItem)().Single(Function(p) p.Text = "Rejestr zarządzeń")
 
         Dim nazwa As String = Nothing
-        Dim komunikaty = Wykonaj(Sub() f.rejestr_MouseDown(pozycja, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)),
-            Sub(okno)
-                Dim r As rejestr_edycja = CType(okno, rejestr_edycja)
+        Dim komunikaty = Z_oknami(Sub() f.rejestr_MouseDown(pozycja, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)),
+            W_oknie(Of rejestr_edycja)(
+            Sub(r)
                 nazwa = r.Text & ": " & r.rnazwa.Text & ", " & r.rsymbol.Text
                 r.Button3.PerformClick()
-            End Sub, DialogResult.OK)
+            End Sub), odpowiedz:=DialogResult.OK)
         Assert.Equal("Edycja rejestru: Rejestr zarządzeń, Z", nazwa)
         Assert.Equal({"Rejestr został pomyślnie usunięty."}, komunikaty)
         Assert.DoesNotContain(f.rejestr.DropDownItems.Cast(Of ToolStripItem)(), Function(p) p.Text = "Rejestr zarządzeń")
@@ -210,21 +156,22 @@ Public Class RejestryTests
         Assert.Equal(1, okno_rejestru.numer_rejestru)
         Assert.Contains("window.external.rcmenu(902)", Strona("/v3/rejestr.asp", "id=1&typ=1"))
 
-        Dim komunikaty = Wykonaj(Sub() okno_rejestru.rejestr_otworz_dokument(902, 1),
-            Sub(okno)
-                Dim akt As rejestr_edytor = CType(okno, rejestr_edytor)
-                Assert.Equal("Projekt uchwały budżetowej - ustawienia dokumentu", akt.Text)
+        Dim tytul As String = Nothing
+        Dim komunikaty = Z_oknami(Sub() okno_rejestru.rejestr_otworz_dokument(902, 1),
+            W_oknie(Of rejestr_edytor)(
+            Sub(akt)
+                tytul = akt.Text
                 akt.numer.Text = "XII/45/2026"
                 akt.podstawa.Text = "art. 18 ust. 2 pkt 4 ustawy o samorządzie gminnym"
                 akt.uwagi.Text = "Do publikacji w dzienniku urzędowym."
                 akt.Button1.PerformClick()
-            End Sub, DialogResult.OK)
+            End Sub), odpowiedz:=DialogResult.OK)
 
+        Assert.Equal("Projekt uchwały budżetowej - ustawienia dokumentu", tytul)
         Assert.Equal({"Zapis zakończony sukcesem."}, komunikaty)
         Dim dane() As String = Split(getURL("/v2/otworz_akt.asp", "id=902"), "##$%#$")
         Assert.Equal({"XII/45/2026", "1", "Projekt uchwały budżetowej", "art. 18 ust. 2 pkt 4 ustawy o samorządzie gminnym"}, dane.Take(4))
         Assert.Equal("Do publikacji w dzienniku urzędowym.", dane(9))
-        okno_rejestru.Close()
     End Sub
 
     <Fact>
@@ -233,18 +180,17 @@ Public Class RejestryTests
         f.harmonogram_menu.PerformClick()
         Assert.Equal(101, Okna.harmonogram.tid)
 
-        Wykonaj(Sub() Okna.harmonogram.NoweZadanieToolStripMenuItem.PerformClick(),
-            Sub(okno)
-                Dim z As zadanie = CType(okno, zadanie)
+        Z_oknami(Sub() Okna.harmonogram.NoweZadanieToolStripMenuItem.PerformClick(),
+            W_oknie(Of zadanie)(
+            Sub(z)
                 z.tytul.Text = "Zorganizować konsultacje społeczne"
                 z.tresc.Text = "Konsultacje projektu uchwały w sprawie parkingów."
                 z.email_lv.Items.Add("Piotr Wiśniewski").Tag = "32"
                 z.wyslij.PerformClick()
-            End Sub)
+            End Sub))
 
         Assert.Contains(">Zorganizować konsultacje społeczne</a></td>", Strona("/v2/harmonogram.asp", "tid=101"))
         Assert.Contains("<td>Piotr Wiśniewski</td></tr>", Strona("/v2/harmonogram.asp", "tid=101"))
-        Okna.harmonogram.Close()
     End Sub
 
     <Fact>
@@ -252,31 +198,19 @@ Public Class RejestryTests
         f.cmenu_posiedzenia.Tag = 101
         f.harmonogram_menu.PerformClick()
         Dim dane As String = Nothing
-        Wykonaj(Sub() Okna.harmonogram.otworz_zadanie(1),
-            Sub(okno)
-                Dim z As zadanie = CType(okno, zadanie)
+        Z_oknami(Sub() Okna.harmonogram.otworz_zadanie(1),
+            W_oknie(Of zadanie)(
+            Sub(z)
                 dane = z.tytul.Text & " | " & z.status.Text & " | " & String.Join(", ", z.email_lv.Items.Cast(Of ListViewItem)().Select(Function(p) p.Text & " " & CStr(p.Tag)))
                 z.Button2.PerformClick()
-            End Sub)
+            End Sub))
 
         Assert.Equal("Przygotować projekt budżetu | W trakcie | Maria Nowak 31, Anna Zielińska 33", dane)
         Assert.Equal("error", getURL("/v2/otworz_zadanie.asp", "id=1"))
-        Okna.harmonogram.Close()
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each okno As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If TypeOf okno Is interpelacja OrElse TypeOf okno Is edycja OrElse TypeOf okno Is rejestr_uchwal Then okno.Close()
-        Next
-        Okna.interpelacje = Nothing
-        Okna.harmonogram = Nothing
-        Okna.zadanie = Nothing
-        Okna.rejestr_edycja = Nothing
-        Okna.rejestr_edytor = Nothing
-        Okna.Form1 = Nothing
-        Okna.Logowanie = Nothing
-        Okna.kontakty = Nothing
-        Net.WebRequest.DefaultWebProxy = poprzedni_proxy
+    Public Overrides Sub Dispose()
+        MyBase.Dispose()
         SynchronizationContext.SetSynchronizationContext(poprzedni_kontekst)
         Thread.CurrentThread.CurrentCulture = poprzednia_kultura
     End Sub
