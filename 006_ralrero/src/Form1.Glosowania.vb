@@ -93,6 +93,10 @@ Partial Public Class Form1
         browserek_load(adres_strony("/v7/dyskusja.asp", "sid=" & aktywna_sesja), "Zarządzanie dyskusją")
     End Sub
 
+    Private Sub ZarzadzaniePytaniamiToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ZarzadzaniePytaniamiToolStripMenuItem.Click
+        browserek_load(adres_strony("/v7/pytania.asp", "sid=" & aktywna_sesja), "Zarządzanie pytaniami")
+    End Sub
+
     ''' <summary>
     ''' Gdy przeglądarka ma fokus, F1 nie dociera do formularza - oddanie głosu z klawiatury.
     ''' </summary>
