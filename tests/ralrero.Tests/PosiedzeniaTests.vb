@@ -15,15 +15,12 @@ Public Class PosiedzeniaTests
 
     Private ReadOnly poprzednia_kultura As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
     Private ReadOnly komunikaty As New List(Of String)
-    Private ReadOnly folder As String = Path.GetDirectoryName(GetType(Form1).Assembly.Location)
 
     Public Sub New(serwer As SerwerApi)
         MyBase.New(serwer, False)
         ' polski użytkownik: pola dat (DateTimePicker) przyjmują krótką datę dd.MM.yyyy
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("pl-PL")
-        ' folder programu (My.Application.Info) to folder ralrero.exe, nie programu uruchamiającego testy
-        GetType(Microsoft.VisualBasic.ApplicationServices.ApplicationBase).GetField("m_AssemblyInfo", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(
-            Global.ralrero.My.MyProject.Application, New Microsoft.VisualBasic.ApplicationServices.AssemblyInfo(GetType(Form1).Assembly))
+        Info_z_folderu_programu()
         Okna.Form1.Show()
         Zaloguj("sekretarz", "sesja2024")
     End Sub
@@ -241,7 +238,7 @@ Public Class PosiedzeniaTests
 
     <Fact>
     Public Sub TransmisjaNaZywo_ZapisujeKonfiguracjeIUruchamiaButt()
-        Dim stream As String = Path.Combine(folder, "stream")
+        Dim stream As String = Path.Combine(folder_programu, "stream")
         Directory.CreateDirectory(stream)
         For Each plik As String In {"butt.exe", "config_source"}
             File.Copy(Path.Combine(Butt(), plik), Path.Combine(stream, plik), True)
@@ -256,7 +253,7 @@ Public Class PosiedzeniaTests
                 Threading.Thread.Sleep(100)
             Next
             Dim zapis As String = File.ReadAllText(log)
-            Assert.StartsWith("-c " & folder & "\stream\butt_config", zapis)
+            Assert.StartsWith("-c " & folder_programu & "\stream\butt_config", zapis)
             Assert.Contains("[r1s101]", zapis)
             Assert.Contains("password = STREAM_PASSWORD", zapis)
             Assert.Contains("description = Sesja nr 12 z dnia 2026-12-17", zapis)
@@ -311,9 +308,9 @@ Public Class PosiedzeniaTests
 
     ' butt.exe stand-inu: obok testów (budowa z --artifacts-path) albo w stubs/butt/bin
     Private Function Butt() As String
-        Dim obok As String = Path.Combine(folder, "..", "..", "butt", "debug")
+        Dim obok As String = Path.Combine(folder_programu, "..", "..", "butt", "debug")
         If File.Exists(Path.Combine(obok, "butt.exe")) Then Return obok
-        Dim dir As String = folder
+        Dim dir As String = folder_programu
         Do Until File.Exists(Path.Combine(dir, "stubs", "butt", "butt.csproj"))
             dir = Path.GetDirectoryName(dir)
         Loop

@@ -18,11 +18,9 @@ Public Class RejestryTests
     Private ReadOnly poprzedni_kontekst As SynchronizationContext = SynchronizationContext.Current
     Private ReadOnly poprzednia_kultura As Globalization.CultureInfo = Thread.CurrentThread.CurrentCulture
     Private ReadOnly f As Form1
-    Private ReadOnly proxy As String
 
     Public Sub New(serwer As SerwerApi)
         MyBase.New(serwer, False)
-        proxy = serwer.Proxy
         ' polski użytkownik: termin zadania to krótka data dd.MM.yyyy
         Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("pl-PL")
         ' jak w działającym programie: BackgroundWorker kończy pracę w wątku okien
@@ -96,24 +94,15 @@ Public Class RejestryTests
     Public Sub Interpelacja_EksportDoPdf_ZapisujeStroneWydrukuIOtwieraPlik()
         Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "ralrero-pdf-" & Guid.NewGuid().ToString("N"))).FullName
         Dim pdf As String = Path.Combine(folder, "interpelacja_2.pdf")
-        ' wkhtmltopdf.exe (stand-in) z folderu programu, którym w testach jest folder programu
-        ' uruchamiającego testy; sięga do serwera przez http_proxy
-        Dim wkhtmltopdf As String = Path.Combine(Application.StartupPath, "wkhtmltopdf.exe")
-        Dim kopia As Boolean = Not File.Exists(wkhtmltopdf)
-        If kopia Then File.Copy(Path.Combine(Path.GetDirectoryName(GetType(Form1).Assembly.Location), "wkhtmltopdf.exe"), wkhtmltopdf)
-        Dim poprzedni_http_proxy As String = Environment.GetEnvironmentVariable("http_proxy")
-        Environment.SetEnvironmentVariable("http_proxy", proxy)
         Try
             Dim pg As New interpelacja With {.iid = 2, .kod = "c5e8a1d7f3b9"}
             pg.Show()
 
-            Dim otwarty As String = W_przegladarce(Sub() Z_oknami(Sub() pg.eksport_pdf(0, 2, "c5e8a1d7f3b9"), Wybor_pliku(pg.SaveFileDialog1, pdf)))
+            Dim otwarty As String = Pdf_w_przegladarce(Sub() Z_oknami(Sub() pg.eksport_pdf(0, 2, "c5e8a1d7f3b9"), Wybor_pliku(pg.SaveFileDialog1, pdf)))
 
             Assert.Equal(pdf, otwarty)
             Assert.Equal("%PDF", File.ReadAllText(pdf).Substring(0, 4))
         Finally
-            Environment.SetEnvironmentVariable("http_proxy", poprzedni_http_proxy)
-            If kopia Then File.Delete(wkhtmltopdf)
             Directory.Delete(folder, True)
         End Try
     End Sub

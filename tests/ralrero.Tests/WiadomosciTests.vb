@@ -18,15 +18,12 @@ Public Class WiadomosciTests
     Implements IClassFixture(Of SerwerSmtp)
 
     Private ReadOnly smtp As SerwerSmtp
-    Private ReadOnly proxy As String
-    ' odpowiedzi na kolejne komunikaty (MessageBox) i ich treści
-    Private ReadOnly odpowiedzi As New Queue(Of DialogResult)
+    ' treści komunikatów (MessageBox)
     Private ReadOnly komunikaty As New List(Of String)
 
     Public Sub New(serwer As SerwerApi, smtp As SerwerSmtp)
         MyBase.New(serwer)
         Me.smtp = smtp
-        proxy = serwer.Proxy
     End Sub
 
     ' Otwiera okno kontaktów (menu Korespondencja) i zaznacza w nim podane kontakty (w ich pierwszej grupie).
@@ -42,26 +39,9 @@ Public Class WiadomosciTests
         Return k
     End Function
 
-    ' Wykonuje akcję; komunikaty, które otworzy, dostają po kolei odpowiedzi z kolejki.
+    ' Wykonuje akcję; komunikaty, które otworzy, dostają po kolei odpowiedzi.
     Private Sub Wykonaj(akcja As Action, ParamArray odpowiedz() As DialogResult)
-        For Each o As DialogResult In odpowiedz
-            odpowiedzi.Enqueue(o)
-        Next
-        Using zegar As New Timer With {.Interval = 100}
-            AddHandler zegar.Tick,
-                Sub()
-                    For Each okno As Form In Application.OpenForms
-                        If okno.GetType().Name = "MessageBoxForm" AndAlso okno.Visible AndAlso odpowiedzi.Count > 0 Then
-                            komunikaty.Add(Tresc(okno))
-                            okno.DialogResult = odpowiedzi.Dequeue()
-                            Exit For
-                        End If
-                    Next
-                End Sub
-            zegar.Start()
-            akcja()
-        End Using
-        Assert.Empty(odpowiedzi)
+        komunikaty.AddRange(Z_odpowiedziami(akcja, odpowiedz))
     End Sub
 
     Private Shared Function Kredyty() As Integer
@@ -204,21 +184,13 @@ Public Class WiadomosciTests
         Directory.CreateDirectory(temp)
         Dim poprzedni As String = Environment.GetEnvironmentVariable("Temp")
         Environment.SetEnvironmentVariable("Temp", temp)
-        ' wkhtmltopdf sięga do serwera przez http_proxy, jak program uruchomiony z README
-        Dim poprzedni_http_proxy As String = Environment.GetEnvironmentVariable("http_proxy")
-        Environment.SetEnvironmentVariable("http_proxy", proxy)
-        ' program uruchamia wkhtmltopdf.exe z folderu programu (Application.StartupPath), którym w
-        ' testach jest folder programu uruchamiającego testy: kopia stand-inu stojącego obok ralrero.exe
-        Dim wkhtmltopdf As String = Path.Combine(Application.StartupPath, "wkhtmltopdf.exe")
-        Dim kopia As Boolean = Not File.Exists(wkhtmltopdf)
-        If kopia Then File.Copy(Path.Combine(Path.GetDirectoryName(GetType(Form1).Assembly.Location), "wkhtmltopdf.exe"), wkhtmltopdf)
         Try
             Zaznacz(31, 32, 33).bkorespondencja.PerformClick()
             Dim okno As korespondencja = Okna.korespondencja
             okno.TabControl1.SelectedIndex = 0
 
             ' PDF powstaje w osobnym wątku, który potem otwiera go przez xdg-open
-            Dim otwarty As String = W_przegladarce(
+            Dim otwarty As String = Pdf_w_przegladarce(
                 Sub()
                     okno.Button1.PerformClick()
                     Do While okno.watek5.IsAlive
@@ -234,8 +206,6 @@ Public Class WiadomosciTests
             End Using
         Finally
             Environment.SetEnvironmentVariable("Temp", poprzedni)
-            Environment.SetEnvironmentVariable("http_proxy", poprzedni_http_proxy)
-            If kopia Then File.Delete(wkhtmltopdf)
             Directory.Delete(temp, True)
         End Try
     End Sub

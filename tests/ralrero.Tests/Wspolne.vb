@@ -16,6 +16,9 @@ Public MustInherit Class Wspolne
     Implements IClassFixture(Of SerwerApi), IDisposable
 
     Private ReadOnly poprzedni_proxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
+    Private ReadOnly proxy As String
+    ' folder ralrero.exe
+    Protected Shared ReadOnly folder_programu As String = Path.GetDirectoryName(GetType(Form1).Assembly.Location)
     Private ReadOnly straznik As New System.Windows.Forms.Timer With {.Interval = 250}
     Private ReadOnly otwarte_od As New Dictionary(Of Form, Date)
     Private ReadOnly nieobsluzone As New List(Of String)
@@ -26,7 +29,8 @@ Public MustInherit Class Wspolne
 
     Protected Sub New(serwer As SerwerApi, Optional z_logowaniem As Boolean = True)
         Zamknij_okna()
-        Net.WebRequest.DefaultWebProxy = New Net.WebProxy(serwer.Proxy)
+        proxy = serwer.Proxy
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy(proxy)
         apiurl = Global.ralrero.My.MySettings.Default.api_url
         api_url = apiurl
         uid = 0
@@ -49,6 +53,14 @@ Public MustInherit Class Wspolne
             Return Global.ralrero.My.MyProject.Forms
         End Get
     End Property
+
+    ''' <summary>
+    ''' Folder programu (My.Application.Info) to folder ralrero.exe, nie programu uruchamiającego testy.
+    ''' </summary>
+    Protected Shared Sub Info_z_folderu_programu()
+        GetType(Microsoft.VisualBasic.ApplicationServices.ApplicationBase).GetField("m_AssemblyInfo", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(
+            Global.ralrero.My.MyProject.Application, New Microsoft.VisualBasic.ApplicationServices.AssemblyInfo(GetType(Form1).Assembly))
+    End Sub
 
     Protected Shared Sub Zaloguj(login As String, haslo As String, Optional zapamietaj As Boolean = False)
         With Okna.Logowanie
@@ -73,6 +85,22 @@ Public MustInherit Class Wspolne
     ''' akcję; okno modalne, które potem zostało otwarte, zamyka. Wyjątki akcji okien trafiają do bledy.
     ''' </summary>
     Protected Shared Function Z_oknami(akcja As Action, Optional w_oknach As Dictionary(Of Type, Action(Of Form)) = Nothing, Optional bledy As List(Of Exception) = Nothing, Optional odpowiedz As DialogResult = DialogResult.Yes, Optional z_tytulem As Boolean = False) As List(Of String)
+        Return Z_oknami(akcja, w_oknach, bledy, Function() odpowiedz, z_tytulem)
+    End Function
+
+    ''' <summary>
+    ''' Wykonuje akcja; kolejne komunikaty dostają po kolei odpowiedzi (ich treści są w wyniku), a gdy
+    ''' odpowiedzi zabraknie, komunikat zostaje otwarty. Na koniec test sprawdza, że wszystkie odpowiedzi zostały użyte.
+    ''' </summary>
+    Protected Shared Function Z_odpowiedziami(akcja As Action, ParamArray odpowiedzi() As DialogResult) As List(Of String)
+        Dim kolejka As New Queue(Of DialogResult)(odpowiedzi)
+        Dim komunikaty As List(Of String) = Z_oknami(akcja, Nothing, Nothing, Function() If(kolejka.Count > 0, kolejka.Dequeue(), CType(Nothing, DialogResult?)), False)
+        Assert.Empty(kolejka)
+        Return komunikaty
+    End Function
+
+    ' odpowiedz: odpowiedź na kolejny komunikat, Nothing - komunikat zostaje otwarty.
+    Private Shared Function Z_oknami(akcja As Action, w_oknach As Dictionary(Of Type, Action(Of Form)), bledy As List(Of Exception), odpowiedz As Func(Of DialogResult?), z_tytulem As Boolean) As List(Of String)
         Dim komunikaty As New List(Of String)
         Dim obsluzone As New HashSet(Of Type)
         Using zegar As New System.Windows.Forms.Timer With {.Interval = 100}
@@ -80,8 +108,10 @@ Public MustInherit Class Wspolne
                 Sub()
                     For Each okno As Form In Application.OpenForms.Cast(Of Form)().ToList()
                         If okno.GetType().Name = "MessageBoxForm" AndAlso okno.Visible Then
+                            Dim wynik As DialogResult? = odpowiedz()
+                            If wynik Is Nothing Then Continue For
                             komunikaty.Add(If(z_tytulem, okno.Text & ": ", "") & Tresc(okno))
-                            okno.DialogResult = odpowiedz
+                            okno.DialogResult = wynik.Value
                         ElseIf w_oknach IsNot Nothing AndAlso w_oknach.ContainsKey(okno.GetType()) AndAlso okno.Visible AndAlso obsluzone.Add(okno.GetType()) Then
                             ' poza obsługą zegara, który nie tyka, dopóki ona trwa (komunikaty otwarte przez akcję)
                             Dim w_oknie As Form = okno
@@ -152,6 +182,26 @@ Public MustInherit Class Wspolne
         Finally
             Environment.SetEnvironmentVariable("PATH", sciezka)
             Directory.Delete(bin, True)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Adres (plik PDF), który akcja otworzyła w przeglądarce systemowej, z wkhtmltopdf.exe (stand-in) w
+    ''' folderze programu (Application.StartupPath), którym w testach jest folder programu uruchamiającego
+    ''' testy: kopia stand-inu stojącego obok ralrero.exe. wkhtmltopdf sięga do serwera przez http_proxy,
+    ''' jak program uruchomiony z README.
+    ''' </summary>
+    Protected Function Pdf_w_przegladarce(akcja As Action) As String
+        Dim wkhtmltopdf As String = Path.Combine(Application.StartupPath, "wkhtmltopdf.exe")
+        Dim kopia As Boolean = Not File.Exists(wkhtmltopdf)
+        If kopia Then File.Copy(Path.Combine(folder_programu, "wkhtmltopdf.exe"), wkhtmltopdf)
+        Dim poprzedni_http_proxy As String = Environment.GetEnvironmentVariable("http_proxy")
+        Environment.SetEnvironmentVariable("http_proxy", proxy)
+        Try
+            Return W_przegladarce(akcja)
+        Finally
+            Environment.SetEnvironmentVariable("http_proxy", poprzedni_http_proxy)
+            If kopia Then File.Delete(wkhtmltopdf)
         End Try
     End Function
 
