@@ -141,12 +141,14 @@ Public Class GlosowaniaTests
     End Sub
 
     <Fact>
-    Public Sub DiscussionMenu_ListsWhoSignedUp()
+    Public Sub DiscussionMenu_ListsWhoSignedUp_AndOpensTheQuestions()
         Dim f As Form1 = Okna.Form1
         f.ZgłośSięDoDyskusjiZrezygnujToolStripMenuItem.PerformClick()
         f.zarzadzanie_dyskusja.PerformClick()
+        f.ZarzadzaniePytaniamiToolStripMenuItem.PerformClick()
 
         Assert.Contains(Application.OpenForms.Cast(Of Form)(), Function(okno) okno.Text = "Zarządzanie dyskusją")
+        Assert.Contains(Application.OpenForms.Cast(Of Form)(), Function(okno) okno.Text = "Zarządzanie pytaniami")
         Assert.Contains("<li id=""d21"">Maria Nowak", Pobierz(adres_strony("/v7/dyskusja.asp", "sid=101")))
     End Sub
 
