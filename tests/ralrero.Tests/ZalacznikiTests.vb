@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Reflection
 Imports System.Threading
 Imports System.Windows.Forms
 Imports Xunit
@@ -20,9 +21,12 @@ Public Class ZalacznikiTests
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "ralrero-zalaczniki-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly poprzednie_foldery() As String = {Global.ralrero.My.MySettings.Default.zalaczniki, Global.ralrero.My.MySettings.Default.notatki}
     Private ReadOnly f As Form1
+    ' plik SQLite stand-inu serwera (folder fixture'a)
+    Private ReadOnly baza As String
 
     Public Sub New(serwer As SerwerApi)
         MyBase.New(serwer, False)
+        baza = Path.Combine(CStr(GetType(SerwerApi).GetField("folder", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(serwer)), "api.db")
         Global.ralrero.My.MySettings.Default.zalaczniki = Path.Combine(folder, "zalaczniki")
         Global.ralrero.My.MySettings.Default.notatki = Path.Combine(folder, "notatki")
         ' %APPDATA% programu (eksport wymaga w nim folderu ralreRo)
@@ -38,6 +42,16 @@ Public Class ZalacznikiTests
 
     Private Function Sciezka(ParamArray czesci() As String) As String
         Return Path.Combine({Global.ralrero.My.MySettings.Default.zalaczniki}.Concat(czesci).ToArray())
+    End Function
+
+    ' Wiersze zapytania do danych stand-inu serwera (sqlite3), kolumny rozdzielone "|".
+    Private Function Z_bazy(sql As String) As String
+        Dim info As New Diagnostics.ProcessStartInfo("sqlite3", """" & baza & """ """ & sql & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using p As Diagnostics.Process = Diagnostics.Process.Start(info)
+            Dim wynik As String = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return wynik.Trim()
+        End Using
     End Function
 
     <Fact>
@@ -56,6 +70,33 @@ Public Class ZalacznikiTests
         Assert.Equal("Transmisja sesji http://przyklad.pl/transmisja", wczytana)
         Assert.IsType(Of NullReferenceException)(Assert.Single(bledy))
         Assert.Equal("ok" & vbCrLf & "Transmisja sesji na żywo" & vbCrLf & "http://przyklad.pl/transmisja" & vbCrLf & "501" & vbCrLf & "1", getURL("/pobierz_link.asp", "zid=901"))
+    End Sub
+
+    <Fact>
+    Public Sub NewLink_FromThePointMenu_IsAddedToThePoint()
+        f.cm_pid = 502
+        Dim poczatkowy As String = Nothing
+        Dim bledy As New List(Of Exception)
+        Z_oknami(Sub() f.cm_punkt_link.PerformClick(), New Dictionary(Of Type, Action(Of Form)) From {
+            {GetType(dodajlink), Sub(o)
+                                      Dim okno = CType(o, dodajlink)
+                                      poczatkowy = okno.nazwa.Text & okno.url.Text
+                                      okno.nazwa.Text = "Nagranie obrad"
+                                      okno.url.Text = "http://przyklad.pl/nagranie"
+                                      okno.OK_Button.PerformClick()
+                                  End Sub}}, bledy)
+
+        Assert.Equal("http://", poczatkowy)
+        Assert.IsType(Of NullReferenceException)(Assert.Single(bledy))
+        Assert.Equal("502|2|Nagranie obrad|0", Z_bazy("SELECT pid, typ, name, public FROM attachments WHERE url = 'http://przyklad.pl/nagranie'"))
+    End Sub
+
+    <Fact>
+    Public Sub FinishPoint_FromThePointMenu_IsMarkedOnTheServer()
+        f.cm_pid = 503
+
+        Assert.Empty(Z_oknami(Sub() f.cm_punkt_zakonczony.PerformClick()))
+        Assert.Equal("503|" & uid, Z_bazy("SELECT pid, uid FROM finished_points"))
     End Sub
 
     <Fact>
@@ -252,6 +293,38 @@ Public Class ZalacznikiTests
                                          End Sub}})
 
         Assert.Contains("Statut gminy (tekst jednolity)", Pobierz(adres_strony("/v11/repozytorium.asp", "")))
+    End Sub
+
+    <Fact>
+    Public Sub NotesFolder_ChosenInTheFolderDialog_IsKeptInTheSettings()
+        Dim nowy As String = Path.Combine(folder, "notatki rady")
+        Directory.CreateDirectory(nowy)
+        Directory.CreateDirectory(Global.ralrero.My.MySettings.Default.notatki)
+        Dim poczatkowy As String = Nothing
+        Z_oknami(Sub() f.UstawFolderNotatekToolStripMenuItem.PerformClick(), New Dictionary(Of Type, Action(Of Form)) From {
+            {GetType(CommonDialog).GetNestedType("DialogForm", BindingFlags.NonPublic), Sub(o)
+                                                                                       poczatkowy = f.FolderBrowserDialog1.SelectedPath
+                                                                                       ' jak zaznaczenie folderu w drzewie okna i OK
+                                                                                       f.FolderBrowserDialog1.SelectedPath = nowy
+                                                                                       CType(GetType(FolderBrowserDialog).GetField("okButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f.FolderBrowserDialog1), Button).PerformClick()
+                                                                                   End Sub}})
+
+        Try
+            Assert.Equal(Path.Combine(folder, "notatki"), poczatkowy)
+            Assert.Equal(nowy, Global.ralrero.My.MySettings.Default.notatki)
+        Finally
+            ' program zapisał ustawienia (My.Settings.Save): zapisane wracają do poprzednich folderów
+            Global.ralrero.My.MySettings.Default.zalaczniki = poprzednie_foldery(0)
+            Global.ralrero.My.MySettings.Default.notatki = poprzednie_foldery(1)
+            Global.ralrero.My.MySettings.Default.Save()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ApplicationFolder_OpensInTheSystemFileBrowser()
+        Info_z_folderu_programu()
+
+        Assert.Equal(folder_programu, W_przegladarce(Sub() f.PokażFolderAplikacjiToolStripMenuItem.PerformClick()))
     End Sub
 
     Public Overrides Sub Dispose()
