@@ -13,7 +13,7 @@ Public NotInheritable Class SerwerApi
     Implements IDisposable
 
     Public ReadOnly Proxy As String
-    Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "ralrero-tests-" & Guid.NewGuid().ToString("N"))
+    Friend ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "ralrero-tests-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly api As Process
 
     Public Sub New()

@@ -26,7 +26,7 @@ Public Class ZalacznikiTests
 
     Public Sub New(serwer As SerwerApi)
         MyBase.New(serwer, False)
-        baza = Path.Combine(CStr(GetType(SerwerApi).GetField("folder", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(serwer)), "api.db")
+        baza = Path.Combine(serwer.folder, "api.db")
         Global.ralrero.My.MySettings.Default.zalaczniki = Path.Combine(folder, "zalaczniki")
         Global.ralrero.My.MySettings.Default.notatki = Path.Combine(folder, "notatki")
         ' %APPDATA% programu (eksport wymaga w nim folderu ralreRo)
