@@ -3,11 +3,11 @@ Imports System.Linq
 Imports System.Text
 
 Public Class UpdaterTests
-    Implements IClassFixture(Of ApiStandIn)
+    Implements IClassFixture(Of SerwerApi)
 
-    Private ReadOnly api As ApiStandIn
+    Private ReadOnly api As SerwerApi
 
-    Public Sub New(api As ApiStandIn)
+    Public Sub New(api As SerwerApi)
         Me.api = api
     End Sub
 

@@ -6,14 +6,16 @@ Imports System.Threading
 
 ''' <summary>
 ''' Stand-in serwera API (stubs/api, budowany razem z testami) na wolnym porcie 127.0.0.1,
-''' ze świeżym plikiem SQLite i danymi startowymi (--seed). Program dociera do niego jak do
-''' serwera pośredniczącego (http_proxy), pod swoim własnym adresem.
+''' ze świeżym plikiem SQLite i danymi startowymi (--seed); archiwum instalacyjne aktualizatora
+''' (007) to folder\setup.zip. Program dociera do niego jak do serwera pośredniczącego
+''' (http_proxy), pod swoim własnym adresem. Służy też testom aktualizatora.
 ''' </summary>
 Public NotInheritable Class SerwerApi
     Implements IDisposable
 
     Public ReadOnly Proxy As String
     Friend ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "ralrero-tests-" & Guid.NewGuid().ToString("N"))
+    Public ReadOnly SetupZip As String = Path.Combine(folder, "setup.zip")
     Private ReadOnly api As Process
 
     Public Sub New()
@@ -24,7 +26,7 @@ Public NotInheritable Class SerwerApi
         wolny.Stop()
         Proxy = "http://127.0.0.1:" & port
 
-        Dim info As New ProcessStartInfo("dotnet", String.Format("""{0}"" --urls={1} --Db=""{2}"" --seed", Biblioteka(), Proxy, Path.Combine(folder, "api.db")))
+        Dim info As New ProcessStartInfo("dotnet", String.Format("""{0}"" --urls={1} --Db=""{2}"" --SetupZip=""{3}"" --seed", Biblioteka(), Proxy, Path.Combine(folder, "api.db"), SetupZip))
         info.UseShellExecute = False
         info.RedirectStandardOutput = True
         info.RedirectStandardError = True
