@@ -48,6 +48,8 @@ static class DesktopRoutes
             await Reply(context, "Access denied");
             return;
         }
+        using (var record = Command(db, "INSERT INTO sign_ins (uid, time) VALUES ($uid, datetime('now', 'localtime'))", ("$uid", uid)))
+            record.ExecuteNonQuery();    // for /v7/aktywnosc_uzytkownikow.asp
         if (form.ContainsKey("login"))
         {
             // A new key for automatic sign-in when asked to remember the user, none otherwise.

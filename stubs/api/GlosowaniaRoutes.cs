@@ -367,7 +367,7 @@ static class GlosowaniaRoutes
 
     // Members (lid) of the session $sid: a committee meeting's group, or for a council session (group 0)
     // the term's council group (groups.type 1).
-    const string Members = """
+    internal const string Members = """
         SELECT DISTINCT cg.lid FROM meetings m JOIN groups g ON g.kid = m.kid AND ((m.gid <> 0 AND g.gid = m.gid) OR (m.gid = 0 AND g.type = 1))
         JOIN contact_groups cg ON cg.gid = g.gid WHERE m.id = $sid
         """;

@@ -42,6 +42,7 @@ ZalacznikiRoutes.Map(app, Open);                         // 006 attachments, lin
 KontaktyRoutes.Map(app, Open);                           // 006 contacts, groups, user rights, councillor information
 RejestryRoutes.Map(app, Open);                           // 006 interpellations, registers of acts, task schedules
 WiadomosciRoutes.Map(app, Open);                         // 006 SMS, faxes, e-mail, announcements, invitations, printouts, chat
+StronyRoutes.Map(app, Open);                             // 006 pages of its browser windows: start, welcome, rights, session, questions, sign-ins, attendance
 
 app.Run();
 

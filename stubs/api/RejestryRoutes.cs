@@ -382,7 +382,7 @@ static class RejestryRoutes
     }
 
     // A page for the user of ?uid&ukod; "error" for an unknown user.
-    static async Task Page(HttpContext context, Func<SqliteConnection> open, Func<SqliteConnection, HttpRequest, long, string> page)
+    internal static async Task Page(HttpContext context, Func<SqliteConnection> open, Func<SqliteConnection, HttpRequest, long, string> page)
     {
         using var db = open();
         var body = User(db, context.Request.Query) is long rid ? page(db, context.Request, rid) : "error";
@@ -413,16 +413,16 @@ static class RejestryRoutes
     static string FileLink(int typ, object id, string kod, object name) =>
         $"<a href=\"/v5/interpelacja_plik.asp?typ={typ}&amp;id={id}&amp;ikod={WebUtility.UrlEncode(kod)}\">{Enc(name)}</a>";
 
-    static StringBuilder Head(string title) =>
+    internal static StringBuilder Head(string title) =>
         new($"<!DOCTYPE html><html><head><meta charset=\"utf-8\"><title>{Enc(title)}</title></head><body><h1>{Enc(title)}</h1>");
 
     // CRLF-ended lines as one "#$%&"-separated list.
     static string List(string lines) => string.Join(Field, lines.Split("\r\n", StringSplitOptions.RemoveEmptyEntries));
 
-    static string Enc(object? text) => WebUtility.HtmlEncode(Convert.ToString(text, CultureInfo.InvariantCulture) ?? "");
+    internal static string Enc(object? text) => WebUtility.HtmlEncode(Convert.ToString(text, CultureInfo.InvariantCulture) ?? "");
 
-    static string Js(object text) => ((string)text).Replace("\\", "\\\\").Replace("'", "\\'");
+    internal static string Js(object text) => ((string)text).Replace("\\", "\\\\").Replace("'", "\\'");
 
-    static long Number(IQueryCollection query, string key) =>
+    internal static long Number(IQueryCollection query, string key) =>
         long.TryParse(query[key].ToString().Trim(), NumberStyles.Integer, CultureInfo.InvariantCulture, out var n) ? n : 0;
 }

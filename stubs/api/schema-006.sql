@@ -1,5 +1,5 @@
 -- Stand-in for the classic-ASP API's database: the tables of the desktop program (006_ralrero)
--- behind sign-in and the menus it loads right after (groups, meetings, registers, contacts, credits).
+-- behind sign-in (and its record) and the menus it loads right after (groups, meetings, registers, contacts, credits).
 
 -- Council: name, SMS credits and prices, board group, the desktop program's current version.
 CREATE TABLE IF NOT EXISTS councils (
@@ -102,4 +102,11 @@ CREATE TABLE IF NOT EXISTS registers (
 CREATE TABLE IF NOT EXISTS task_statuses (
     id   INTEGER PRIMARY KEY,
     name TEXT NOT NULL
+);
+
+-- Each sign-in at /logowanie.asp (shown by /v7/aktywnosc_uzytkownikow.asp).
+CREATE TABLE IF NOT EXISTS sign_ins (
+    id   INTEGER PRIMARY KEY AUTOINCREMENT,
+    uid  INTEGER NOT NULL REFERENCES users(uid),
+    time TEXT NOT NULL
 );

@@ -1,5 +1,5 @@
 -- Stand-in for the classic-ASP API's database: agenda points of sessions and meetings, sign-ups for
--- the discussion and the breaks announced from the desktop program (006_ralrero).
+-- the discussion, the breaks announced from the desktop program (006_ralrero) and the questions asked.
 
 -- Agenda points (punkty porządku obrad) of a council session or a committee meeting (meetings.id).
 CREATE TABLE IF NOT EXISTS agenda_points (
@@ -24,4 +24,13 @@ CREATE TABLE IF NOT EXISTS breaks (
     minutes INTEGER NOT NULL DEFAULT 0,
     action  TEXT NOT NULL,
     time    TEXT NOT NULL
+);
+
+-- Questions asked at a session (meetings.id), shown by /v7/pytania.asp.
+CREATE TABLE IF NOT EXISTS session_questions (
+    id     INTEGER PRIMARY KEY AUTOINCREMENT,
+    sid    INTEGER NOT NULL REFERENCES meetings(id),
+    author TEXT NOT NULL,
+    time   TEXT NOT NULL,
+    text   TEXT NOT NULL
 );

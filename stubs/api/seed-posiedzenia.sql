@@ -1,5 +1,6 @@
 -- Stand-in data of the desktop program (006) for a first start (--seed): the board (Zarząd) with one
--- board meeting, a second council session, and the agenda of the seeded session and committee meeting.
+-- board meeting, a second council session, the agenda of the seeded session and committee meeting, and
+-- two questions asked at session 101.
 INSERT OR IGNORE INTO groups (gid, rid, kid, type, name, meetings, meeting_name) VALUES
     (5, 1, 7, 3, 'Zarząd', 0, 'Posiedzenie Zarządu');
 UPDATE councils SET board_gid = 5 WHERE rid = 1 AND board_gid = 0;
@@ -15,3 +16,6 @@ INSERT OR IGNORE INTO agenda_points (pid, session_id, position, number, name) VA
     (503, 101, 3, '3', 'Uchwała w sprawie budżetu miasta na rok 2027'),
     (504, 101, 4, '4', 'Sprawy bieżące, wolne wnioski'),
     (511, 102, 1, '1', 'Opinia do projektu budżetu na rok 2027');
+INSERT OR IGNORE INTO session_questions (id, sid, author, time, text) VALUES
+    (1, 101, 'Piotr Wiśniewski', '2026-12-17 10:40:00', 'Ile wyniosą w 2027 roku wydatki na remonty dróg?'),
+    (2, 101, 'Anna Zielińska', '2026-12-17 10:45:00', 'Kiedy rozpocznie się budowa nowego przedszkola?');
