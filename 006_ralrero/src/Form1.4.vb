@@ -15,6 +15,8 @@ Partial Public Class Form1
     ''' samo, gdy zapamiętano klucz automatycznego logowania).
     ''' </summary>
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' strona posiedzenia woła przez window.external pokaz_menu_punktu i pokaz_menu_zalacznika
+        browser.ObjectForScripting = Me
         If uid = 0 Then
             Logowanie.Show()
         End If
@@ -79,6 +81,25 @@ Partial Public Class Form1
     ''' </summary>
     Public Sub zatwierdzono_uchwale(ByVal zid As Integer, ByVal nr As String)
         wywolaj_skrypt(browser, "zatwierdzono_uchwale", zid, nr)
+    End Sub
+
+    ''' <summary>
+    ''' Wywoływane ze strony posiedzenia: menu punktu pid.
+    ''' </summary>
+    Public Sub pokaz_menu_punktu(ByVal pid As Integer)
+        cm_pid = pid
+        cm_punkt.Show(Cursor.Position)
+    End Sub
+
+    ''' <summary>
+    ''' Wywoływane ze strony posiedzenia: menu załącznika (albo głosowania, ankiety) zid typu typ w punkcie pid.
+    ''' </summary>
+    Public Sub pokaz_menu_zalacznika(ByVal pid As Integer, ByVal zid As Integer, ByVal typ As Integer, ByVal nazwa As String)
+        cm_pid = pid
+        cm_zid = zid
+        cm_typ = typ
+        cm_nazwa_zalacznika = nazwa
+        ContextMenu.Show(Cursor.Position)
     End Sub
 
     ''' <summary>

@@ -685,7 +685,6 @@ Partial Class Form1
         Me.DToolStripMenuItem.Name = "DToolStripMenuItem"
         Me.DToolStripMenuItem.Size = New System.Drawing.Size(201, 22)
         Me.DToolStripMenuItem.Text = "D"
-        Me.DToolStripMenuItem.Visible = False
         '
         'SdfToolStripMenuItem
         '

@@ -100,6 +100,7 @@ Partial Public Class Form1
     Friend Sub posiedzenie_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         If e.Button = MouseButtons.Right Then
             cmenu_posiedzenia.Tag = CType(sender, ToolStripItem).Tag
+            cmenu_kod = CType(sender, ToolStripItem).Name
             cmenu_posiedzenia.Show(Cursor.Position)
         End If
     End Sub

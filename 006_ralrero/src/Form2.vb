@@ -117,16 +117,6 @@ Public Class Form2
     End Sub
 
     ''' <summary>
-    ''' Enter wysyła wiadomość, Shift+Enter przechodzi do nowego wiersza.
-    ''' </summary>
-    Private Sub message_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles message.KeyDown
-        If e.KeyCode = Keys.Enter And Not e.Shift Then
-            e.SuppressKeyPress = True
-            send.PerformClick()
-        End If
-    End Sub
-
-    ''' <summary>
     ''' Dopisuje wypowiedź (kto, godzina, treść) na końcu rozmowy i przewija do niej.
     ''' </summary>
     Public Sub dopisz(ByVal kto As String, ByVal tresc As String)

@@ -295,7 +295,7 @@ Public Module globalne
 
 #Region "Menu programu"
     ''' <summary>
-    ''' Wczytuje grupy (komisje) kadencji do menu Komisje oraz do okna wyboru posiedzenia.
+    ''' Wczytuje grupy (komisje) kadencji do menu Komisje oraz, z sesjami rady i zarządem, do okna wyboru posiedzenia.
     ''' Odpowiedź: wiersze "id$$$nazwa", każdy zakończony CRLF.
     ''' </summary>
     Public Sub wczytaj_grupy(ByVal kid As Integer)
@@ -312,12 +312,13 @@ Public Module globalne
             dodaj_pozycje(grupa, "Ustawienia grupy...", gid, AddressOf ustawienia_grupy_Click)
             grupa.DropDownItems.Add(New ToolStripSeparator() With {.Tag = 0})
         Next
-        wybierz_posiedzenie.wczytaj_grupy(dane)
+        ' węzły sesji rady (grupa 0) i zarządu, jak w menu Sesje i Zarząd
+        wybierz_posiedzenie.wczytaj_grupy("0$$$Sesje Rady" & vbCrLf & If(zarzad <> 0, zarzad & "$$$Zarząd" & vbCrLf, "") & dane)
     End Sub
 
     ''' <summary>
     ''' Wczytuje posiedzenia kadencji do menu: grupa 0 to sesje rady (menu Sesje), pozostałe trafiają
-    ''' pod swoją grupę w menu Komisje. Odpowiedź: wiersze "id_grupy$$$id$$$nr$$$robocze$$$opis".
+    ''' pod swoją grupę w menu Komisje. Odpowiedź: wiersze "id_grupy$$$id$$$nr$$$robocze$$$opis$$$kod".
     ''' </summary>
     Public Sub wczytaj_posiedzenia(ByVal kid As Integer)
         Dim dane As String = getURL("/v7/pobierz_posiedzenia_menu.asp", "kid=" & kid)
@@ -395,6 +396,8 @@ Public Module globalne
         For i As Integer = menu.DropDownItems.Count - 1 To 0 Step -1
             Dim pozycja As ToolStripItem = menu.DropDownItems(i)
             If TypeOf pozycja.Tag Is Integer Then
+                ' rozwinięta pozycja zamknięta przed usunięciem (pod Mono zostałaby na ekranie)
+                If TypeOf pozycja Is ToolStripMenuItem Then CType(pozycja, ToolStripMenuItem).HideDropDown()
                 menu.DropDownItems.RemoveAt(i)
             End If
         Next
@@ -408,9 +411,10 @@ Public Module globalne
         Return pozycja
     End Function
 
-    ' pola: id_grupy, id, nr, robocze, opis; posiedzenie robocze jest oznaczone
+    ' pola: id_grupy, id, nr, robocze, opis, kod strony publicznej; posiedzenie robocze jest oznaczone
     Private Sub dodaj_posiedzenie(ByVal menu As ToolStripMenuItem, ByVal pola() As String)
         Dim pozycja As ToolStripMenuItem = dodaj_pozycje(menu, pola(4), CInt(pola(1)), AddressOf posiedzenie_Click)
+        pozycja.Name = pola(5)
         If pola(3) = "1" Then pozycja.Text &= " (robocze)"
         AddHandler pozycja.MouseDown, AddressOf Form1.posiedzenie_MouseDown
         If upr_eksport Then dodaj_pozycje(pozycja, "Eksportuj załączniki na serwer", CInt(pola(1)), AddressOf eksport.synchronizuj)

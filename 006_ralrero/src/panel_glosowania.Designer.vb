@@ -246,6 +246,7 @@ Partial Class panel_glosowania
         '
         'UkryjWyniki
         '
+        Me.UkryjWyniki.CheckOnClick = True
         Me.UkryjWyniki.Name = "UkryjWyniki"
         Me.UkryjWyniki.Size = New System.Drawing.Size(268, 22)
         Me.UkryjWyniki.Text = "Ukryj wyniki w trakcie głosowania"

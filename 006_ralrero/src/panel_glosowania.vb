@@ -312,7 +312,7 @@ Public Class panel_glosowania
     ''' </summary>
     Public Sub prvote2(ByVal id As Integer, ByVal side As Integer, ByVal gkode As String)
         Dim ahost As Object = apiurl & "/v7/eksport_wyniku_glosowania.asp?v=" & wersja_aplikacji & "&ukod=" & ukod & "&kid=" & kadencja & "&uid=" & uid & "&sid=" & side & "&id=" & gid & "&gkod=" & Uri.EscapeDataString(If(gkode, ""))
-        System.Diagnostics.Process.Start(ahost)
+        Process.Start(ahost)
 
     End Sub
 
@@ -343,7 +343,7 @@ Public Class panel_glosowania
                 ar.Close()
 
                 Try
-                    System.Diagnostics.Process.Start(pdfname)
+                    Process.Start(pdfname)
                 Catch ex As Exception
                     MsgBox(ex.ToString)
                 End Try

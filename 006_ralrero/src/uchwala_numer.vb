@@ -28,6 +28,7 @@ Public Class uchwala_numer
 
                     sesjalive.zatwierdzono_uchwale(zid, arr(1))
                 End If
+                Me.DialogResult = System.Windows.Forms.DialogResult.OK
 
             Else
 

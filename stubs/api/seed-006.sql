@@ -1,8 +1,8 @@
 -- Stand-in data of the desktop program (006) for a first start (--seed): a council with a term,
 -- two users (sekretarz/sesja2024 with all rights, radny/radny2024 with a councillor's rights),
 -- their contacts, the council's group and a committee, one council session and one committee meeting.
-INSERT OR IGNORE INTO councils (rid, name, credits, price_sms, price_fax, price_email, board_gid, version)
-VALUES (1, 'Rada Miejska w Przykładowie', 250, 1, 2, 1, 0, '1.0.0.0');
+INSERT OR IGNORE INTO councils (rid, name, price_sms, price_fax, price_email, board_gid, version)
+VALUES (1, 'Rada Miejska w Przykładowie', 1, 2, 1, 0, '1.0.0.0');
 INSERT OR IGNORE INTO terms (kid, rid, code, active) VALUES (7, 1, 'K2024', 1);
 
 INSERT OR IGNORE INTO contacts (lid, rid, first_name, last_name, position, phone, fax, email) VALUES

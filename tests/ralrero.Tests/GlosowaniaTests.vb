@@ -99,19 +99,28 @@ Public Class GlosowaniaTests
     End Sub
 
     <Fact>
-    Public Sub ApproveResolutionMenu_ApprovesTheAttachmentUnderTheSuggestedNumber()
+    Public Sub ApproveResolutionMenu_ApprovesTheAttachmentUnderTheSuggestedNumber_AndClosesTheDialog()
         Dim f As Form1 = Okna.Form1
         f.cm_zid = 902
         Dim punkt As String = Nothing
-        Z_oknami(Sub() f.cmenu_zatwierdz_uchwale.PerformClick(), New Dictionary(Of Type, Action(Of Form)) From {
+        Dim po_zlym_numerze, po_zatwierdzeniu As DialogResult
+        Dim komunikaty As List(Of String) = Z_oknami(Sub() f.cmenu_zatwierdz_uchwale.PerformClick(), New Dictionary(Of Type, Action(Of Form)) From {
             {GetType(uchwala_numer), Sub(o)
                                           Dim u As uchwala_numer = CType(o, uchwala_numer)
                                           punkt = u.nazwa_punktu.Text & " / " & u.nazwa_zalacznika.Text & " / " & u.numer_uchwaly.Text
+                                          u.numer_uchwaly.Text = "I/1"
                                           u.OK_Button.PerformClick()
-                                          u.Cancel_Button.PerformClick()
-                                      End Sub}})
+                                          po_zlym_numerze = u.DialogResult
+                                          u.numer_uchwaly.Text = "1"
+                                          u.OK_Button.PerformClick()
+                                          po_zatwierdzeniu = u.DialogResult
+                                      End Sub}}, odpowiedz:=DialogResult.OK)
 
         Assert.Equal("Uchwała w sprawie budżetu miasta na rok 2027 / Projekt uchwały budżetowej / 1", punkt)
+        ' okno zostaje otwarte z komunikatem, a po zatwierdzeniu się zamyka
+        Assert.Equal(DialogResult.None, po_zlym_numerze)
+        Assert.Equal({"Proszę podać numer uchwały w postaci numerycznej. Pozostałe elementy numeru zostaną dodane automatycznie w oparciu o schemat numeracji."}, komunikaty)
+        Assert.Equal(DialogResult.OK, po_zatwierdzeniu)
         ' zatwierdzonej uchwały nie można zatwierdzić ponownie ani oznaczyć jako niepodjętej
         Assert.Equal("error", getURL("/v2/pobierz_uchwale_do_zatwierdzenia.asp", "zid=902"))
         Assert.Equal("error", getURL("/v2/uchwala_niepodjeta.asp", "zid=902"))

@@ -136,7 +136,7 @@ Public Class GlowneTests
     End Sub
 
     <Fact>
-    Public Sub Wersja_UruchamiaAktualizacje_IZamykaProgramBezPytania()
+    Public Sub Wersja_UruchamiaAktualizacjeZFolderuProgramu_IZamykaProgramBezPytania()
         Dim okno As Form1 = f
         Dim komunikaty As List(Of String) = Z_oknami(Sub() okno.wersja.PerformClick(), odpowiedz:=DialogResult.OK)
 
@@ -149,7 +149,8 @@ Public Class GlowneTests
                 Catch ex As IOException
                 Catch ex As UnauthorizedAccessException
                 End Try
-                If polecenie.Contains(folder_programu) AndAlso polecenie.Contains("WindowsApplication1.exe") Then pid = CInt(Path.GetFileName(proc))
+                ' ścieżka, która istnieje (nie folder & "\WindowsApplication1.exe")
+                If polecenie.Contains(Path.Combine(folder_programu, "WindowsApplication1.exe")) Then pid = CInt(Path.GetFileName(proc))
             Next
             If pid <> 0 Then Exit For
             Threading.Thread.Sleep(100)

@@ -173,17 +173,24 @@ Public Class PosiedzeniaTests
     End Sub
 
     <Fact>
-    Public Sub WybierzPosiedzenie_DrzewoWczytanePoZalogowaniu_WpisujeWybranePosiedzenie()
-        Dim cel As New Label()
-        Dim okno As wybierz_posiedzenie = Okna.wybierz_posiedzenie
-        okno.target = cel
-        okno.Show()
-        Dim grupa As TreeNode = okno.tv.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Komisja Budżetowa")
-        okno.tv.SelectedNode = grupa.Nodes.Cast(Of TreeNode)().First()
-        okno.tvwybierz.PerformClick()
+    Public Sub Zaproszenia_SesjaRadyWybranaZDrzewa_OtworzWWordzie()
+        f.menu_zaproszenia.PerformClick()
+        Dim okno As edytor_zaproszen = Okna.edytor_zaproszen
+        okno.zaproszenie.Text = "Zapraszam na sesję Rady Miejskiej"
+        okno.email_lv.Items.Add("Piotr Wiśniewski").Tag = "32"
+        Z_oknami(Sub() okno.Button5.PerformClick(), New Dictionary(Of Type, Action(Of Form)) From {
+            {GetType(wybierz_posiedzenie), Sub(o)
+                                                Dim wybor = CType(o, wybierz_posiedzenie)
+                                                Dim sesje As TreeNode = wybor.tv.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Sesje Rady")
+                                                wybor.tv.SelectedNode = sesje.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Sesja nr 12 z dnia 2026-12-17")
+                                                wybor.tvwybierz.PerformClick()
+                                            End Sub}})
 
-        Assert.Equal(102, cel.Tag)
-        Assert.Equal("Posiedzenie Komisji Budżetowej nr 5 z dnia 2026-12-15", cel.Text)
+        Assert.Equal(101, okno.labelek.Tag)
+        Assert.Equal("Sesja nr 12 z dnia 2026-12-17", okno.labelek.Text)
+        Dim adres As String = W_przegladarce(Sub() okno.Button3.PerformClick())
+        Assert.StartsWith("http://api.sessionhost.example/print_sesja_new2.asp?wd=1&", adres)
+        Assert.Contains("<b>Piotr Wiśniewski</b></p><p>Zapraszam na sesję Rady Miejskiej</p><h2>Sesja nr 12</h2>", Pobierz(adres))
     End Sub
 
     <Fact>
@@ -265,7 +272,8 @@ Public Class PosiedzeniaTests
 
     <Fact>
     Public Sub PokazWPrzegladarce_OtwieraPublicznaStronePosiedzenia()
-        f.cmenu_kod = "x4tq8w2z"
+        ' menu posiedzenia otwarte prawym przyciskiem na pozycji sesji
+        f.posiedzenie_MouseDown(Pozycja(f.menu_sesje, "Sesja nr 12 z dnia 2026-12-17"), New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0))
         Dim adres As String = W_przegladarce(Sub() f.PokażWPrzeglądarceToolStripMenuItem.PerformClick())
 
         Assert.Equal("http://api.sessionhost.example/posiedzenie8/x4tq8w2z", adres)
@@ -300,6 +308,7 @@ Public Class PosiedzeniaTests
 
     <Fact>
     Public Sub Telefony_PokazujeProsbeOWylaczenie()
+        Assert.True(f.DToolStripMenuItem.Available)
         f.DToolStripMenuItem.PerformClick()
 
         Assert.True(Okna.telefon.Visible)

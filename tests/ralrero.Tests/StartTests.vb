@@ -36,7 +36,11 @@ Public Class StartTests
 
         Dim f As Form1 = Okna.Form1
         Assert.Equal("Maria Nowak (21) Rada Miejska w Przykładowie (1)", f.status_zalogowany.Text)
-        Assert.Equal("250", f.kredyty2.Text)
+        Assert.Equal(7, kadencja)
+        Assert.True(upr_zarzadzanie)
+        ' zarządzający dostaje przy logowaniu listę kontaktów
+        Assert.Contains(Okna.kontakty.tkontakty, Function(k) k.ktelefon = "600100200")
+        Assert.Equal("0", f.kredyty2.Text)
         Assert.Equal("Serwer: api.sessionhost.example", f.serwer.Text)
         Assert.False(f.ZalogujSięToolStripMenuItem.Visible)
         Assert.Contains(f.menu_sesje.DropDownItems.Cast(Of ToolStripItem)(), Function(p) p.Text = "Sesja nr 12 z dnia 2026-12-17")
@@ -50,23 +54,29 @@ Public Class StartTests
     <Fact>
     Public Sub SignIn_WrongPassword_ShowsTheErrorMessage_AndClearsTheFields()
         Uruchom()
+        Global.ralrero.My.MySettings.Default.autoklucz = "STARY"
         Dim komunikat As String = Assert.Single(Z_oknami(Sub() Zaloguj("sekretarz", "zlehaslo", False), odpowiedz:=DialogResult.OK, z_tytulem:=True))
 
         Assert.Equal("Błąd logowania!: Błędny login lub hasło. Popraw dane i spróbuj ponownie", komunikat)
         Assert.Equal("", Okna.Logowanie.UsernameTextBox.Text)
+        Assert.Equal("", Global.ralrero.My.MySettings.Default.autoklucz)
         Assert.Equal(0, uid)
         Assert.True(Okna.Form1.ZalogujSięToolStripMenuItem.Visible)
     End Sub
 
     <Fact>
-    Public Sub SignIn_Remembered_SignsInAutomaticallyAtTheNextStart()
+    Public Sub SignIn_Remembered_Close_SignsInAutomaticallyAtTheNextStart()
         Uruchom()
         Zaloguj("sekretarz", "sesja2024", True)
         Assert.NotEqual("", Global.ralrero.My.MySettings.Default.autoklucz)
 
-        ' następne uruchomienie: nikt nie jest zalogowany, ale klucz jest zapamiętany
+        ' zamknięcie zapisuje ustawienia (SaveMySettingsOnExit), następne uruchomienie czyta je z pliku:
+        ' nikt nie jest zalogowany, ale klucz jest zapamiętany
         uid = 0
         Zamknij_okna()
+        Global.ralrero.My.MySettings.Default.Save()
+        Global.ralrero.My.MySettings.Default.Reload()
+        apiurl = Global.ralrero.My.MySettings.Default.api_url
         Uruchom()
 
         Assert.Equal(21, uid)

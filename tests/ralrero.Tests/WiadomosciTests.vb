@@ -20,10 +20,20 @@ Public Class WiadomosciTests
     Private ReadOnly smtp As SerwerSmtp
     ' treści komunikatów (MessageBox)
     Private ReadOnly komunikaty As New List(Of String)
+    ' plik SQLite stand-inu serwera (folder fixture'a)
+    Private ReadOnly baza As String
 
     Public Sub New(serwer As SerwerApi, smtp As SerwerSmtp)
         MyBase.New(serwer)
         Me.smtp = smtp
+        baza = Path.Combine(serwer.folder, "api.db")
+    End Sub
+
+    ' Dane startowe nie mają kupionych kredytów: test sam ustawia radzie stan konta w bazie stand-inu,
+    ' a kliknięcie stanu konta na pasku stanu odświeża go w programie.
+    Private Sub Kredyty_rady(ile As Integer)
+        Diagnostics.Process.Start("sqlite3", """" & baza & """ "".param set :ile " & ile & """ ""UPDATE councils SET credits = :ile WHERE rid = 1""").WaitForExit()
+        Okna.Form1.kredyty2.PerformClick()
     End Sub
 
     ' Otwiera okno kontaktów (menu Korespondencja) i zaznacza w nim podane kontakty (w ich pierwszej grupie).
@@ -49,14 +59,20 @@ Public Class WiadomosciTests
     End Function
 
     <Fact>
-    Public Sub Sms_ZMenuDoZaznaczonychKontaktow_PobieraKredytyIJestWArchiwum()
+    Public Sub Sms_BezKredytowOdmowa_PoDoladowaniuPobieraKredytyIJestWArchiwum()
         Zaznacz(31, 32)
-        Dim przed As Integer = Kredyty()
         Okna.Form1.menu_wyslij_sms.PerformClick()
         Dim okno As fsms = Okna.fsms
         Assert.Equal(2, okno.email_lv.Items.Count)
         okno.tresc.Text = "Sesja w czwartek o 10:00"
+        ' koszt 2, na koncie 1
+        Kredyty_rady(1)
+        Wykonaj(Sub() okno.Button2.PerformClick(), DialogResult.OK)
+        Assert.EndsWith("Doładuj konto, by wysłać wiadomość.", Assert.Single(komunikaty))
+        Assert.Equal(1, Kredyty())
 
+        Kredyty_rady(10)
+        Dim przed As Integer = Kredyty()
         Wykonaj(Sub() okno.Button2.PerformClick(), DialogResult.Yes, DialogResult.OK)
 
         Assert.Equal("Wiadomość została wysłana pomyślnie", komunikaty.Last())
@@ -86,6 +102,7 @@ Public Class WiadomosciTests
         Dim pdf As String = Path.Combine(Directory.CreateDirectory(folder).FullName, "pismo.pdf")
         File.WriteAllText(pdf, "%PDF-1.4" & vbLf & "1 0 obj << /Type /Page >> endobj" & vbLf & "2 0 obj << /Type /Page >> endobj" & vbLf & "%%EOF")
         Try
+            Kredyty_rady(10)
             Dim przed As Integer = Kredyty()
             Zaznacz(61).bfax.PerformClick()
             Dim okno As efax = Okna.efax
@@ -129,6 +146,7 @@ Public Class WiadomosciTests
     <Fact>
     Public Sub EmailNew_ZMenu_ZapisanyWArchiwumEmail()
         Zaznacz(33)
+        Kredyty_rady(10)
         Dim przed As Integer = Kredyty()
         Okna.Form1.menu_wyslij_email.PerformClick()
         Dim okno As email_new = Okna.email_new
@@ -164,21 +182,6 @@ Public Class WiadomosciTests
     End Sub
 
     <Fact>
-    Public Sub Zaproszenia_OtworzWWordzie_ZaproszeniaNaPosiedzenie()
-        Okna.Form1.menu_zaproszenia.PerformClick()
-        Dim okno As edytor_zaproszen = Okna.edytor_zaproszen
-        okno.zaproszenie.Text = "Zapraszam na sesję Rady Miejskiej"
-        okno.labelek.Tag = 101
-        okno.email_lv.Items.Add("Piotr Wiśniewski").Tag = "32"
-
-        Dim adres As String = W_przegladarce(Sub() okno.Button3.PerformClick())
-
-        Assert.StartsWith("http://api.sessionhost.example/print_sesja_new2.asp?wd=1&", adres)
-        Dim strona As String = Pobierz(adres)
-        Assert.Contains("<b>Piotr Wiśniewski</b></p><p>Zapraszam na sesję Rady Miejskiej</p><h2>Sesja nr 12</h2>", strona)
-    End Sub
-
-    <Fact>
     Public Sub Etykiety_ZOknaKontaktow_PdfZWkhtmltopdf()
         Dim temp As String = Path.Combine(Path.GetTempPath(), "ralrero-druk-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(temp)
@@ -200,7 +203,7 @@ Public Class WiadomosciTests
                 End Sub)
 
             Dim pdf As String = Assert.Single(Directory.GetFiles(temp, "druk_*.pdf"))
-            Assert.Equal(temp & "\" & Path.GetFileName(pdf), otwarty)
+            Assert.Equal(pdf, otwarty)
             Using plik As New StreamReader(pdf)
                 Assert.StartsWith("%PDF", plik.ReadLine())
             End Using

@@ -73,8 +73,10 @@ Public Class ZalacznikiTests
     End Sub
 
     <Fact>
-    Public Sub NewLink_FromThePointMenu_IsAddedToThePoint()
-        f.cm_pid = 502
+    Public Sub NewLink_FromThePointMenuOpenedByThePage_IsAddedToThePoint()
+        ' jak strona posiedzenia (window.external)
+        f.pokaz_menu_punktu(502)
+        Assert.True(f.cm_punkt.Visible)
         Dim poczatkowy As String = Nothing
         Dim bledy As New List(Of Exception)
         Z_oknami(Sub() f.cm_punkt_link.PerformClick(), New Dictionary(Of Type, Action(Of Form)) From {
@@ -204,8 +206,7 @@ Public Class ZalacznikiTests
 
     <Fact>
     Public Sub DeleteAttachment_AfterConfirmation_RemovesItFromTheServer()
-        f.cm_zid = 904
-        f.cm_nazwa_zalacznika = "Zaproszenie na sesję"
+        f.pokaz_menu_zalacznika(501, 904, 1, "Zaproszenie na sesję")
 
         Assert.Equal({"Czy na pewno chcesz usunąć załącznik Zaproszenie na sesję?"}, Z_oknami(Sub() f.cmenu_usun_zalacznik.PerformClick()))
         Assert.Equal("error", getURL("/v3/pobierz_ustawienia_zalacznika.asp", "id=904"))
