@@ -10,15 +10,17 @@ CREATE VIEW "WidokKontakties" AS
       FROM "Ludzies" l JOIN uzytkownicy u ON u.lid = l."Id"
      WHERE coalesce(l."Aktywny", true) AND coalesce(u.aktywny, false);
 
--- Głosowania sesji: wiersz na głosowanie w punktach sesji.
+-- Głosowania sesji: wiersz na głosowanie w punktach sesji, bez usuniętych (Status 0).
 CREATE VIEW "WidokGlosowaniaSesjes" AS
     SELECT p."Sid" AS "SessionId", g."Id" AS "VotingId"
-      FROM "Glosowania" g JOIN "Punkties" p ON p."Id" = g."Pid";
+      FROM "Glosowania" g JOIN "Punkties" p ON p."Id" = g."Pid"
+     WHERE g."Status" > 0;
 
--- Liczba odpowiedzi na interpelację.
+-- Liczba odpowiedzi na interpelację, bez usuniętych (Status 1).
 CREATE VIEW "WidokInterpelacjeOdpowiedzis" AS
     SELECT o."Iid", count(*)::integer AS "Ile"
       FROM "InterpelacjeOdpowiedzis" o
+     WHERE o."Status" > 1
      GROUP BY o."Iid";
 
 -- Uczestnicy sesji: członkowie grup przypisanych do sesji.

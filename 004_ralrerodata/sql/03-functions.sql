@@ -254,13 +254,13 @@ BEGIN
 END
 $$;
 
--- #33: w ilu głosowaniach sesji wzięła udział każda osoba z mandatem.
+-- #33: w ilu głosowaniach sesji (bez usuniętych) wzięła udział każda osoba z mandatem.
 CREATE FUNCTION uczestnictwo_w_glosowaniach(p_sid integer)
 RETURNS TABLE("Imie" text, "Nazwisko" text, "Ile" integer)
 LANGUAGE sql STABLE AS $$
     SELECT l."Imie", l."Nazwisko",
            (SELECT count(DISTINCT v."Gid") FROM "GlosowaniaOdpowiedziGlosies" v JOIN "Glosowania" g ON g."Id" = v."Gid"
-              JOIN "Punkties" p ON p."Id" = g."Pid" WHERE p."Sid" = p_sid AND v."Uid" = l."Id")::integer
+              JOIN "Punkties" p ON p."Id" = g."Pid" WHERE p."Sid" = p_sid AND g."Status" > 0 AND v."Uid" = l."Id")::integer
       FROM (SELECT DISTINCT u."Id" FROM "WidokSesjeUczestnicies" u WHERE u."Sid" = p_sid AND coalesce(u."MandatAktywny", false)) su
       JOIN "Ludzies" l ON l."Id" = su."Id"
      ORDER BY l."Nazwisko", l."Imie"

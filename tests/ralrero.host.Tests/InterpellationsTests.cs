@@ -52,6 +52,7 @@ public class InterpellationsTests : IClassFixture<HostFixture>
         Assert.Equal(1, await Call(interpellations => interpellations.GetInterpellationResponsesCount(id)));
         await Call(interpellations => interpellations.DeleteInterpellationResponse(BasePath, response.Id, admin));
         Assert.Empty(await Call(interpellations => interpellations.GetInterpellationResponses(id, DateTime.MinValue, admin)));
+        Assert.Null(await Call(interpellations => interpellations.GetInterpellationResponsesCount(id)));
 
         await Call(interpellations => interpellations.UpdateInterpellation(new InterpellationItemDTO { Id = id, Title = title, Body = "Treść poprawiona.", Number = "I/1/2026", Type = 2, isPublic = false, Time = DateTime.Now, Lid = new List<int?> { 4 } }));
         listed = (await Call(interpellations => interpellations.GetAllInterpellationsAsync(1, admin))).Interpellations!.Single(item => item.Id == id);
