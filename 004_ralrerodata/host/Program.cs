@@ -1,9 +1,13 @@
+using System.Globalization;
 using Microsoft.AspNetCore.Authentication;
 using Microsoft.Extensions.FileProviders;
 using ralrero.data.DataAccess;
 using ralrero.data.Services;
 using ralrero.data.Services.Interfaces;
 using ralrero.host;
+
+// Kod pisano dla serwera w polskich ustawieniach (daty w eksportach, nazwy plików).
+CultureInfo.DefaultThreadCurrentCulture = CultureInfo.DefaultThreadCurrentUICulture = new CultureInfo("pl-PL");
 
 var builder = WebApplication.CreateBuilder(args);
 builder.Services.ralreRoHostConfigure(builder.Configuration);
