@@ -20,7 +20,7 @@ namespace ralrero.host
         {
             var api = app.MapGroup(ApiPath);
 
-            api.MapPost("auth/integration-login", async (UserLoginDTO request, IAuthService authService, ITokenService tokenService, IConfiguration configuration) =>
+            api.MapPost("auth/integration-login", async (UserLoginDTO request, IAuthService authService, ITokenService tokenService, IConfiguration configuration, ralreroContext context) =>
             {
                 UserLoginResponseDTO response;
                 try
@@ -33,7 +33,8 @@ namespace ralrero.host
                 }
 
                 var user = tokenService.ValidateSimpleToken(response.access_token!, false).Item2;
-                return Results.Ok(IntegrationLogin(tokenService, configuration, user.Id, user.Lid!.Value, user.Kid!.Value, user.Rid!.Value, null));
+                var account = await context.Uzytkownicies.AsNoTracking().SingleAsync(account => account.Id == user.Id);
+                return Results.Ok(IntegrationLogin(tokenService, configuration, user.Id, user.Lid!.Value, user.Kid!.Value, user.Rid!.Value, null, account.Imie, account.Nazwisko));
             });
 
             api.MapPost("auth/integration-login-sso", async (IntegrtionSssoAuthDTO request, ITokenService tokenService, IConfiguration configuration, ralreroContext context) =>
@@ -45,7 +46,7 @@ namespace ralrero.host
                     return Results.Unauthorized();
                 }
 
-                return Results.Ok(IntegrationLogin(tokenService, configuration, account.Id, account.Lid, account.Kid!.Value, account.Rid!.Value, sso.SessionId));
+                return Results.Ok(IntegrationLogin(tokenService, configuration, account.Id, account.Lid, account.Kid!.Value, account.Rid!.Value, sso.SessionId, account.Imie, account.Nazwisko));
             });
 
             var integration = api.MapGroup(string.Empty).RequireAuthorization();
@@ -93,9 +94,9 @@ namespace ralrero.host
         }
 
         /// <summary>
-        /// Odpowiedź logowania integracji: token integracji z TokenService i adres huba.
+        /// Odpowiedź logowania integracji: token integracji z TokenService, imię i nazwisko konta i adres huba.
         /// </summary>
-        private static UserIntegrationLoginDTO IntegrationLogin(ITokenService tokenService, IConfiguration configuration, int uid, int lid, int kid, int rid, int? sessionId)
+        private static UserIntegrationLoginDTO IntegrationLogin(ITokenService tokenService, IConfiguration configuration, int uid, int lid, int kid, int rid, int? sessionId, string firstName, string lastName)
         {
             var expirationDate = DateTime.UtcNow.AddSeconds(configuration.GetValue<int>("TokenLifeTimeSec"));
             return new UserIntegrationLoginDTO
@@ -104,7 +105,9 @@ namespace ralrero.host
                 Kid = kid,
                 Rid = rid,
                 SessionId = sessionId,
-                HubAddress = IntegrationHub.Address
+                HubAddress = IntegrationHub.Address,
+                FirstName = firstName,
+                LastName = lastName
             };
         }
     }

@@ -57,6 +57,7 @@ public sealed class SignInTests : IAsyncLifetime
         var signedIn = await SignIn("api/auth/login", new UserLoginDTO { Login = Login, Password = "integracja1234" });
 
         Assert.False(string.IsNullOrEmpty(signedIn.Token));
+        Assert.Equal(("Ewa", "Integracyjna"), (signedIn.FirstName, signedIn.LastName));
         Assert.Equal("kint81", signedIn.CadenceToken);
         Assert.Equal(Council, Assert.Single(signedIn.Sessions!).id);
         Assert.Equal("127.0.0.81", Assert.Single(signedIn.CameraItems!).IpAddress);

@@ -53,15 +53,13 @@ namespace ralrero.cammanager.Controllers
         [HttpPost("login")]
         public async Task<ralreRoCamManagerAuthResponseDTO> Login([FromBody] UserLoginDTO request)
         {
-            await _authService.Login(request);
-            return await GetAuthResponse();
+            return await GetAuthResponse(await _authService.Login(request));
         }
 
         [HttpPost("login-sso")]
         public async Task<ralreRoCamManagerAuthResponseDTO> LoginSSO([FromBody] SsoTokenDTO request)
         {
-            await _authService.LoginSSO(request.Token);
-            return await GetAuthResponse();
+            return await GetAuthResponse(await _authService.LoginSSO(request.Token));
         }
 
         /// <summary>
@@ -93,9 +91,9 @@ namespace ralrero.cammanager.Controllers
         }
 
         /// <summary>
-        /// Dane po zalogowaniu; kamery i ich typy trafiają też do CameraData
+        /// Dane po zalogowaniu (z imieniem i nazwiskiem konta); kamery i ich typy trafiają też do CameraData
         /// </summary>
-        private async Task<ralreRoCamManagerAuthResponseDTO> GetAuthResponse()
+        private async Task<ralreRoCamManagerAuthResponseDTO> GetAuthResponse(UserIntegrationLoginDTO login)
         {
             var cameraItems = await _cameraSettingService.GetAll();
             var cameraTypes = await _cameraTypeService.GetTypes();
@@ -106,6 +104,8 @@ namespace ralrero.cammanager.Controllers
 
             return new ralreRoCamManagerAuthResponseDTO
             {
+                FirstName = login.FirstName,
+                LastName = login.LastName,
                 Token = token,
                 ExpirationDate = expirationDate,
                 CadenceToken = await _cadenceService.GetCadenceToken(),

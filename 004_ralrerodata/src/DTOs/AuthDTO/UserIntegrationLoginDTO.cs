@@ -10,5 +10,7 @@ namespace ralrero.data.DTOs.AuthDTO
         public int? Rid { get; set; }
         public int? SessionId { get; set; }
         public string? HubAddress { get; set; }
+        public string? FirstName { get; set; }
+        public string? LastName { get; set; }
     }
 }
