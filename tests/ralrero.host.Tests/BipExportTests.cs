@@ -8,7 +8,7 @@ using ralrero.data.Services.Interfaces;
 
 namespace ralrero.host.Tests;
 
-/// <summary>The BIP stand-in (stubs/bip, built with this project) on a free 127.0.0.1 port.</summary>
+/// <summary>The BIP stand-in (stubs/bip, built with this project) on a free 127.0.0.1 port, on the host's database.</summary>
 public sealed class BipStandIn : IDisposable
 {
     private readonly Process _process;
@@ -21,7 +21,8 @@ public sealed class BipStandIn : IDisposable
         var port = ((IPEndPoint)listener.LocalEndpoint).Port;
         listener.Stop();
         Address = $"http://127.0.0.1:{port}";
-        _process = Process.Start(new ProcessStartInfo("dotnet", $"\"{Path.Combine(AppContext.BaseDirectory, "ralrero.bip.dll")}\" --urls={Address}")
+        var database = new ConfigurationBuilder().AddJsonFile(Path.Combine(AppContext.BaseDirectory, "appsettings.json")).Build().GetConnectionString("ralrero");
+        _process = Process.Start(new ProcessStartInfo("dotnet", $"\"{Path.Combine(AppContext.BaseDirectory, "ralrero.bip.dll")}\" --urls={Address} \"--ConnectionStrings:ralrero={database}\"")
         {
             UseShellExecute = false,
             RedirectStandardOutput = true,
@@ -87,6 +88,6 @@ public class BipExportTests : IClassFixture<HostFixture>, IClassFixture<BipStand
         var article = Assert.Single(await http.GetFromJsonAsync<List<Article>>(_bip.Address + "/api/artykuly") ?? new());
         Assert.Equal(55, article.MenuId);
         Assert.Equal($"Sesja Rady Miejskiej nr 11 dnia {session.meeting_date!.Value:dd/MM/yyyy}, godz. 16:00", article.Title);
-        Assert.Contains($"Posiedzenie {session.id}", article.Agenda);
+        Assert.Contains("<h2>Głosowanie nad programem współpracy z organizacjami pozarządowymi</h2><p>ZA: 2, PRZECIW: 1, WSTRZYMUJĘ SIĘ: 0</p>", WebUtility.HtmlDecode(article.Agenda));
     }
 }
