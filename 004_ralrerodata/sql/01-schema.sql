@@ -1392,7 +1392,7 @@ CREATE TABLE "Ludzies" (
     "Utemp" boolean NOT NULL,
     "Oldid" integer NOT NULL,
     "Olduid" integer NOT NULL,
-    "Tytul" text,
+    "Tytul" text NOT NULL DEFAULT '',
     "Waga" numeric NOT NULL,
     "Jtoken" text,
     "ImportId" integer,

@@ -6,9 +6,9 @@ namespace ralrero.data.DataAccess;
 public partial class ralreroContext
 {
     /// <summary>
-    /// The mapping that conventions cannot find: tables without a primary key, and navigations
+    /// The mapping that conventions cannot find: tables without a primary key, navigations
     /// whose foreign key column is named after the column (Lid, Tid, Status) rather than after the
-    /// navigation.
+    /// navigation, and the database's empty title of a person added without one.
     /// </summary>
     partial void OnModelCreatingPartial(ModelBuilder modelBuilder)
     {
@@ -16,6 +16,7 @@ public partial class ralreroContext
         modelBuilder.Entity<EsesjatvTransmisje>().HasNoKey();
         modelBuilder.Entity<Kartyrozmowy>().HasNoKey();
         modelBuilder.Entity<MailingSzkoly1>().HasNoKey();
+        modelBuilder.Entity<Ludzie>().Property(e => e.Tytul).HasDefaultValue(string.Empty);
 
         modelBuilder.Entity<LudzieWTypach>(entity =>
         {

@@ -88,7 +88,10 @@ public class Ludzie
 
     public int Olduid { get; set; }
 
-    public string? Tytul { get; set; }
+    /// <summary>
+    /// Tytul is required, even though Imie and Nazwisko are nullable.
+    /// </summary>
+    public string Tytul { get; set; } = null!;
 
     /// <summary>
     /// A decimal that is 0 on a new instance.

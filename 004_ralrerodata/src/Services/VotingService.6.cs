@@ -44,7 +44,7 @@ namespace ralrero.data.Services
                     .Select(x => x.Lid).ToList(),
                 description = string.Join("\r\n", _ralreRoRepository.GlosowaniaOdpowiedzis.Where(x => x.Gid == voting.Id && x.Widoczna == true).Select(x => x.Wybor)),
                 hide = voting.Ukryte,
-                excluded_count = _ralreRoRepository.GlosowaniaWykluczenia.Where(x => x.Gid == voting.Id).Count()
+                excluded_count = _ralreRoRepository.GlosowaniaWykluczenia.Count(x => x.Gid == voting.Id)
             };
 
             return res;
