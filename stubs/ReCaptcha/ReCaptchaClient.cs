@@ -1,5 +1,5 @@
 // Stand-in for the MWC.ReCaptcha.Client package: no captcha service is reachable here, so a token
-// passes when it is not empty; every check is recorded with the host it came from.
+// passes when it is not empty.
 using MWC.ReCaptcha.Client.Interfaces;
 using MWC.ReCaptcha.Client.Models;
 
@@ -7,14 +7,8 @@ namespace MWC.ReCaptcha.Client
 {
     public class ReCaptchaClient : IReCaptchaClient
     {
-        public List<(string Token, string Host)> Requests { get; } = new List<(string Token, string Host)>();
-
         public Task<RecaptchaResponse> Validate(string token, string host)
         {
-            lock (Requests)
-            {
-                Requests.Add((token, host));
-            }
             var response = new RecaptchaResponse { Success = !string.IsNullOrWhiteSpace(token) };
             if (!response.Success)
             {

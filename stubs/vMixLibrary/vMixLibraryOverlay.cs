@@ -1,24 +1,16 @@
-// Stand-in for the vMix library: instead of calling the vMix program, each overlay it is told to show
-// is recorded in Overlays; CurrentOverlay is the last one.
-using System.Collections.Concurrent;
+// Stand-in for the vMix library: instead of calling the vMix program, the overlay it is told to show
+// is kept in CurrentOverlay.
 using vMix.Library.Interface;
 
 namespace vMix.Library
 {
     public class vMixLibraryOverlay : IvMixLibraryOverlay
     {
-        private readonly ConcurrentQueue<int> _overlays = new();
-
-        /// <summary>
-        /// Overlays set so far, oldest first.
-        /// </summary>
-        public IReadOnlyList<int> Overlays => _overlays.ToArray();
-
-        public int? CurrentOverlay => _overlays.IsEmpty ? null : _overlays.Last();
+        public int? CurrentOverlay { get; private set; }
 
         public Task<bool> SetCurrentOverlay(int overlay)
         {
-            _overlays.Enqueue(overlay);
+            CurrentOverlay = overlay;
             return Task.FromResult(true);
         }
     }
