@@ -3,10 +3,11 @@
 -- aktualizuj_hasla_uzytkownikow() na końcu zapisuje je tak, jak sprawdza je zaloguj_new.
 --   administrator: login admin, hasło admin1234, PIN 1234
 --   radni: login radny1..radny3, hasło radny1234, PIN 1111
+-- Pula licencji rady (3 + 1) mieści tylko te cztery konta: nowe konto czeka na dokupienie licencji.
 
 INSERT INTO "RadyMiejskies" ("Id", "Nazwa", "Domena", "Klient", "Licencje", "LicencjeAdmin", "Miasto",
     "Sms", "Glosowanie", "Informator", "Interpelacje", "Dyskusja", "Biplo", "Dicentis")
-VALUES (1, 'Rada Miejska w Przykładowie', '', 1, 25, 2, 'Przykładowo', 1, 1, 1, 1, 1, 0, false);
+VALUES (1, 'Rada Miejska w Przykładowie', '', 1, 3, 1, 'Przykładowo', 1, 1, 1, 1, 1, 0, false);
 
 INSERT INTO "RadaKadencjes" ("Id", "Rid", "Kod", "RokOd") VALUES (1, 1, 'k2024prz', 2024);
 
@@ -74,7 +75,8 @@ SELECT setval(pg_get_serial_sequence('"Sesjes"', 'Id'), (SELECT max("Id") FROM "
 
 SELECT aktualizuj_hasla_uzytkownikow();
 
--- Głosowanie w punkcie 3 (uchwała budżetowa) z odpowiedziami; grupa tymczasowa gości; kredyty SMS.
+-- Głosowanie w punkcie 3 (uchwała budżetowa) z odpowiedziami; grupa tymczasowa gości. Kredytów SMS
+-- nie ma: wysyłka czeka na ich zakup.
 INSERT INTO "GlosowaniaTrybies" ("Id", "Nazwa", "Podjeto") VALUES
     (1, 'bez ustalania wyniku', ''),
     (2, 'zwykłą większością głosów', 'podjęto'),
@@ -96,4 +98,3 @@ INSERT INTO "LudzieTypies" ("Nazwa", "Typ", "Kid", "Aktywny", "Rejestr", "Numera
     "Popkid", "ArmId", "OwnerId", "RalreroId")
 VALUES ('Goście', 3, 1, true, false, false, false, false, 1, 1, 1, 1, false, true, true, 0, 0, 0, 0);
 
-INSERT INTO "Transakcjes" ("Rid", "Kredyty") VALUES (1, 100);

@@ -1,12 +1,12 @@
 -- Użytkownicy, grupy, ustawienia, wiadomości, interpelacje i rejestry: to, czego te zadania
 -- potrzebują poza schematem z modelu.
 
--- Druga rada z własną kadencją i pulą licencji z rekordu rady (2 + 0), grupą z rejestrem uchwał
+-- Druga rada z własną kadencją i pulą licencji z rekordu rady (0 + 1, bez wolnej), grupą z rejestrem uchwał
 -- oraz jej administrator:
 -- login admin2, hasło admin21234, PIN 2222.
 INSERT INTO "RadyMiejskies" ("Id", "Nazwa", "Domena", "Klient", "Licencje", "LicencjeAdmin", "Miasto",
     "Sms", "Glosowanie", "Informator", "Interpelacje", "Dyskusja", "Biplo", "Dicentis")
-VALUES (2, 'Rada Gminy Małe Przykładowo', 'male-przykladowo.example', 1, 2, 0, 'Małe Przykładowo', 1, 1, 1, 1, 1, 0, false);
+VALUES (2, 'Rada Gminy Małe Przykładowo', 'male-przykladowo.example', 1, 0, 1, 'Małe Przykładowo', 1, 1, 1, 1, 1, 0, false);
 INSERT INTO "RadaKadencjes" ("Id", "Rid", "Kod", "RokOd") VALUES (2, 2, 'k2024mpr', 2024);
 SELECT setval(pg_get_serial_sequence('"RadyMiejskies"', 'Id'), (SELECT max("Id") FROM "RadyMiejskies"));
 SELECT setval(pg_get_serial_sequence('"RadaKadencjes"', 'Id'), (SELECT max("Id") FROM "RadaKadencjes"));
@@ -71,9 +71,8 @@ $$;
 CREATE TRIGGER uzytkownicy_logowanie AFTER UPDATE OF ostatnie_logowanie ON uzytkownicy
     FOR EACH ROW WHEN (NEW.ostatnie_logowanie IS DISTINCT FROM OLD.ostatnie_logowanie) EXECUTE FUNCTION ralrero_zapisz_logowanie();
 
--- Kredyty SMS drugiej rady i jedna wysłana wiadomość e-mail w jej dzienniku (Emaile zapisuje
--- wysyłka poczty z kolejki EmailTemp).
-INSERT INTO "Transakcjes" ("Rid", "Kredyty") VALUES (2, 20);
+-- Jedna wysłana wiadomość e-mail w dzienniku drugiej rady (Emaile zapisuje wysyłka poczty z kolejki
+-- EmailTemp); kredytów SMS rada nie ma.
 INSERT INTO "Emailes" ("Lid", "Email", "Uid", "Czas", "Tytul", "Tresc")
 SELECT l."Id", l."Email", l."Id", LOCALTIMESTAMP, 'Porządek obrad sesji', 'W załączeniu porządek obrad najbliższej sesji.'
   FROM "Ludzies" l WHERE l."Email" = 'admin2@ralrero.local';

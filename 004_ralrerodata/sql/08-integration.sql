@@ -1,8 +1,8 @@
 -- Integracja (menedżer kamer przez API hosta): dwie rady z własną kadencją, po jednej dla testów
 -- ralrero.client (80) i ralrero.cammanager (81), żeby ich zmiany i zdarzenia się nie mieszały.
--- W każdej: administrator z kontem (login integracja<n>, hasło integracja1234), radny
--- (osoba <n>2) przy mównicy, grupa rady z sesją prowadzoną teraz, kamera 127.0.0.<n> z pozycją 3 i nakładką 2
--- przypisaną radnemu, jego mikrofon 7.
+-- W każdej: pula licencji 1 + 1 na jej dwa konta, administrator z kontem (login integracja<n>, hasło
+-- integracja1234), radny (osoba <n>2) przy mównicy, grupa rady z sesją prowadzoną teraz, kamera 127.0.0.<n>
+-- z pozycją 3 i nakładką 2 przypisaną radnemu, jego mikrofon 7.
 -- Hasło kamery (kamera1234) jest zaszyfrowane kluczem AES_Key_Cam/AES_IV_Cam z appsettings.json hosta.
 
 INSERT INTO "DyskusjaTypies" ("Id", "Nazwa") VALUES (1, 'Dyskusja') ON CONFLICT DO NOTHING;
@@ -15,7 +15,7 @@ BEGIN
     FOREACH n IN ARRAY ARRAY[80, 81] LOOP
         INSERT INTO "RadyMiejskies" ("Id", "Nazwa", "Domena", "Klient", "Licencje", "LicencjeAdmin", "Miasto",
             "Sms", "Glosowanie", "Informator", "Interpelacje", "Dyskusja", "Biplo", "Dicentis")
-        VALUES (n, 'Rada Miejska integracji ' || n, '', 1, 25, 2, 'Przykładowo', 1, 1, 1, 1, 1, 0, false);
+        VALUES (n, 'Rada Miejska integracji ' || n, '', 1, 1, 1, 'Przykładowo', 1, 1, 1, 1, 1, 0, false);
         INSERT INTO "RadaKadencjes" ("Id", "Rid", "Kod", "RokOd") VALUES (n, n, 'kint' || n, 2024);
 
         INSERT INTO "Ludzies" ("Id", "Typ", "Imie", "Nazwisko", "Email", "Telefon", "Aktywny", "CzasDodania",

@@ -71,6 +71,13 @@ public class MessagesTests : IClassFixture<HostFixture>
     {
         var (_, admin) = await _host.SignIn("admin2", "admin21234");
         var lid = admin.Lid!.Value;
+        using (var scope = _host.Request())
+        {
+            // Rada nie ma kredytów z danych startowych: test je kupuje.
+            var context = scope.ServiceProvider.GetRequiredService<ralreroContext>();
+            context.Transakcjes.Add(new Transakcje { Rid = admin.Rid, Kredyty = 20 });
+            await context.SaveChangesAsync();
+        }
         var credits = await _host.Call<ISmssService, long>(sms => sms.GetCredits(admin));
         var text = UsersTests.Unique("Przypomnienie o sesji ");
 

@@ -55,9 +55,13 @@ public class UsersTests : IClassFixture<HostFixture>
         using (var cleanup = host.Request())
         {
             // Konta z wcześniejszych przebiegów na tej samej bazie zwalniają licencje rady.
-            await cleanup.ServiceProvider.GetRequiredService<ralreroContext>().Uzytkownicies
+            var context = cleanup.ServiceProvider.GetRequiredService<ralreroContext>();
+            await context.Uzytkownicies
                 .Where(account => account.Rid == 1 && account.Aktywny == true && (account.Nazwisko == "Konto" || account.Nazwisko.StartsWith("Zbiorowy")))
                 .ExecuteUpdateAsync(setters => setters.SetProperty(account => account.Aktywny, false));
+            // Rada nie ma wolnej licencji: test dokupuje jedną na nowe konto.
+            await context.RadyMiejskies.Where(council => council.Id == 1)
+                .ExecuteUpdateAsync(setters => setters.SetProperty(council => council.Licencje, council => council.Licencje + 1));
         }
         var lid = await NewContact(host, Unique("Konto"), email, 1);
         var login = Unique("konto");
@@ -113,14 +117,22 @@ public class UsersTests : IClassFixture<HostFixture>
     [Fact]
     public async Task Login_account_is_refused_past_the_council_licence_pool_until_an_account_is_switched_off()
     {
-        // Rada Gminy Małe Przykładowo: 2 + 0 licencji, konto admin2 i jedno nowe.
+        // Rada Gminy Małe Przykładowo: 0 + 1 licencji na konto admin2; test dokupuje jedną na jedno nowe konto
+        // i na końcu ją oddaje.
         var (_, admin) = await _host.SignIn("admin2", "admin21234");
         int group;
+        async Task RaisePool(int licences)
+        {
+            using var scope = _host.Request();
+            await scope.ServiceProvider.GetRequiredService<ralreroContext>().RadyMiejskies.Where(council => council.Id == admin.Rid)
+                .ExecuteUpdateAsync(setters => setters.SetProperty(council => council.Licencje, council => council.Licencje + licences));
+        }
         using (var scope = _host.Request())
         {
             group = await scope.ServiceProvider.GetRequiredService<ralreroContext>().LudzieTypies
                 .Where(type => type.Kid == admin.Kid).Select(type => type.Id).FirstAsync();
         }
+        await RaisePool(1);
         var first = await NewContact(_host, Unique("Pierwszy"), null, group);
         var second = await NewContact(_host, Unique("Drugi"), null, group);
         UserToEditDTO Account(int lid) => new() { Lid = lid, FirstName = "Test", LastName = "Konto", Login = Unique("konto"), Password = "haslo1234", Password2 = "haslo1234" };
@@ -143,6 +155,7 @@ public class UsersTests : IClassFixture<HostFixture>
             rights.ForEach(permission => permission.UserId = secondAccount);
             await users.AddOrEditUserPermission(secondAccount, rights, admin);
         }
+        await RaisePool(-1);
     }
 
     [Fact]
@@ -211,7 +224,7 @@ public class UsersTests : IClassFixture<HostFixture>
         var (_, admin) = await _host.SignIn("admin2", "admin21234");
 
         Assert.Contains(await Users(_host, users => users.GetClientAdministrators(admin)), administrator => administrator.Login == "admin2");
-        Assert.Equal((2, 0), (await Users(_host, users => users.GetAvailableLicenses(admin)), await Users(_host, users => users.GetAvailableAdminLicenses(admin))));
+        Assert.Equal((0, 1), (await Users(_host, users => users.GetAvailableLicenses(admin)), await Users(_host, users => users.GetAvailableAdminLicenses(admin))));
 
         var header = Unique("Zaproszenie ");
         await Users(_host, users => users.SetAdminUserInvitationData(admin, header, "Z poważaniem"));
