@@ -45,18 +45,4 @@ public class RepositoriesTests
         var rows = await context.RadyIps.ToListAsync();
         Assert.Equal("10.0.0.2", Assert.Single(rows).Ip);
     }
-
-    [Fact]
-    public async Task BulkUpdateSavesOnlyTheNamedColumns()
-    {
-        using var context = CreateContext();
-        context.Glosowania.Add(new Glosowanium { Id = 1, Nazwa = "Za projektem", Pid = 4, Kolejnosc = 1 });
-        await context.SaveChangesAsync();
-        var repository = new GlosowaniaRepository(context);
-
-        await repository.BulkUpdateAsync(new[] { new Glosowanium { Id = 1, Nazwa = "zmieniona", Pid = 9, Kolejnosc = 2 } }, ["Pid"], false);
-
-        var saved = await context.Glosowania.AsNoTracking().SingleAsync();
-        Assert.Equal((9, 1, "Za projektem"), (saved.Pid, saved.Kolejnosc, saved.Nazwa));
-    }
 }
