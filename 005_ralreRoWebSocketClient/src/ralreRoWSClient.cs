@@ -14,8 +14,6 @@ namespace ralreRo.WebSocketClient
     /// <summary>
     /// klasa implementuj¹ca komunikacjê z serwerem websocket za pomoc¹ socket.oi
     /// </summary>
-    internal sealed record ReceivedEventArgs(string Event, SocketIOResponse Response);
-
     internal class ralreRoWSClient : IeSesjaWSClient
     {
         private ralreRoWebSockeClientEvents _events = new ralreRoWebSockeClientEvents();
@@ -250,4 +248,6 @@ namespace ralreRo.WebSocketClient
             if(!(Socket.Connected) && Socket.Disconnected) this.Events.HandlerSocketDisconnected(this, new SocketDisconnectedArgs());
         }
     }
+
+    internal sealed record ReceivedEventArgs(string Event, SocketIOResponse Response);
 }
