@@ -46,6 +46,7 @@ static class GlosowaniaRoutes
             ["/v7/obecnosc.asp"] = AttendancePage,                     // obecnosc
             ["/v7/kworum.asp"] = QuorumPage,                           // kworum
             ["/v7/dyskusja.asp"] = DiscussionPage,                     // Form1 "Zarządzanie dyskusją"
+            ["/v7/forum.asp"] = DiscussionPage,                        // sesjalive "Moduł dyskusja"
         };
         foreach (var (path, page) in pages)
             app.Map(path, async context =>
