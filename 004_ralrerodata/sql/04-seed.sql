@@ -86,7 +86,7 @@ INSERT INTO "GlosowaniaTrybies" ("Id", "Nazwa", "Podjeto") VALUES
 INSERT INTO "Glosowania" ("Id", "Pid", "Status", "Uid", "Nazwa", "Imienne", "Jawne", "Kod", "Wniosek", "Wkod", "Gtyp",
     "MaxOdpowiedzi", "Dic", "MinOdpowiedzi", "Kworum", "Genesis", "GenesisData", "CzasDodania", "Tryb", "Pin",
     "SprawdzenieObecnosci", "Kolejnosc", "Ukryte", "Typ", "Zawieszony")
-VALUES (1, 3, 0, 1, 'Głosowanie nad uchwałą w sprawie zmian w budżecie miasta', 1, 1, 'glos1kod', 0, '', 1,
+VALUES (1, 3, 1, 1, 'Głosowanie nad uchwałą w sprawie zmian w budżecie miasta', 1, 1, 'glos1kod', 0, '', 1,
     1, false, 1, 0, ''::bytea, '', LOCALTIMESTAMP, 2, '', false, 1, false, 1, false);
 INSERT INTO "GlosowaniaOdpowiedzis" ("Gid", "Wybor", "Kod", "Widoczna", "Ile", "Przeciw", "Wstrzymuje", "Waga")
 VALUES (1, 'ZA', 'za', true, 0, 0, 0, 0), (1, 'PRZECIW', 'przeciw', true, 0, 0, 0, 0),
