@@ -20,7 +20,7 @@ namespace ralrero.host
         {
             var api = app.MapGroup(ApiPath);
 
-            api.MapPost("auth/integration-login", async (UserLoginDTO request, IAuthService authService, ITokenService tokenService, IConfiguration configuration, ralreroContext context) =>
+            api.MapPost("auth/integration-login", async (UserLoginDTO request, IAuthService authService, ITokenService tokenService, IConfiguration configuration) =>
             {
                 UserLoginResponseDTO response;
                 try
@@ -33,8 +33,7 @@ namespace ralrero.host
                 }
 
                 var user = tokenService.ValidateSimpleToken(response.access_token!, false).Item2;
-                var account = await context.Uzytkownicies.AsNoTracking().SingleAsync(account => account.Id == user.Id);
-                return Results.Ok(IntegrationLogin(tokenService, configuration, user.Id, user.Lid!.Value, user.Kid!.Value, user.Rid!.Value, null, account.Imie, account.Nazwisko));
+                return Results.Ok(IntegrationLogin(tokenService, configuration, user.Id, user.Lid!.Value, user.Kid!.Value, user.Rid!.Value, null, response.user!.first_name!, response.user.last_name!));
             });
 
             api.MapPost("auth/integration-login-sso", async (IntegrtionSssoAuthDTO request, ITokenService tokenService, IConfiguration configuration, ralreroContext context) =>
