@@ -90,9 +90,9 @@ static class DesktopRoutes
         ("$rid", rid), ("$kid", Number(form, "kid")));
 
     // kid, optional gid: lines "gid$$$id$$$number$$$draft$$$text$$$code" (code: the public page /posiedzenie8/<code>), council sessions under gid 0.
-    static string MeetingsMenu(SqliteConnection db, IFormCollection form, long rid) => Lines(db, """
+    static string MeetingsMenu(SqliteConnection db, IFormCollection form, long rid) => Lines(db, $"""
         SELECT m.gid || '$$$' || m.id || '$$$' || m.number || '$$$' || m.draft || '$$$' ||
-               COALESCE(g.meeting_name, 'Sesja') || ' nr ' || m.number || ' z dnia ' || m.date || '$$$' || s.code
+               {PosiedzeniaRoutes.Title} || '$$$' || s.code
         FROM meetings m JOIN sessions s ON s.id = m.id LEFT JOIN groups g ON g.gid = m.gid
         WHERE s.rid = $rid AND m.kid = $kid AND ($gid = '' OR m.gid = $gid)
         ORDER BY m.date, m.id

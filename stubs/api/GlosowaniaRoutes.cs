@@ -338,12 +338,15 @@ static class GlosowaniaRoutes
         return html.Append("</table></body></html>").ToString();
     }
 
+    // The present members of session sid (attendance) and all its members.
+    internal static (long Present, long All) Presence(SqliteConnection db, object sid) => (
+        (long)Scalar(db, $"SELECT COUNT(*) FROM ({Members}) m JOIN attendance a ON a.lid = m.lid AND a.sid = $sid AND a.present = 1", ("$sid", sid))!,
+        (long)Scalar(db, $"SELECT COUNT(*) FROM ({Members})", ("$sid", sid))!);
+
     // sid: present members out of all; the quorum is more than half of them.
     static string QuorumPage(SqliteConnection db, IFormCollection query, long uid, long rid)
     {
-        var sid = Number(query, "sid");
-        var all = (long)Scalar(db, $"SELECT COUNT(*) FROM ({Members})", ("$sid", sid))!;
-        var present = (long)Scalar(db, $"SELECT COUNT(*) FROM ({Members}) m JOIN attendance a ON a.lid = m.lid AND a.sid = $sid AND a.present = 1", ("$sid", sid))!;
+        var (present, all) = Presence(db, Number(query, "sid"));
         return "<!DOCTYPE html><html><head><meta charset=\"utf-8\"><title>Kworum</title></head><body>" +
                $"<p>Obecnych: <span id=\"obecnych\">{present}</span> z <span id=\"skład\">{all}</span></p>" +
                $"<h1 id=\"kworum\">{(all > 0 && present * 2 > all ? "Jest kworum" : "Brak kworum")}</h1></body></html>";

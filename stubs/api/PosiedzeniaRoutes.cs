@@ -87,7 +87,7 @@ static class PosiedzeniaRoutes
             return;
         }
         var meeting = DesktopRoutes.Lines(db, $"""
-            SELECT m.id || char(9) || COALESCE(g.meeting_name, 'Sesja') || ' nr ' || m.number || ' z dnia ' || m.date || char(9) || m.time || char(9) || m.signature
+            SELECT m.id || char(9) || {Title} || char(9) || m.time || char(9) || m.signature
             FROM meetings m JOIN sessions s ON s.id = m.id LEFT JOIN groups g ON g.gid = m.gid
             WHERE {where} AND ($rid = '' OR s.rid = $rid)
             """, ("$key", key), ("$rid", rid)).TrimEnd().Split('\t');
@@ -217,14 +217,20 @@ static class PosiedzeniaRoutes
         return update.ExecuteNonQuery() > 0 ? form["pid"].ToString() : "0";
     }
 
+    // A meeting's title, as the menus give it (m the meeting, g its group).
+    internal const string Title = "COALESCE(g.meeting_name, 'Sesja') || ' nr ' || m.number || ' z dnia ' || m.date";
+
+    // The title of meeting id of the council rid; "" for an unknown meeting or another council's.
+    internal static string MeetingTitle(SqliteConnection db, object id, long rid) => DesktopRoutes.Lines(db, $"""
+        SELECT {Title}
+        FROM meetings m JOIN sessions s ON s.id = m.id LEFT JOIN groups g ON g.gid = m.gid
+        WHERE m.id = $id AND s.rid = $rid
+        """, ("$id", id), ("$rid", rid)).TrimEnd();
+
     // id (query): first line "ok###title", then "pid###number###name" of each agenda point.
     static string Agenda(SqliteConnection db, string id, long rid)
     {
-        var title = DesktopRoutes.Lines(db, """
-            SELECT COALESCE(g.meeting_name, 'Sesja') || ' nr ' || m.number || ' z dnia ' || m.date
-            FROM meetings m JOIN sessions s ON s.id = m.id LEFT JOIN groups g ON g.gid = m.gid
-            WHERE m.id = $id AND s.rid = $rid
-            """, ("$id", id), ("$rid", rid)).TrimEnd();
+        var title = MeetingTitle(db, id, rid);
         if (title == "")
             return "error";
         return "ok###" + title + "\r\n" + DesktopRoutes.Lines(db,

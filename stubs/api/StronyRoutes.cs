@@ -9,7 +9,7 @@ using static ZalacznikiRoutes;
 static class StronyRoutes
 {
     // A meeting's title, as the menus give it, and the meetings of the council $rid.
-    const string Title = "COALESCE(g.meeting_name, 'Sesja') || ' nr ' || m.number || ' z dnia ' || m.date";
+    const string Title = PosiedzeniaRoutes.Title;
     const string Meetings = "FROM meetings m JOIN sessions s ON s.id = m.id LEFT JOIN groups g ON g.gid = m.gid WHERE s.rid = $rid";
 
     // Scripts the program calls on a session page (InvokeScript) after it has stored the change: the page shows it anew.
@@ -88,12 +88,15 @@ static class StronyRoutes
     static string SessionPage(SqliteConnection db, HttpRequest request, long rid, bool conduct)
     {
         var sid = Number(request.Query, "id");
-        if (Scalar(db, $"SELECT {Title} {Meetings} AND m.id = $sid", ("$rid", rid), ("$sid", sid)) is not string title)
+        var title = PosiedzeniaRoutes.MeetingTitle(db, sid, rid);
+        if (title == "")
             return "error";
         var html = Head(title).Append(Scripts);
         if (conduct)
-            html.Append($"<p>Obecnych: {Scalar(db, $"SELECT COUNT(*) FROM ({GlosowaniaRoutes.Members}) x JOIN attendance a ON a.lid = x.lid AND a.sid = $sid AND a.present = 1", ("$sid", sid))}")
-                .Append($" z {Scalar(db, $"SELECT COUNT(*) FROM ({GlosowaniaRoutes.Members})", ("$sid", sid))}</p>");
+        {
+            var (present, all) = GlosowaniaRoutes.Presence(db, sid);
+            html.Append($"<p>Obecnych: {present} z {all}</p>");
+        }
         html.Append("<ol>");
         foreach (var p in Rows(db, """
             SELECT p.pid, p.number || '. ' || p.name || CASE WHEN f.pid IS NULL THEN '' ELSE ' (zakończony)' END
@@ -117,7 +120,8 @@ static class StronyRoutes
     static string AgendaPage(SqliteConnection db, HttpRequest request, long rid)
     {
         var (query, sid) = (request.Query, Number(request.Query, "id"));
-        if (Scalar(db, $"SELECT {Title} {Meetings} AND m.id = $sid", ("$rid", rid), ("$sid", sid)) is not string title)
+        var title = PosiedzeniaRoutes.MeetingTitle(db, sid, rid);
+        if (title == "")
             return "error";
         if (query["akcja"] == "zapisz" && query["nazwa"].ToString().Trim() != "")
             ZalacznikiRoutes.Execute(db, Number(query, "pid") == 0
@@ -136,7 +140,8 @@ static class StronyRoutes
     static string QuestionsPage(SqliteConnection db, HttpRequest request, long rid)
     {
         var sid = Number(request.Query, "sid");
-        if (Scalar(db, $"SELECT {Title} {Meetings} AND m.id = $sid", ("$rid", rid), ("$sid", sid)) is not string title)
+        var title = PosiedzeniaRoutes.MeetingTitle(db, sid, rid);
+        if (title == "")
             return "error";
         var html = Head("Pytania: " + title).Append("<ol>");
         foreach (var r in Rows(db, "SELECT id, author, time, text FROM session_questions WHERE sid = $sid ORDER BY time, id", ("$sid", sid)))
