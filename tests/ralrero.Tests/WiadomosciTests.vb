@@ -20,19 +20,16 @@ Public Class WiadomosciTests
     Private ReadOnly smtp As SerwerSmtp
     ' treści komunikatów (MessageBox)
     Private ReadOnly komunikaty As New List(Of String)
-    ' plik SQLite stand-inu serwera (folder fixture'a)
-    Private ReadOnly baza As String
 
     Public Sub New(serwer As SerwerApi, smtp As SerwerSmtp)
         MyBase.New(serwer)
         Me.smtp = smtp
-        baza = Path.Combine(serwer.folder, "api.db")
     End Sub
 
     ' Dane startowe nie mają kupionych kredytów: test sam ustawia radzie stan konta w bazie stand-inu,
     ' a kliknięcie stanu konta na pasku stanu odświeża go w programie.
     Private Sub Kredyty_rady(ile As Integer)
-        Diagnostics.Process.Start("sqlite3", """" & baza & """ "".param set :ile " & ile & """ ""UPDATE councils SET credits = :ile WHERE rid = 1""").WaitForExit()
+        Z_bazy(".param set :ile " & ile, "UPDATE councils SET credits = :ile WHERE rid = 1")
         Okna.Form1.kredyty2.PerformClick()
     End Sub
 

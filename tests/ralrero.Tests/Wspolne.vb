@@ -17,6 +17,8 @@ Public MustInherit Class Wspolne
 
     Private ReadOnly poprzedni_proxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
     Private ReadOnly proxy As String
+    ' plik SQLite stand-inu serwera (folder fixture'a)
+    Private ReadOnly baza As String
     ' folder ralrero.exe
     Protected Shared ReadOnly folder_programu As String = Path.GetDirectoryName(GetType(Form1).Assembly.Location)
     Private ReadOnly straznik As New System.Windows.Forms.Timer With {.Interval = 250}
@@ -30,6 +32,7 @@ Public MustInherit Class Wspolne
     Protected Sub New(serwer As SerwerApi, Optional z_logowaniem As Boolean = True)
         Zamknij_okna()
         proxy = serwer.Proxy
+        baza = Path.Combine(serwer.folder, "api.db")
         Net.WebRequest.DefaultWebProxy = New Net.WebProxy(proxy)
         apiurl = Global.ralrero.My.MySettings.Default.api_url
         api_url = apiurl
@@ -203,6 +206,16 @@ Public MustInherit Class Wspolne
             Environment.SetEnvironmentVariable("http_proxy", poprzedni_http_proxy)
             If kopia Then File.Delete(wkhtmltopdf)
         End Try
+    End Function
+
+    ' Wynik poleceń sqlite3 na danych stand-inu serwera: wiersze, kolumny rozdzielone "|".
+    Protected Function Z_bazy(ParamArray polecenia() As String) As String
+        Dim info As New Diagnostics.ProcessStartInfo("sqlite3", """" & baza & """ " & String.Join(" ", polecenia.Select(Function(p) """" & p & """"))) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using p As Diagnostics.Process = Diagnostics.Process.Start(info)
+            Dim wynik As String = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return wynik.Trim()
+        End Using
     End Function
 
     Friend Shared Function Pobierz(adres As String) As String

@@ -21,12 +21,9 @@ Public Class ZalacznikiTests
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "ralrero-zalaczniki-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly poprzednie_foldery() As String = {Global.ralrero.My.MySettings.Default.zalaczniki, Global.ralrero.My.MySettings.Default.notatki}
     Private ReadOnly f As Form1
-    ' plik SQLite stand-inu serwera (folder fixture'a)
-    Private ReadOnly baza As String
 
     Public Sub New(serwer As SerwerApi)
         MyBase.New(serwer, False)
-        baza = Path.Combine(serwer.folder, "api.db")
         Global.ralrero.My.MySettings.Default.zalaczniki = Path.Combine(folder, "zalaczniki")
         Global.ralrero.My.MySettings.Default.notatki = Path.Combine(folder, "notatki")
         ' %APPDATA% programu (eksport wymaga w nim folderu ralreRo)
@@ -42,16 +39,6 @@ Public Class ZalacznikiTests
 
     Private Function Sciezka(ParamArray czesci() As String) As String
         Return Path.Combine({Global.ralrero.My.MySettings.Default.zalaczniki}.Concat(czesci).ToArray())
-    End Function
-
-    ' Wiersze zapytania do danych stand-inu serwera (sqlite3), kolumny rozdzielone "|".
-    Private Function Z_bazy(sql As String) As String
-        Dim info As New Diagnostics.ProcessStartInfo("sqlite3", """" & baza & """ """ & sql & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
-        Using p As Diagnostics.Process = Diagnostics.Process.Start(info)
-            Dim wynik As String = p.StandardOutput.ReadToEnd()
-            p.WaitForExit()
-            Return wynik.Trim()
-        End Using
     End Function
 
     <Fact>
