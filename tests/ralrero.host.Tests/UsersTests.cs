@@ -48,6 +48,14 @@ public class UsersTests : IClassFixture<HostFixture>
         return scope;
     }
 
+    /// <summary>Licences that the test itself buys for (or gives back from) the pool of council rid.</summary>
+    static async Task RaisePool(HostFixture host, int? rid, int licences)
+    {
+        using var scope = host.Request();
+        await scope.ServiceProvider.GetRequiredService<ralreroContext>().RadyMiejskies.Where(council => council.Id == rid)
+            .ExecuteUpdateAsync(setters => setters.SetProperty(council => council.Licencje, council => council.Licencje + licences));
+    }
+
     /// <summary>A contact of the first council with a login account that the admin gives the management right.</summary>
     public static async Task<(int Lid, string Login)> NewAccount(HostFixture host, string email, string password)
     {
@@ -55,14 +63,12 @@ public class UsersTests : IClassFixture<HostFixture>
         using (var cleanup = host.Request())
         {
             // Konta z wcześniejszych przebiegów na tej samej bazie zwalniają licencje rady.
-            var context = cleanup.ServiceProvider.GetRequiredService<ralreroContext>();
-            await context.Uzytkownicies
+            await cleanup.ServiceProvider.GetRequiredService<ralreroContext>().Uzytkownicies
                 .Where(account => account.Rid == 1 && account.Aktywny == true && (account.Nazwisko == "Konto" || account.Nazwisko.StartsWith("Zbiorowy")))
                 .ExecuteUpdateAsync(setters => setters.SetProperty(account => account.Aktywny, false));
-            // Rada nie ma wolnej licencji: test dokupuje jedną na nowe konto.
-            await context.RadyMiejskies.Where(council => council.Id == 1)
-                .ExecuteUpdateAsync(setters => setters.SetProperty(council => council.Licencje, council => council.Licencje + 1));
         }
+        // Rada nie ma wolnej licencji: test dokupuje jedną na nowe konto.
+        await RaisePool(host, 1, 1);
         var lid = await NewContact(host, Unique("Konto"), email, 1);
         var login = Unique("konto");
         using var scope = host.Request();
@@ -121,18 +127,12 @@ public class UsersTests : IClassFixture<HostFixture>
         // i na końcu ją oddaje.
         var (_, admin) = await _host.SignIn("admin2", "admin21234");
         int group;
-        async Task RaisePool(int licences)
-        {
-            using var scope = _host.Request();
-            await scope.ServiceProvider.GetRequiredService<ralreroContext>().RadyMiejskies.Where(council => council.Id == admin.Rid)
-                .ExecuteUpdateAsync(setters => setters.SetProperty(council => council.Licencje, council => council.Licencje + licences));
-        }
         using (var scope = _host.Request())
         {
             group = await scope.ServiceProvider.GetRequiredService<ralreroContext>().LudzieTypies
                 .Where(type => type.Kid == admin.Kid).Select(type => type.Id).FirstAsync();
         }
-        await RaisePool(1);
+        await RaisePool(_host, admin.Rid, 1);
         var first = await NewContact(_host, Unique("Pierwszy"), null, group);
         var second = await NewContact(_host, Unique("Drugi"), null, group);
         UserToEditDTO Account(int lid) => new() { Lid = lid, FirstName = "Test", LastName = "Konto", Login = Unique("konto"), Password = "haslo1234", Password2 = "haslo1234" };
@@ -155,7 +155,7 @@ public class UsersTests : IClassFixture<HostFixture>
             rights.ForEach(permission => permission.UserId = secondAccount);
             await users.AddOrEditUserPermission(secondAccount, rights, admin);
         }
-        await RaisePool(-1);
+        await RaisePool(_host, admin.Rid, -1);
     }
 
     [Fact]
