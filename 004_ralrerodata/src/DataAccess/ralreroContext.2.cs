@@ -316,10 +316,10 @@ public partial class ralreroContext : DbContext
         // pointed at the fixed server, overriding the registered connection.
         if (!optionsBuilder.IsConfigured)
         {
-            // This fallback is compiled in, so changing its server or credentials requires a
-            // rebuild. It only applies when a context is created with no options at all, such as
-            // through a parameterless constructor.
-            optionsBuilder.UseSqlServer("Server=10.0.0.23;Database=ralrero;User ID=ralrero_paneL;Password=<DB_PASSWORD>;");
+            // This fallback reads its connection string from the environment, so changing its
+            // server or credentials needs no rebuild. It only applies when a context is created
+            // with no options at all, such as through a parameterless constructor.
+            optionsBuilder.UseSqlServer(System.Environment.GetEnvironmentVariable("RALRERO_DB_CONNECTION"));
         }
     }
 }
