@@ -236,18 +236,18 @@ $$;
 
 -- #10: głos oddany przez administratora za osobę p_uid; kod osoby i kod głosowania muszą się
 -- zgadzać, a głosowanie czekać na głosy. Wynik: id głosu albo 0.
-CREATE FUNCTION zaglosuj_new_2017_admin(p_uid integer, p_ukod text, p_gkod text, p_gid integer, p_ip text,
+CREATE FUNCTION zaglosuj_new_2017_admin(p_uid integer, p_ukod text, p_gkod2 text, p_gid2 integer, p_ip text,
     p_glos integer, p_opcja integer) RETURNS TABLE(result integer)
 LANGUAGE plpgsql AS $$
 DECLARE
     v_id integer;
 BEGIN
     IF EXISTS (SELECT 1 FROM uzytkownicy u WHERE u.lid = p_uid AND u.kod = p_ukod)
-       AND EXISTS (SELECT 1 FROM "Glosowania" g WHERE g."Id" = p_gid AND g."Kod" = p_gkod AND g."Status" = 2)
-       AND EXISTS (SELECT 1 FROM "GlosowaniaOdpowiedzis" o WHERE o."Id" = p_glos AND o."Gid" = p_gid) THEN
-        DELETE FROM "GlosowaniaOdpowiedziGlosies" v WHERE v."Gid" = p_gid AND v."Uid" = p_uid;
+       AND EXISTS (SELECT 1 FROM "Glosowania" g WHERE g."Id" = p_gid2 AND g."Kod" = p_gkod2 AND g."Status" = 2)
+       AND EXISTS (SELECT 1 FROM "GlosowaniaOdpowiedzis" o WHERE o."Id" = p_glos AND o."Gid" = p_gid2) THEN
+        DELETE FROM "GlosowaniaOdpowiedziGlosies" v WHERE v."Gid" = p_gid2 AND v."Uid" = p_uid;
         INSERT INTO "GlosowaniaOdpowiedziGlosies" ("Czas", "Uid", "Gid", "Odpowiedz", "Ip", "Opcja", "Gadmin")
-        VALUES (LOCALTIMESTAMP, p_uid, p_gid, p_glos, coalesce(p_ip, ''), p_opcja, true)
+        VALUES (LOCALTIMESTAMP, p_uid, p_gid2, p_glos, coalesce(p_ip, ''), p_opcja, true)
         RETURNING "Id" INTO v_id;
     END IF;
     RETURN QUERY SELECT coalesce(v_id, 0);

@@ -1,5 +1,6 @@
 // Stand-in for Microsoft SQL Server: a command around the PostgreSQL command that EF Core creates.
-// "exec <name> <a>,<b>" becomes "SELECT * FROM <name>(<a>,<b>)" (the values keep their order), and
+// "exec <name> <a>,<b>" becomes "SELECT * FROM <name>(<a>,<b>)" (the values keep their order; a named
+// argument "@x = @v" becomes "p_x => @v", as the functions name their parameters p_<name>), and
 // parameters of another provider (SqlParameter) are copied into parameters of this connection.
 using System.Data;
 using System.Data.Common;
@@ -11,6 +12,7 @@ namespace ralrero.stubs.SqlServer
     public class TSqlExecCommand : DbCommand
     {
         private static readonly Regex ExecCall = new Regex(@"^\s*exec\s+([\w\.]+)\s*(.*?)\s*;?\s*$", RegexOptions.IgnoreCase | RegexOptions.Singleline);
+        private static readonly Regex NamedArgument = new Regex(@"@(\w+)\s*=\s*@");
         private readonly DbCommand _inner;
         private readonly TSqlParameterCollection _parameters;
 
@@ -23,7 +25,7 @@ namespace ralrero.stubs.SqlServer
         public static string Translate(string sql)
         {
             var match = ExecCall.Match(sql);
-            return match.Success ? $"SELECT * FROM {match.Groups[1].Value}({match.Groups[2].Value})" : sql;
+            return match.Success ? $"SELECT * FROM {match.Groups[1].Value}({NamedArgument.Replace(match.Groups[2].Value, "p_$1 => @")})" : sql;
         }
 
         [AllowNull]

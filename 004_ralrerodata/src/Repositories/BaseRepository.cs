@@ -184,9 +184,9 @@ namespace ralrero.data.Repositories
 		{
 			var sqlParams = sqlParameters.Keys.Select(param =>
 			{
-				return "@" + param;
+				return "@" + param + " = @" + param;
 			});
-			// Dictionary keys become named arguments, so {Id: 5} gives "exec P @Id". They are
+			// Dictionary keys become named arguments, so {Id: 5} gives "exec P @Id = @Id". They are
 			// listed in dictionary enumeration order.
 			var stringSpName = "exec " + name + " " + string.Join(",", sqlParams);
 			var parametersCollection = sqlParameters.Select(item => new SqlParameter
@@ -200,7 +200,7 @@ namespace ralrero.data.Repositories
 
 		public IEnumerable<TEntity> ExecuteStoredProcedureWithResults(string name, IDictionary<string, object> sqlParameters)
 		{
-			var sqlParams = String.Join(", ", sqlParameters.Select(item => $"@{item.Key}"));
+			var sqlParams = String.Join(", ", sqlParameters.Select(item => $"@{item.Key} = @{item.Key}"));
 
 			var sqlParametersCollection = sqlParameters.Select(item =>
 			{
