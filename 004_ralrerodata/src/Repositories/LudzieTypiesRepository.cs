@@ -99,7 +99,6 @@ namespace ralrero.data.Repositories
         public async Task<List<LudzieTypyPunktyOpiniujaComputed>> OpinionGroupsByAgendaIds(List<int> agendaIds, int cadenceId, int lid)
         {
             return await (from lt in _ralreroContext.LudzieTypies
-                          join pa in _ralreroContext.PunktyAgenda on lt.Id equals pa.OdpowiedzialnyId
                           join lto in _ralreroContext.LudzieTypyOpiniujacyUstawienia on lt.Id equals lto.LudzieTypyId
                           where lto.SlownikKadencjiId == cadenceId && agendaIds.Contains((int)lto.PunktAgendyId) && lt.Id == lid && lto.Liczba > 0
                           select new LudzieTypyPunktyOpiniujaComputed
