@@ -53,7 +53,7 @@ public sealed partial class AgendasService : BaseService, IAgendasService
         if (itemsToCopy != null && itemsToCopy.Any())
         {
             // Get top-level point from list of direct descendants.
-            var topLevelPoint = await _sql.Punkty.Where(item => _sql.Punkty.Where(childPoint => childPoint.Id == item.Pid).Select(childPoint => childPoint.Pid == 0).FirstOrDefault()).FirstOrDefaultAsync();
+            var topLevelPoint = await _sql.Punkty.Where(item => item.Id == pointId).AsNoTracking().FirstOrDefaultAsync();
             if (topLevelPoint == null)
                 throw new ValidationException(ValidationErrors.SourceSessionPointIsNotBelongToThePoint);
 
