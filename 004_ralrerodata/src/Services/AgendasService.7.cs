@@ -142,9 +142,9 @@ namespace ralrero.data.Services
             {
                 // Skopiuj najważniejszy punkt agendy na same dno i zapamiętaj dane o nowym punkcie
                 AgendaCopiedItemDTO copiedMainPoint = new AgendaCopiedItemDTO();
-                // In this branch no item has Pid 0, so Single needs exactly one item in
-                // agendaItems. An empty list or several items throw InvalidOperationException.
-                Punkty mainPoint = agendaItems.Single(agenda => agenda.Pid != 0);
+                // In this branch no item has Pid 0, so the root is the one item whose parent is
+                // not in agendaItems. An empty list or several such items throw InvalidOperationException.
+                Punkty mainPoint = agendaItems.Single(agenda => !agendaItems.Any(other => other.Id == agenda.Pid));
     
                 copiedMainPoint.SourceAgendaId = mainPoint.Id;
                 int maxSessionKpunktu = await _ralreRoRepository.Punkties
@@ -163,7 +163,7 @@ namespace ralrero.data.Services
                 // Wykonaj kopiowanie podpunktów
                 if (options.WithSubpoints == true)
                 {
-                    List<Punkty> childAgendaChildItems = agendaItems.Where(agenda => agenda.Pid != 0)
+                    List<Punkty> childAgendaChildItems = agendaItems.Where(agenda => agenda.Pid != 0 && agenda.Id != mainPoint.Id)
                                                                     .ToList();
                     int new_kolejnosc = 0;
                     foreach (var childAgendaChildItem in childAgendaChildItems)
