@@ -380,7 +380,7 @@ public sealed class AuthService : BaseService, IAuthService
 
             return await Task.FromResult(new UserLoginResponseRefreshDTO
             {
-                token_type = accessToken,
+                token_type = "bearer",
                 access_token = accessToken,
                 expires_in = _configuration.GetValue<int>("TokenLifeTimeSec"),
             });
