@@ -418,7 +418,7 @@ namespace ralrero.data.Services
                         _ralreRoRepository.Interpelacjes.Update(interpellation);
                     }
                     scope.Complete();
-                    List<InterpellationUserDTO> users = new List<InterpellationUserDTO>() { new InterpellationUserDTO { Lid = currentUser.Lid!.Value, Name = currentUser.Name.Split(" ")[0], Surname = currentUser.Name.Split(" ")[1] } };
+                    List<InterpellationUserDTO> users = new List<InterpellationUserDTO>() { new InterpellationUserDTO { Lid = currentUser.Lid!.Value, Name = currentUser.Name.Split(" ")[0], Surname = currentUser.Name.Split(" ").ElementAtOrDefault(1) ?? string.Empty } };
                     return createdResponse.ToInterpellationResponseDTO(users);
                 }
                 catch (Exception e)
