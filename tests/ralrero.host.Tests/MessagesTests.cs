@@ -57,10 +57,12 @@ public class MessagesTests : IClassFixture<HostFixture>
 
         request.Id = id;
         request.Title = title + " (zmiana godziny)";
-        request.IsInCalendar = null;
+        request.IsInCalendar = false;
+        request.Users = new List<int>();
         await _host.Call<IMessageService>(messages => messages.UpdateAnnoucement(request, admin));
         read = Assert.Single(await _host.Call<IMessageService, IEnumerable<AnnouncementDTO>>(messages => messages.GetAnnouncementById(id, admin)));
         Assert.Equal((request.Title, (DateTime?)null), (read.Title, read.MeetingDate));
+        Assert.Equal(0, await _host.Call<IMessageService, int>(async messages => (await messages.GetAnnouncementById(id, admin)).Single().Users.Count()));
 
         await _host.Call<IMessageService>(messages => messages.DeleteAnnouncement(id, admin));
         await Assert.ThrowsAsync<NotFoundException>(() => _host.Call<IMessageService, IEnumerable<AnnouncementDTO>>(messages => messages.GetAnnouncementById(id, admin)));

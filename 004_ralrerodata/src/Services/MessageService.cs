@@ -50,7 +50,7 @@ namespace ralrero.data.Services
                         Wersja = 1,
                         Czas = DateTime.Now,
                         Code = StringExtenstions.GenerateCode(8),
-                        Termin = request.IsInCalendar.HasValue ? request.MeetingDate : null
+                        Termin = request.IsInCalendar == true ? request.MeetingDate : null
                     };
 
                     announcement = await _ralreRoRepository.Komunikaties.AddAsync(announcement);
@@ -124,7 +124,7 @@ namespace ralrero.data.Services
                     annoucement.Temat = request.Title;
                     annoucement.Wersja += 1;
                     annoucement.Czas = DateTime.Now;
-                    annoucement.Termin = request.IsInCalendar.HasValue ? request.MeetingDate : null;
+                    annoucement.Termin = request.IsInCalendar == true ? request.MeetingDate : null;
                     annoucement.CzasDodania = request.AddTime.HasValue ? request.AddTime.Value.Add(TimeSpan.Parse(request.AddTimeHours)) : DateTime.Now;
 
                     annoucement = await _ralreRoRepository.Komunikaties.UpdateAsync(annoucement);
@@ -905,15 +905,15 @@ namespace ralrero.data.Services
                 return;
             }
 
-            if (!groupsId.Any())
-            {
-                return;
-            }
-
             var announcementsGroups = await _ralreRoRepository.KomunikatyGrupies.Where(x => x.Kid == announcement.Id)
                                                                     .ToListAsync();
 
             await _ralreRoRepository.KomunikatyGrupies.DeleteRangeAsync(announcementsGroups);
+
+            if (!groupsId.Any())
+            {
+                return;
+            }
 
             await AssingGroupsToAnnouncement(announcement, groupsId);
         }
@@ -925,15 +925,15 @@ namespace ralrero.data.Services
                 return;
             }
 
-            if (!usersId.Any())
-            {
-                return;
-            }
-
             var announcementsUsers = await _ralreRoRepository.KomunikatyLudzies.Where(x => x.Kid == announcement.Id)
                                                                     .ToListAsync();
 
             await _ralreRoRepository.KomunikatyLudzies.DeleteRangeAsync(announcementsUsers);
+
+            if (!usersId.Any())
+            {
+                return;
+            }
 
             await AssingUsersToAnnouncement(announcement, usersId);
         }
