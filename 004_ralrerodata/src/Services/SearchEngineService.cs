@@ -91,7 +91,7 @@ namespace ralrero.data.Services
                     number = session.Numer,
                     signature = session.Sygnatura,
                     meeting_place = session.Miejsce,
-                    meeting_date = session.Czas.Value + GetMeetingTime(session.Godzina),
+                    meeting_date = session.Czas.GetValueOrDefault() + GetMeetingTime(session.Godzina),
                     end_meeting_date = session.KoniecPosiedzenia
                 })
                 .Select(session => new SearchResultItemDTO
