@@ -1,4 +1,5 @@
 using DocumentFormat.OpenXml.Packaging;
+using DocumentFormat.OpenXml.Validation;
 using Microsoft.Extensions.DependencyInjection;
 using ralrero.data.DTOs.GlobalDTO;
 using ralrero.data.DTOs.SessionDTO;
@@ -34,8 +35,10 @@ public class ExportTests : IClassFixture<HostFixture>
         var (user, sid, scope, export) = await Start("Sesja eksportowana");
         using var _ = scope;
         var top = await SessionData.AddPoints(_host, user, sid, null, "Sprawozdanie z działalności burmistrza", "Wolne wnioski");
-        await SessionData.AddPoints(_host, user, sid, top[0].id, "Pytania do sprawozdania");
+        var sub = (await SessionData.AddPoints(_host, user, sid, top[0].id, "Pytania do sprawozdania"))[0].children![0].id;
+        var subSub = (await SessionData.AddPoints(_host, user, sid, sub, "Pytania o drogi gminne"))[0].children![0].children![0].id;
         await scope.ServiceProvider.GetRequiredService<IStatementService>().AddOrUpdateStatement(top[0].id, new StatementDTO { Id = 0, Autor = 3, Description = "Radna Nowak pyta o inwestycje drogowe." }, user);
+        await scope.ServiceProvider.GetRequiredService<IStatementService>().AddOrUpdateStatement(subSub, new StatementDTO { Id = 0, Autor = 2, Description = "Radny Kowalski pyta o remont drogi." }, user);
 
         var agenda = Text(await export.ExportSessionAgendaToWord(sid, user));
         Assert.Contains("Porządek obrad", agenda);
@@ -46,6 +49,7 @@ public class ExportTests : IClassFixture<HostFixture>
         var protocol = Text(await export.ExportSessionProtocolToWord(sid, user));
         Assert.Contains("Protokół", protocol);
         Assert.Contains("Radna Nowak pyta o inwestycje drogowe.", protocol);
+        Assert.Contains("Radny Kowalski pyta o remont drogi.", protocol);
         Assert.Contains("Wolne wnioski", protocol);
         Assert.Contains("Przygotował: Anna Administracyjna", protocol);
     }
@@ -56,7 +60,10 @@ public class ExportTests : IClassFixture<HostFixture>
         var (user, sid, scope, export) = await Start("Sesja z zaproszeniami");
         using var _ = scope;
         var invitation = new SessionInvitationDTO { SessionId = sid, Header = "<p>Zapraszam na sesję</p>", Body = "<p>Porządek w załączeniu.</p>", Footer = "<p>Przewodniczący Rady</p>", PeopleList = new() { 2, 3 } };
-        var text = Text(await export.ExportSessionInvitationToWord(sid, invitation, user));
+        var exported = await export.ExportSessionInvitationToWord(sid, invitation, user);
+        var text = Text(exported);
+        using (var document = WordprocessingDocument.Open(new MemoryStream(exported.Item2), false))
+            Assert.Empty(new OpenXmlValidator().Validate(document).Select(error => error.Description));
         Assert.Contains("Sz. P. Jan Kowalski", text);
         Assert.Contains("Sz. P. Maria Nowak", text);
         Assert.Contains("Miejsce posiedzenia: Sala sesyjna ratusza", text);

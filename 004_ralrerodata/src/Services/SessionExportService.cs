@@ -199,6 +199,7 @@ public class SessionExportService : BaseService, ISessionExportService
 
             var agendaIds = sessionData.AgendaItems.Select(x => x.id);
             agendaIds = agendaIds.Concat(sessionData.AgendaItems.Where(x => x.children is not null).SelectMany(x => x.children!).Select(x => x.id));
+            agendaIds = agendaIds.Concat(sessionData.AgendaItems.Where(x => x.children is not null).SelectMany(x => x.children!).Where(x => x.children is not null).SelectMany(x => x.children!).Select(x => x.id));
 
             var allStatements = _ralreRoRepository.Wypowiedzi.Where(x => x.Pid != null)
                 .Where(x => agendaIds.Contains(x.Pid!.Value) && x.Status != 0).AsEnumerable();
@@ -795,11 +796,13 @@ public class SessionExportService : BaseService, ISessionExportService
                             }
 
                             var paragraphSpace = new SpacingBetweenLines() { LineRule = LineSpacingRuleValues.Auto, Before = "0", After = "0" };
-                            var paragraphProperties = new ParagraphProperties(
-                                paragraphSpace
-                            );
+                            if (paragraphs[i] is Paragraph spacedParagraph)
+                            {
+                                if (spacedParagraph.ParagraphProperties == null)
+                                    spacedParagraph.ParagraphProperties = new ParagraphProperties();
 
-                            body.Append(paragraphProperties);
+                                spacedParagraph.ParagraphProperties.SpacingBetweenLines = paragraphSpace;
+                            }
                         }
                     }
 
