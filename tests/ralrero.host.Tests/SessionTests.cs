@@ -48,6 +48,12 @@ public class SessionTests : IClassFixture<HostFixture>
 
             await sessions.DeteleSession(id, user);
             await Assert.ThrowsAsync<NotFoundException>(() => sessions.GetSessionById(id, user));
+
+            // Flagi dostępu są opcjonalne: sesja bez nich powstaje i daje się zmienić.
+            form.is_authorized = form.is_public = null;
+            var unflagged = await sessions.AddSessionDirectly(form, user);
+            await sessions.UpdateSession(unflagged, form, user);
+            Assert.Equal(form.name, (await sessions.GetSessionById(unflagged, user)).name);
         }
     }
 }

@@ -85,7 +85,7 @@ namespace ralrero.data.Services
 
                 if (!session.CzasPublikacji.HasValue)
                 {
-                    if (request.is_public.Value || request.is_authorized.Value)
+                    if (request.is_public.GetValueOrDefault() || request.is_authorized.GetValueOrDefault())
                         session.CzasPublikacji = DateTime.Now;
                 }
 
@@ -489,7 +489,7 @@ namespace ralrero.data.Services
 
                 if (!session.CzasPublikacji.HasValue)
                 {
-                    if (request.is_public.Value || request.is_authorized.Value)
+                    if (request.is_public.GetValueOrDefault() || request.is_authorized.GetValueOrDefault())
                         session.CzasPublikacji = DateTime.Now;
                 }
 
@@ -512,6 +512,7 @@ namespace ralrero.data.Services
             try
             {
                 if (!await _ralreRoRepository.Sesjes.AnyAsync(session =>
+                        session.Kid == currentUser.Kid &&
                         session.Id == sessionId &&
                         session.Szablon == false &&
                         session.Aktywny == true))
@@ -520,6 +521,7 @@ namespace ralrero.data.Services
                 }
 
                 var session = await _ralreRoRepository.Sesjes.SingleAsync(session =>
+                        session.Kid == currentUser.Kid &&
                         session.Id == sessionId &&
                         session.Szablon == false &&
                         session.Aktywny == true);
