@@ -81,7 +81,7 @@ namespace ralrero.data.Services
                                                     UzytkownikId = item.db.UzytkownikId,
                                                     Name = item.obj.Name,
                                                     Type = item.obj.PropertyType.ToString(),
-                                                    Value = item.obj.GetValue(request).ToString(),
+                                                    Value = item.obj.GetValue(request)?.ToString() ?? string.Empty,
                                                     UpdatedDate = DateTime.Now,
                                                     CreatedDate = item.db.CreatedDate
                                                 }).AsEnumerable();
@@ -97,7 +97,7 @@ namespace ralrero.data.Services
                                 KadencjaId = currentUser.Kid.Value,
                                 UzytkownikId = currentUser.Id,
                                 Type = item.PropertyType.ToString(),
-                                Value = item.GetValue(request).ToString(),
+                                Value = item.GetValue(request)?.ToString() ?? string.Empty,
                                 RadaId = currentUser.Rid.Value,
                                 CreatedDate = DateTime.Now,
                                 UpdatedDate = DateTime.Now
