@@ -1,5 +1,7 @@
+using Microsoft.EntityFrameworkCore;
 using Microsoft.Extensions.DependencyInjection;
 using ralrero.common.Exceptions;
+using ralrero.data.DataAccess;
 using ralrero.data.DTOs.GlobalDTO;
 using ralrero.data.DTOs.PublicDTO;
 using ralrero.data.DTOs.SessionDTO;
@@ -44,6 +46,25 @@ public class VotingTests : IClassFixture<HostFixture>
         sid = sid, name = name, selected = mode, check_presence = check_presence, is_public_voting = is_public, is_application = false,
         is_special_voting = false, description = "TAK\r\nNIE", selected_groups = new List<int?> { Group }
     };
+
+    [Fact]
+    public async Task Double_majority_needs_more_than_half_of_the_votes_besides_more_than_half_of_the_weight()
+    {
+        var (_, user) = await _host.SignIn("admin", "admin1234");
+        var sid = await SessionData.NewSession(_host, user, "Sesja z głosowaniem ważonym", group: Group);
+        var pid = (await SessionData.AddPoints(_host, user, sid, null, "Uchwała podejmowana podwójną większością"))[0].id;
+        var gid = (await _host.Call<IVotingService, addVotingDTO>(votings => votings.AddVoting(pid, Voting(sid, "Głosowanie ważone"), user))).id;
+
+        using var scope = _host.Request();
+        var context = scope.ServiceProvider.GetRequiredService<ralreroContext>();
+        // Jeden głos ZA o wadze 5 wobec dwóch PRZECIW o wadze 1: większość wag bez większości głosów.
+        foreach (var option in await context.GlosowaniaOdpowiedzis.Where(option => option.Gid == gid).ToListAsync())
+            (option.Ile, option.Waga) = option.Wybor == "ZA" ? ((short)1, 5m) : option.Wybor == "PRZECIW" ? ((short)2, 2m) : ((short)0, 0m);
+        await context.SaveChangesAsync();
+
+        var summary = await scope.ServiceProvider.GetRequiredService<IVotingService>().GetVotingSummaryResults(gid, 2, false, 1);
+        Assert.Equal("Nie podjęto, ponieważ nie uzyskano warunku podwójnej większości głosów", summary.msg_result);
+    }
 
     [Fact]
     public async Task Votings_are_defined_renamed_reordered_moved_and_deleted()

@@ -121,7 +121,7 @@ namespace ralrero.data.Services
                                 summary.msg_result = msgNegitivKworum;
                             }
 
-                            if (onlyForTakNie.waga > (decimal)(weightSum / 2))
+                            if (summary.msg_result == msgAgreeKworum && onlyForTakNie.waga > (decimal)(weightSum / 2))
                             {
                                 summary.msg_result = msgAgreeKworum;
                             }
