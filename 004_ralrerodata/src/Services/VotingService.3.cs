@@ -158,6 +158,10 @@ namespace ralrero.data.Services
                         throw new NotFoundException();
 
                     var votingIds = votings.Select(x => x.Id).ToArray();
+                    var sessionId = votings.First().SessionId;
+                    var votingPointIds = await _ralreRoRepository.Glosowania.Where(x => votingIds.Contains(x.Id)).Select(x => x.Pid).Distinct().ToListAsync();
+                    if (await _ralreRoRepository.Punkties.Where(p => votingPointIds.Contains(p.Id) && p.Sid == sessionId).CountAsync() != votingPointIds.Count)
+                        throw new NotFoundException("Some voting does not exist!");
                     var votingPositions = await _ralreRoRepository.Glosowania.GetReorderVotingData(votingIds);
 
                     if (votingIds.Except(votingPositions.Select(x => x.Id)).Count() > 0)
@@ -186,6 +190,9 @@ namespace ralrero.data.Services
                 {
                     if (!await _ralreRoRepository.Sesjes.AnyAsync(session => session.Id == vote.SessionId && session.Szablon == false && session.Kid == currentUser.Kid && session.Zakonczone == false))
                         throw new NotFoundException("Cannot find session");
+
+                    if (!await _ralreRoRepository.Punkties.AnyAsync(item => item.Id == vote.PointId && item.Sid == vote.SessionId))
+                        throw new NotFoundException("Cannot found point with given data");
 
                     if (!await _ralreRoRepository.Glosowania.AnyAsync(item => item.Id == vote.VotingId && item.Pid == vote.PointId && item.Status == 2))
                         throw new NotFoundException("Cannot found voting with given data");
@@ -284,6 +291,9 @@ namespace ralrero.data.Services
                     if (!sessionExists)
                         throw new NotFoundException("Cannot find session");
 
+                    if (!await _ralreRoRepository.Punkties.AnyAsync(item => item.Id == pid && item.Sid == votingDTO.Sid))
+                        throw new NotFoundException("Cannot found point with given data");
+
                     var votingsRepo = votingDTO.Votings.Select(x => new Glosowanium()
                     {
                         Nazwa = x,
@@ -325,6 +335,9 @@ namespace ralrero.data.Services
                     if (!await _ralreRoRepository.Sesjes.AnyAsync(session => session.Id == voting.Sid && session.Szablon == false && session.Kid == currentUser.Kid && session.Zakonczone == false))
                         throw new NotFoundException("Cannot find session");
 
+                    if (!await _ralreRoRepository.Punkties.AnyAsync(item => item.Id == pid && item.Sid == voting.Sid))
+                        throw new NotFoundException("Cannot found point with given data");
+
                     if (!await _ralreRoRepository.Glosowania.AnyAsync(item => item.Id == voting.Id && item.Pid == pid))
                         throw new NotFoundException("Cannot found voting with given data");
 
@@ -355,6 +368,9 @@ namespace ralrero.data.Services
                     var sessionExists = await _ralreRoRepository.Sesjes.Where(session => session.Id == sid && session.Szablon == false && session.Kid == currentUser.Kid && session.Zakonczone == false).AnyAsync();
                     if (!sessionExists)
                         throw new NotFoundException("Cannot find session");
+
+                    if (!await _ralreRoRepository.Punkties.AnyAsync(item => item.Id == votingToPointDTO.Pid && item.Sid == sid) || !await _ralreRoRepository.Punkties.AnyAsync(item => item.Id == votingToPointDTO.NewPid && item.Sid == sid))
+                        throw new NotFoundException("Cannot found point with given data");
 
                     var votingExists = await _ralreRoRepository.Glosowania.AnyAsync(item => item.Id == votingToPointDTO.Id && item.Pid == votingToPointDTO.Pid);
                     if (!votingExists)
@@ -387,6 +403,9 @@ namespace ralrero.data.Services
 
                     if (!await _ralreRoRepository.Sesjes.AnyAsync(session => session.Id == v.SidTo && session.Szablon == false && session.Kid == currentUser.Kid && session.Zakonczone == false))
                         throw new NotFoundException("Cannot find session to");
+
+                    if (!await _ralreRoRepository.Punkties.AnyAsync(item => item.Id == v.PointFrom && item.Sid == sid))
+                        throw new NotFoundException("Cannot found point with given data");
 
                     if (!await _ralreRoRepository.Glosowania.AnyAsync(item => item.Id == v.VotingId && item.Pid == v.PointFrom))
                         throw new NotFoundException("Cannot found voting with given data");
