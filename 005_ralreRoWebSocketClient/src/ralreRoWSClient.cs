@@ -71,8 +71,8 @@ namespace ralreRo.WebSocketClient
         /// <param name="Rid">numer sali</param>
         public void SetConnectionParamater(string SocketAddress, int Rid)
         {
-            // Each call builds a new SocketIO; the previous instance is neither disconnected nor
-            // unsubscribed here.
+            // Each call builds a new SocketIO; the previous instance is unsubscribed and
+            // disconnected first.
             this.SocketAddress = SocketAddress;
             this.Rid = Rid;
             ParametrizeClient();
@@ -83,6 +83,16 @@ namespace ralreRo.WebSocketClient
         /// </summary>
         private void ParametrizeClient()
         {
+            if (Socket != null)
+            {
+                var previous = Socket;
+                previous.OnConnected -= Socket_OnConnected;
+                previous.OnDisconnected -= Socket_OnDisconnected;
+                previous.OnPing -= Socket_OnPing;
+                previous.OnPong -= Socket_OnPong;
+                _ = previous.DisconnectAsync();
+            }
+
             // Reconnect waits start at 1000 ms and are capped at 5000 ms.
             Socket = new SocketIO(SocketAddress, new SocketIOOptions
             {
