@@ -113,7 +113,7 @@ namespace Record
                 DeviceLines.Add(device, new List<string>());
                 foreach (string line in Execute(string.Format("-device=\"{0}\"", device)))
                 {
-                    DeviceLines[device].Add("Głośność główna");
+                    DeviceLines[device].Add(line);
                 }
             }
         }
@@ -228,7 +228,8 @@ namespace Record
 
         private void OnStopRecording()
         {
-            RecordingProc.Kill();
+            if (!RecordingProc.HasExited)
+                RecordingProc.Kill();
             RecordingProc.Close();
             // This must be cleared before UpdateTimeRemaining below. With it at 0, the && skips
             // HasExited on the closed process, and the deliberate kill is not reported as a

@@ -60,7 +60,7 @@ namespace Record.Tests
 
             Assert.InRange(DateTime.Now - serverTime, TimeSpan.Zero, TimeSpan.FromMinutes(2));
             Assert.Matches(@"^Pozostało: (12:0:\d|11:59:\d+)$", recording.Run.Values("TimeRemaining").First());
-            Assert.Contains("-device=Mikrofon USB -line=Głośność główna -v=100 -br=32 -sr=32000",
+            Assert.Contains("-device=Mikrofon USB -line=Master -v=100 -br=32 -sr=32000",
                 File.ReadAllLines(Path.Combine(recording.Run.Folder, "mp3_stream.log")));
         }
 
@@ -98,7 +98,7 @@ namespace Record.Tests
                 .Run("start", recording.Api.Proxy, "42 asdasdasd 7 a8f3k2");
 
             Assert.Equal("Wbudowany mikrofon", run.Values("device").Single());
-            Assert.Equal("Głośność główna", run.Values("line").Single());
+            Assert.Equal("Master", run.Values("line").Single());
         }
     }
 }
