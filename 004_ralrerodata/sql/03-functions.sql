@@ -9,7 +9,7 @@ LANGUAGE sql IMMUTABLE AS $$
     SELECT encode(sha256(convert_to(coalesce(p_sol, '') || p_tekst, 'UTF8')), 'base64')
 $$;
 
--- #3: hasła i PIN-y czekające jawnym tekstem (haslo_new, npass, pin_nowy) zapisuje jako skróty
+-- hasła i PIN-y czekające jawnym tekstem (haslo_new, npass, pin_nowy) zapisuje jako skróty
 -- z solą konta i opróżnia pola oczekujące.
 CREATE FUNCTION aktualizuj_hasla_uzytkownikow() RETURNS TABLE(wynik text)
 LANGUAGE plpgsql AS $$
@@ -30,7 +30,7 @@ BEGIN
 END
 $$;
 
--- #1: logowanie loginem i hasłem. Zawsze jeden wiersz: wynik 'ok' albo opis odmowy (wtedy teksty puste).
+-- logowanie loginem i hasłem. Zawsze jeden wiersz: wynik 'ok' albo opis odmowy (wtedy teksty puste).
 -- Udane logowanie liczy wizytę i zapisuje czas logowania.
 CREATE FUNCTION zaloguj_new(p_login text, p_haslo text)
 RETURNS TABLE(wynik text, id integer, lid integer, kid integer, rid integer, imie text, nazwisko text,
@@ -75,7 +75,7 @@ BEGIN
 END
 $$;
 
--- #2: odblokowanie aplikacji PIN-em użytkownika w danej kadencji. Brak konta: brak wiersza.
+-- odblokowanie aplikacji PIN-em użytkownika w danej kadencji. Brak konta: brak wiersza.
 CREATE FUNCTION zaloguj_pin_new(p_pin text, p_uid integer, p_kid integer)
 RETURNS TABLE(wynik text, id integer, lid integer, imie text, nazwisko text, kid integer, rid integer)
 LANGUAGE plpgsql AS $$
@@ -115,7 +115,7 @@ LANGUAGE sql STABLE AS $$
         (SELECT t."Kid" FROM "LudzieWTypaches" w JOIN "LudzieTypies" t ON t."Id" = w."Tid" WHERE w."Lid" = p_lid ORDER BY t."Id" DESC LIMIT 1))
 $$;
 
--- #31: następna (p_typ = 1) albo poprzednia (inna wartość) sesja tej samej kadencji według
+-- następna (p_typ = 1) albo poprzednia (inna wartość) sesja tej samej kadencji według
 -- daty; 0, gdy takiej nie ma.
 CREATE FUNCTION pobierz_numer_posiedzenia(p_sid integer, p_typ integer) RETURNS TABLE(id integer)
 LANGUAGE sql STABLE AS $$
@@ -142,7 +142,7 @@ LANGUAGE sql STABLE AS $$
     SELECT x."Uid" FROM "GlosowaniaWykluczenia" x WHERE x."Gid" = p_gid
 $$;
 
--- #4: start głosowania: status 2 (oczekiwanie na głosy), czas rozpoczęcia, bez starych głosów.
+-- start głosowania: status 2 (oczekiwanie na głosy), czas rozpoczęcia, bez starych głosów.
 CREATE FUNCTION rozpocznij_glosowanie_new2(p_uid integer, p_gid integer, p_kid integer, p_rid integer)
 RETURNS TABLE(id integer)
 LANGUAGE plpgsql AS $$
@@ -184,7 +184,7 @@ BEGIN
 END
 $$;
 
--- #7: wyniki głosowania (także tajnego) z oddanych głosów.
+-- wyniki głosowania (także tajnego) z oddanych głosów.
 CREATE FUNCTION glosowanie_policz_tajne_new(p_gid integer) RETURNS TABLE(wynik text)
 LANGUAGE plpgsql AS $$
 BEGIN
@@ -193,7 +193,7 @@ BEGIN
 END
 $$;
 
--- #5: głosowanie ze sprawdzeniem obecności: uprawnieni, którzy nie głosowali, to nieobecni.
+-- głosowanie ze sprawdzeniem obecności: uprawnieni, którzy nie głosowali, to nieobecni.
 CREATE FUNCTION glosowanie_policz_nieobecnych(p_gid integer) RETURNS TABLE(wynik text)
 LANGUAGE plpgsql AS $$
 BEGIN
@@ -202,7 +202,7 @@ BEGIN
 END
 $$;
 
--- #6: obecność na sesji z głosowania ze sprawdzeniem obecności: kto głosował, jest obecny.
+-- obecność na sesji z głosowania ze sprawdzeniem obecności: kto głosował, jest obecny.
 CREATE FUNCTION obecnosc_pobierz_z_glosowania(p_gid integer) RETURNS TABLE(id integer)
 LANGUAGE sql AS $$
     INSERT INTO "Obecnoscs" ("Sid", "Lid", "Obecny", "Czas")
@@ -214,7 +214,7 @@ LANGUAGE sql AS $$
     RETURNING "Id"
 $$;
 
--- #8: wyniki wszystkich głosowań punktu: wiersz na odpowiedź, głosowania w ich kolejności.
+-- wyniki wszystkich głosowań punktu: wiersz na odpowiedź, głosowania w ich kolejności.
 CREATE FUNCTION get_wyniki_glosowania_dla_punktu_new(p_pid integer)
 RETURNS TABLE(id integer, nazwa text, czas_zapisu timestamp, wybor text, ile smallint, wid integer)
 LANGUAGE sql STABLE AS $$
@@ -224,7 +224,7 @@ LANGUAGE sql STABLE AS $$
      ORDER BY g."Kolejnosc", g."Id", o."Id"
 $$;
 
--- #9: kto wybrał odpowiedź.
+-- kto wybrał odpowiedź.
 CREATE FUNCTION pobierz_glosy_do_odpowiedzi(p_oid integer)
 RETURNS TABLE(id integer, imie text, nazwisko text, opcja integer)
 LANGUAGE sql STABLE AS $$
@@ -234,7 +234,7 @@ LANGUAGE sql STABLE AS $$
      ORDER BY l."Nazwisko", l."Imie"
 $$;
 
--- #10: głos oddany przez administratora za osobę p_uid; kod osoby i kod głosowania muszą się
+-- głos oddany przez administratora za osobę p_uid; kod osoby i kod głosowania muszą się
 -- zgadzać, a głosowanie czekać na głosy. Wynik: id głosu albo 0.
 CREATE FUNCTION zaglosuj_new_2017_admin(p_uid integer, p_ukod text, p_gkod2 text, p_gid2 integer, p_ip text,
     p_glos integer, p_opcja integer) RETURNS TABLE(result integer)
@@ -254,7 +254,7 @@ BEGIN
 END
 $$;
 
--- #33: w ilu głosowaniach sesji (bez usuniętych) wzięła udział każda osoba z mandatem.
+-- w ilu głosowaniach sesji (bez usuniętych) wzięła udział każda osoba z mandatem.
 CREATE FUNCTION uczestnictwo_w_glosowaniach(p_sid integer)
 RETURNS TABLE("Imie" text, "Nazwisko" text, "Ile" integer)
 LANGUAGE sql STABLE AS $$
@@ -299,21 +299,21 @@ LANGUAGE sql STABLE AS $$
      ORDER BY d."Start" NULLS LAST, d."Czas", d."Id"
 $$;
 
--- #14: lista kadencji (sesja prowadzona teraz) dla typu dyskusji.
+-- lista kadencji (sesja prowadzona teraz) dla typu dyskusji.
 CREATE FUNCTION get_dyskusja_pytania_glosy_ro(p_kid integer, p_typ integer)
 RETURNS SETOF ralrero_dyskusja_wiersz
 LANGUAGE sql STABLE AS $$
     SELECT * FROM ralrero_lista_dyskusji(ralrero_aktywna_sesja(p_kid), p_typ)
 $$;
 
--- #17: lista widziana przez użytkownika (jego kadencja, sesja prowadzona teraz).
+-- lista widziana przez użytkownika (jego kadencja, sesja prowadzona teraz).
 CREATE FUNCTION get_dyskusja_pytania_glosy(p_uid integer, p_typ integer, p_osoba integer)
 RETURNS SETOF ralrero_dyskusja_wiersz
 LANGUAGE sql STABLE AS $$
     SELECT * FROM ralrero_lista_dyskusji(ralrero_aktywna_sesja((SELECT u.kid FROM uzytkownicy u WHERE u.id = p_uid)), p_typ)
 $$;
 
--- #16: lista publiczna według sesji.
+-- lista publiczna według sesji.
 CREATE FUNCTION get_dyskusja_pytania_glosy_sid_public(p_typ integer, p_sid integer)
 RETURNS TABLE(id integer, typ smallint, pglos boolean, uid integer, imie text, nazwisko text, start timestamp,
               koniec timestamp, aktywny boolean, sekundy smallint, odliczaj boolean)
@@ -329,7 +329,7 @@ LANGUAGE sql AS $$
      WHERE d."Sid" = p_sid AND d."Aktywny" AND d."Start" IS NOT NULL AND d."Koniec" IS NULL
 $$;
 
--- #11: zgłoszenie do dyskusji osoby p_uid na sesji prowadzonej w jej kadencji; ponowne
+-- zgłoszenie do dyskusji osoby p_uid na sesji prowadzonej w jej kadencji; ponowne
 -- zgłoszenie tego samego typu je wycofuje. zglosil: 1 zgłoszony, 0 wycofany.
 CREATE FUNCTION dyskutuj_zapytaj(p_uid integer, p_typ integer, p_podtyp integer)
 RETURNS TABLE(wynik text, zglosil integer, uzytkownik text, uid integer, status integer)
@@ -357,7 +357,7 @@ BEGIN
 END
 $$;
 
--- #12: koniec wypowiedzi (status 5) albo usunięcie zgłoszenia z listy (status 4).
+-- koniec wypowiedzi (status 5) albo usunięcie zgłoszenia z listy (status 4).
 CREATE FUNCTION dyskusja_zakoncz(p_admin integer, p_uid integer, p_did integer)
 RETURNS TABLE(wynik text, status integer, uid integer)
 LANGUAGE plpgsql AS $$
@@ -372,7 +372,7 @@ BEGIN
 END
 $$;
 
--- #18: udzielenie głosu z listy zgłoszeń; kto mówił, kończy.
+-- udzielenie głosu z listy zgłoszeń; kto mówił, kończy.
 CREATE FUNCTION dyskusja_start(p_admin integer, p_uid integer, p_did integer, p_sid integer)
 RETURNS TABLE(wynik text, status integer, uid integer)
 LANGUAGE plpgsql AS $$
@@ -387,7 +387,7 @@ BEGIN
 END
 $$;
 
--- #20: udzielenie głosu gościowi (z listy gości) na sesji prowadzonej w kadencji.
+-- udzielenie głosu gościowi (z listy gości) na sesji prowadzonej w kadencji.
 CREATE FUNCTION udziel_glosu(p_uid integer, p_typ integer, p_podtyp integer, p_kid integer)
 RETURNS TABLE(wynik text, status integer, uid integer)
 LANGUAGE plpgsql AS $$
@@ -405,7 +405,7 @@ BEGIN
 END
 $$;
 
--- #15: dodatkowe sekundy dla mówiącego (wypowiedź p_did, a bez niej trwająca wypowiedź osoby p_guid):
+-- dodatkowe sekundy dla mówiącego (wypowiedź p_did, a bez niej trwająca wypowiedź osoby p_guid):
 -- początek wypowiedzi przesuwa się o p_czas.
 CREATE FUNCTION dyskusja_dodaj_czas(p_czas integer, p_uid integer, p_guid integer, p_did integer)
 RETURNS TABLE(wynik text)
@@ -417,7 +417,7 @@ LANGUAGE sql AS $$
     SELECT CASE WHEN EXISTS (SELECT 1 FROM z) THEN 'ok' ELSE 'brak wypowiedzi' END::text
 $$;
 
--- #19: kto mówi teraz na sesji prowadzonej w kadencji, z kamerą i mikrofonem.
+-- kto mówi teraz na sesji prowadzonej w kadencji, z kamerą i mikrofonem.
 CREATE FUNCTION pobierz_aktywnego_new(p_kid integer)
 RETURNS TABLE(id integer, imie text, nazwisko text, nazwa text, start integer, sekundy integer, odliczaj boolean,
               dgid integer, gong boolean, wylacz boolean, czas_startu timestamp, pozycja text, "overlay" text,
@@ -437,7 +437,7 @@ LANGUAGE sql STABLE AS $$
      ORDER BY d."Start" DESC LIMIT 1
 $$;
 
--- #32: mówcy w punkcie (od jego aktywowania do aktywowania następnego punktu sesji) do
+-- mówcy w punkcie (od jego aktywowania do aktywowania następnego punktu sesji) do
 -- protokołu: p_dt = typ dyskusji (2 pytania, 1 dyskusja); typ wiersza = podtyp (3 ad vocem).
 CREATE FUNCTION protokol_lista_pytajacych_new(p_pid integer, p_dt integer)
 RETURNS TABLE(imie text, nazwisko text, nazwa text, typ integer)
@@ -455,7 +455,7 @@ $$;
 
 -- ===== Goście =====
 
--- #13: goście kadencji: osoby z kontaktów kadencji bez mandatu (także goście tymczasowi).
+-- goście kadencji: osoby z kontaktów kadencji bez mandatu (także goście tymczasowi).
 CREATE FUNCTION pobierz_gosci(p_kid integer)
 RETURNS TABLE(id integer, imie text, nazwisko text, nazwa text, ulubiony boolean, utemp boolean)
 LANGUAGE sql STABLE AS $$
@@ -466,7 +466,7 @@ LANGUAGE sql STABLE AS $$
      ORDER BY l."Ulubiony" DESC, l."Nazwisko", l."Imie"
 $$;
 
--- #21: ulubiony gość (przełącznik).
+-- ulubiony gość (przełącznik).
 CREATE FUNCTION gosc_ulubiony(p_id integer, p_kid integer) RETURNS TABLE(result text)
 LANGUAGE sql AS $$
     WITH z AS (
@@ -476,13 +476,13 @@ LANGUAGE sql AS $$
     SELECT CASE WHEN EXISTS (SELECT 1 FROM z) THEN 'ok' ELSE 'brak goscia' END::text
 $$;
 
--- #22: grupa tymczasowa gości kadencji (jeden wiersz; tid pusty, gdy jej nie ma).
+-- grupa tymczasowa gości kadencji (jeden wiersz; tid pusty, gdy jej nie ma).
 CREATE FUNCTION pobierz_grupe_tymczasowa_dla_gosci(p_kid integer) RETURNS TABLE(tid integer)
 LANGUAGE sql STABLE AS $$
     SELECT (SELECT t."Id" FROM "LudzieTypies" t WHERE t."Kid" = p_kid AND t."Gtemp" AND coalesce(t."Aktywny", true) ORDER BY t."Id" LIMIT 1)
 $$;
 
--- #23: usunięcie gościa tymczasowego z grupy gości kadencji.
+-- usunięcie gościa tymczasowego z grupy gości kadencji.
 CREATE FUNCTION gosc_usun(p_lid integer, p_kid integer) RETURNS TABLE(result text, lid integer)
 LANGUAGE plpgsql AS $$
 BEGIN
@@ -499,7 +499,7 @@ $$;
 
 -- ===== Kamery i mikrofony (rada kadencji) =====
 
--- #24: kamery z pozycjami.
+-- kamery z pozycjami.
 CREATE FUNCTION api_get_cams_new(p_kid integer)
 RETURNS TABLE("KpId" integer, "KId" integer, "TypeId" integer, "Mediaprofile" text, "Password" text, "Username" text,
               "Timeout" text, "Port" text, "CameraIpAddress" text, "Position" text, "Overlay" integer, "PositionName" text)
@@ -513,7 +513,7 @@ LANGUAGE sql STABLE AS $$
      ORDER BY k."Id", p."Id"
 $$;
 
--- #25: osoba -> pozycja kamery.
+-- osoba -> pozycja kamery.
 CREATE FUNCTION api_get_cams_users(p_kid integer)
 RETURNS TABLE("PersonId" integer, "CameraIpAddress" text, "Overlay" integer, "Position" text, "PositionName" text)
 LANGUAGE sql STABLE AS $$
@@ -522,7 +522,7 @@ LANGUAGE sql STABLE AS $$
      WHERE p."CouncilId" = ralrero_rada_kadencji(p_kid)
 $$;
 
--- #26: osoba -> mikrofon.
+-- osoba -> mikrofon.
 CREATE FUNCTION api_get_mics_users(p_kid integer)
 RETURNS TABLE("MicrophoneId" integer, "PersonId" integer, "UserFullName" text)
 LANGUAGE sql STABLE AS $$
@@ -531,7 +531,7 @@ LANGUAGE sql STABLE AS $$
      WHERE m."Rid" = ralrero_rada_kadencji(p_kid)
 $$;
 
--- #27: osoba -> karta NFC (i mikrofon).
+-- osoba -> karta NFC (i mikrofon).
 CREATE FUNCTION api_get_nfc_users(p_kid integer)
 RETURNS TABLE("PersonId" integer, "NfcCode" text, "MicrophoneId" integer, "UserFullName" text)
 LANGUAGE sql STABLE AS $$
@@ -542,7 +542,7 @@ LANGUAGE sql STABLE AS $$
        AND (m."Rid" = ralrero_rada_kadencji(p_kid) OR (m."Id" IS NULL AND l."Id" IN (SELECT k."Id" FROM "WidokKontakties" k WHERE k."Kid" = p_kid)))
 $$;
 
--- #28: mikrofony rady.
+-- mikrofony rady.
 CREATE FUNCTION api_get_mics(p_kid integer)
 RETURNS TABLE("MicrophoneId" integer, "IsNfc" boolean, "IsVoting" boolean, "IsPiority" boolean, "MicrophoneModel" text)
 LANGUAGE sql STABLE AS $$
@@ -582,7 +582,7 @@ LANGUAGE sql STABLE AS $$
      ORDER BY l."Nazwisko", l."Imie"
 $$;
 
--- #29: raport obecności członków grupy; p_od, p_do: dni względem dziś (ujemne w przeszłości).
+-- raport obecności członków grupy; p_od, p_do: dni względem dziś (ujemne w przeszłości).
 CREATE FUNCTION obecnosc_raport_data_v3(p_kid integer, p_od integer, p_do integer, p_tid integer)
 RETURNS TABLE(imie text, nazwisko text, no integer, o integer, wyjscie integer, spoznienie integer)
 LANGUAGE sql STABLE AS $$
@@ -591,7 +591,7 @@ LANGUAGE sql STABLE AS $$
            ARRAY(SELECT w."Lid" FROM "LudzieWTypaches" w JOIN "LudzieTypies" t ON t."Id" = w."Tid" WHERE w."Tid" = p_tid AND t."Kid" = p_kid)) r
 $$;
 
--- #30: to samo dla wszystkich osób z mandatem w kadencji.
+-- to samo dla wszystkich osób z mandatem w kadencji.
 CREATE FUNCTION obecnosc_raport_data_total(p_kid integer, p_od integer, p_do integer)
 RETURNS TABLE(id integer, imie text, nazwisko text, no integer, o integer, wyjscie integer, spoznienie integer)
 LANGUAGE sql STABLE AS $$
@@ -602,7 +602,7 @@ $$;
 
 -- ===== Komunikaty i SMS =====
 
--- #34: kto i kiedy odczytał komunikat.
+-- kto i kiedy odczytał komunikat.
 CREATE FUNCTION get_komunikat_odczyty(p_kid integer)
 RETURNS TABLE("Uid" integer, "Imie" text, "Nazwisko" text, "Czas" timestamp)
 LANGUAGE sql STABLE AS $$
@@ -612,7 +612,7 @@ LANGUAGE sql STABLE AS $$
      ORDER BY o."Czas" DESC
 $$;
 
--- #35: SMS do osoby w kolejce wysyłki (na jej numer telefonu) i obciążenie rady nadawcy kredytami.
+-- SMS do osoby w kolejce wysyłki (na jej numer telefonu) i obciążenie rady nadawcy kredytami.
 CREATE SCHEMA ftbsql;
 CREATE FUNCTION ftbsql.dodaj_sms_v3(p_lid integer, p_tresc text, p_kredyty integer, p_nadawca integer)
 RETURNS TABLE(wynik text)
