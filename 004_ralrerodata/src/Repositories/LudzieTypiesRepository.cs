@@ -72,7 +72,7 @@ namespace ralrero.data.Repositories
                           where pa.SlownikKadencjiId == cadenceId && agendaIds.Contains(pa.Id) && lt.Id == lid
                           select new LudzieTypyPunktyOdpowiedzialniComputed
                           {
-                              Id = (int)lt.Id,
+                              Id = lt.Id,
                               Nazwa = lt.Nazwa,
                               ArmId = lt.ArmId,
                               RalreroId = lt.RalreroId,
@@ -103,7 +103,7 @@ namespace ralrero.data.Repositories
                           where lto.SlownikKadencjiId == cadenceId && agendaIds.Contains((int)lto.PunktAgendyId) && lt.Id == lid && lto.Liczba > 0
                           select new LudzieTypyPunktyOpiniujaComputed
                           {
-                              Id = (int)lt.Id,
+                              Id = lt.Id,
                               Nazwa = lt.Nazwa,
                               ArmId = lt.ArmId,
                               RalreroId = lt.RalreroId,

@@ -113,7 +113,7 @@ public sealed class SesjesRepository : BaseRepository<Sesje>, ISesjesRepository
             .Where(item => !_ralreroContext.GrupyBlokada
                 .Where(x => x.Uid == lid)
                 .Select(x => x.Lid)
-                .Contains((int)item.group.Id))
+                .Contains(item.group.Id))
             .Where(item => item.session.Kid == cadenceId
                 && item.session.Aktywny == true
                 && item.session.Szablon == false)

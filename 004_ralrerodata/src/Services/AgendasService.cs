@@ -151,7 +151,7 @@ namespace ralrero.data.Services
                 // (Pid 10) and grandchild 12 (Pid 11) give pointsId {10, 11}, and this query
                 // returns {10, 11, 12}.
                 var agendaItems = await _ralreRoRepository.Punkties
-                    .Where(point => pointsId.Contains(point.Id) || pointsId.Contains((int)point.Pid))
+                    .Where(point => pointsId.Contains(point.Id) || pointsId.Contains(point.Pid))
                     .ToListAsync();
 
                 _measure.Stop();

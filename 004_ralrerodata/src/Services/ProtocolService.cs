@@ -123,7 +123,7 @@ namespace ralrero.data.Services
                     {
                         Id = protocol.Id,
                         Name = protocol.Opis,
-                        Type = (int)protocol.Typ
+                        Type = protocol.Typ
                     }
                 );
             }

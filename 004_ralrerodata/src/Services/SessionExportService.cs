@@ -627,7 +627,7 @@ public class SessionExportService : BaseService, ISessionExportService
                             }
                             else
                             {
-                                var memberNames = votingUsers.Where(x => x.ResponseId == item.Id).Select(x => $"{x.FirstName} {x.LastName} ({GetSpecialVotingAnswer((int)x.Option!.Value)})").ToList();
+                                var memberNames = votingUsers.Where(x => x.ResponseId == item.Id).Select(x => $"{x.FirstName} {x.LastName} ({GetSpecialVotingAnswer(x.Option!.Value)})").ToList();
                                 resultText = HtmlWrapper.AddParagraph(resultText, $"{string.Join(", ", memberNames)}", false, false, false, fontSize, fontFamily);
                             }
                         }

@@ -62,7 +62,7 @@ namespace ralrero.data.Services
 
                 var newVoting = new Glosowanium
                 {
-                    Pid = (int)pid,
+                    Pid = pid,
                     Nazwa = votingDTO.name.CheckSessionPointsCharacters(),
                     Kworum = (short)votingDTO.kworum!,
                     MaxOdpowiedzi = (short)votingDTO.max!,
@@ -86,7 +86,7 @@ namespace ralrero.data.Services
                 int voting = await _ralreRoRepository.Glosowania.CreateAsync(newVoting);
 
                 var votingId = votingDTO.id;
-                var dane = _ralreRoRepository.Glosowania.ByIdAsync((int)votingId).Result;
+                var dane = _ralreRoRepository.Glosowania.ByIdAsync(votingId).Result;
                 if (dane != null && dane.HasrGlosowaniaId > 0)
                 {
                     newVoting.Hash = $"{sessionPoint.Result.Hash}H{pid}H{voting}H0H{newVoting.Group}";
@@ -101,7 +101,7 @@ namespace ralrero.data.Services
                 object copyData = new
                 {
                     lsid = (int)votingDTO.origin_session,
-                    gid = (int)votingId!,
+                    gid = votingId,
                     pid,
                     pin = votingDTO.pinCode
                 };
@@ -110,7 +110,7 @@ namespace ralrero.data.Services
 
                 if (votingDTO.is_special_voting == true)
                 {
-                    var special = await _ralreRoRepository.Glosowania.SpecialToCopyAsync((int)votingId!, (int)votingDTO.sid!);
+                    var special = await _ralreRoRepository.Glosowania.SpecialToCopyAsync(votingId, (int)votingDTO.sid!);
 
                     if (special != null)
                     {
