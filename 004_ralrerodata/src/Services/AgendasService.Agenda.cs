@@ -85,7 +85,7 @@ namespace ralrero.data.Services
                 // Only votings with Status above 0 are listed. IsPublic is true only when Imienne
                 // equals 1.
                 sessionPointVotings = await _ralreRoRepository.Glosowania
-                                                                    .Where(vote => allSessionPointsIds.Contains(vote.Pid.Value) && vote.Status > 0)
+                                                                    .Where(vote => allSessionPointsIds.Contains(vote.Pid.Value) && vote.Status > (short)VotingStatusEnum.Usuniete)
                                                                     .Select(voting => new SessionPointVotingBasicDTO
                                                                     {
                                                                         Id = voting.Id,
@@ -142,7 +142,7 @@ namespace ralrero.data.Services
                     // Only votings with status 3 can be shown as shared. The query runs only when
                     // there are share rows, which avoids an empty IN list.
                     var votings = await _ralreRoRepository.Glosowania
-                                         .Where(vote => allexportsIds.Contains(vote.Id) && vote.Status == 3)
+                                         .Where(vote => allexportsIds.Contains(vote.Id) && vote.Status == (short)VotingStatusEnum.Zakonczone)
                                          .Select(voting => new ExportedVotingsDTO
                                          {
                                              Id = voting.Id,

@@ -530,7 +530,7 @@ namespace ralrero.data.Services
         {
             var exports = await _ralreRoRepository.PunktyUdostepnioneGlosowania.Where(x => x.Sid == sessionId && x.Pid == pointId).AsNoTracking().ToListAsync();
             var votingIds = exports.Select(x => x.Gid).ToList();
-            var votings = await _ralreRoRepository.Glosowania.Where(vote => votingIds.Contains(vote.Id) && vote.Status == 3).AsNoTracking().ToListAsync();
+            var votings = await _ralreRoRepository.Glosowania.Where(vote => votingIds.Contains(vote.Id) && vote.Status == (short)VotingStatusEnum.Zakonczone).AsNoTracking().ToListAsync();
 
             return exports
                 .Select(share => (share, voting: votings.FirstOrDefault(x => x.Id == share.Gid)))

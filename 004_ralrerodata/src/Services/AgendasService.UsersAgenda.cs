@@ -44,7 +44,7 @@ namespace ralrero.data.Services
             // Only votings with status 3 that are not hidden are shown. They are grouped per point
             // further down.
             votings = await _ralreRoRepository.Glosowania.Where(vote =>
-               allSessionPointsIds.Contains(vote.Pid.Value) && vote.Status == 3 && vote.Ukryte == false
+               allSessionPointsIds.Contains(vote.Pid.Value) && vote.Status == (short)VotingStatusEnum.Zakonczone && vote.Ukryte == false
             ).AsNoTracking().Select(voting => new SessionPointVotingBasicDTO
             {
                 Id = voting.Id,
@@ -88,7 +88,7 @@ namespace ralrero.data.Services
                 // is dropped.
                 var sourceVotings = await _ralreRoRepository.Glosowania.Where(
                             vote =>
-                            allexportsIds.Contains(vote.Id) && vote.Status == 3 && vote.Ukryte == false).AsNoTracking().Select(voting => new ExportedVotingsDTO
+                            allexportsIds.Contains(vote.Id) && vote.Status == (short)VotingStatusEnum.Zakonczone && vote.Ukryte == false).AsNoTracking().Select(voting => new ExportedVotingsDTO
                             {
                                 Id = voting.Id,
                                 OrginalPid = voting.Pid.Value,

@@ -33,7 +33,7 @@ public sealed partial class VotingService : BaseService, IVotingService
             var votingForUpload = new Glosowanium
             {
                 SprawdzenieObecnosci = votingDTO.VotingGlobal.check_presence ?? false,
-                Status = 1,
+                Status = (short)VotingStatusEnum.Dodane,
                 CzasRozpoczecia = null,
                 CzasZapisu = null,
                 Wywoluje = null,
@@ -129,7 +129,7 @@ public sealed partial class VotingService : BaseService, IVotingService
             var votingForUpload = new Glosowanium
             {
                 SprawdzenieObecnosci = votingDTO.check_presence ?? false,
-                Status = 1,
+                Status = (short)VotingStatusEnum.Dodane,
                 CzasRozpoczecia = null,
                 CzasDodania = DateTime.Now,
                 CzasZapisu = null,

@@ -146,7 +146,7 @@ namespace ralrero.data.Services
                             var newVoting = new Glosowanium
                             {
                                 SprawdzenieObecnosci = votingDTO.check_presence.GetValueOrDefault(),
-                                Status = 1,
+                                Status = (short)VotingStatusEnum.Dodane,
                                 CzasRozpoczecia = null,
                                 CzasDodania = DateTime.Now,
                                 CzasZapisu = null,
@@ -214,7 +214,7 @@ namespace ralrero.data.Services
             // ToList runs the voting query first, and the projection then runs in memory, issuing
             // one group query per active voting.
             var votingsActive =  _ralreRoRepository.Glosowania
-                .Where(x => points.Contains((int)x.Pid) && x.Status == 1).ToList().Select(x=> new ChcekVotingsInSessionDTO 
+                .Where(x => points.Contains((int)x.Pid) && x.Status == (short)VotingStatusEnum.Dodane).ToList().Select(x=> new ChcekVotingsInSessionDTO 
                 {                         
                     id = x.Id,
                     pid = x.Pid,

@@ -35,7 +35,7 @@ namespace ralrero.data.Services
             _measure.Start();
             availableVotings.ForEach(x =>
             {
-                x.Voting.Status = 1;
+                x.Voting.Status = (short)VotingStatusEnum.Dodane;
                 x.Voting.Id = 0;
                 x.Voting.Pid = copiedAgendasData.First(y => y.SourceAgendaId == x.Voting.Pid).DestinationAgendaId;
                 x.Voting.Wkod = StringExtenstions.GenerateCode(8);
@@ -194,7 +194,7 @@ namespace ralrero.data.Services
                     if (!await _ralreRoRepository.Punkties.AnyAsync(item => item.Id == vote.PointId && item.Sid == vote.SessionId))
                         throw new NotFoundException("Cannot found point with given data");
 
-                    if (!await _ralreRoRepository.Glosowania.AnyAsync(item => item.Id == vote.VotingId && item.Pid == vote.PointId && item.Status == 2))
+                    if (!await _ralreRoRepository.Glosowania.AnyAsync(item => item.Id == vote.VotingId && item.Pid == vote.PointId && item.Status == (short)VotingStatusEnum.Rozpoczete))
                         throw new NotFoundException("Cannot found voting with given data");
 
                     if (await _ralreRoRepository.GlosowaniaOdpowiedziGlosies.AnyAsync(x => x.Gid == vote.VotingId && x.Uid == vote.UserId && x.Gadmin == false))
@@ -297,7 +297,7 @@ namespace ralrero.data.Services
                     var votingsRepo = votingDTO.Votings.Select(x => new Glosowanium()
                     {
                         Nazwa = x,
-                        Status = 1,
+                        Status = (short)VotingStatusEnum.Dodane,
                         Wkod = StringExtenstions.GenerateCode(8),
                         Kod = StringExtenstions.GenerateCode(15),
                         Pid = pid,
@@ -342,7 +342,7 @@ namespace ralrero.data.Services
                         throw new NotFoundException("Cannot found voting with given data");
 
                     var votingToUpdate = await _ralreRoRepository.Glosowania.SingleAsync(item => item.Id == voting.Id && item.Pid == pid);
-                    if (votingToUpdate.Status == 2)
+                    if (votingToUpdate.Status == (short)VotingStatusEnum.Rozpoczete)
                         throw new InvalidDataException("Cannot update started voting!");
 
                     votingToUpdate.Nazwa = voting.Name.CheckSessionPointsCharacters();
