@@ -60,9 +60,7 @@ public sealed class UzytkowniciesRepository : BaseRepository<Uzytkownicy>,
                        .AsNoTracking()
                        .Where(pair => pair.user.Lid == lid);
 
-        var Logowanie = pairs.Select(pair => pair.logins);
-
-        return Logowanie;
+        return pairs.Select(pair => pair.logins);
     }
 
     public IQueryable<UzytkownicyLudzieDTO>

@@ -16,11 +16,9 @@ public sealed class WypowiedziRepository : BaseRepository<Wypowiedzi>,
     /// </summary>
     public async Task<List<Wypowiedzi>> GetByPoints(List<int> ids)
     {
-        var wyp = await Set
+        return await Set
                        .AsNoTracking()
                        .Where(statement => ids.Contains((int)statement.Pid) && statement.Status > 0)
                        .ToListAsync();
-
-        return wyp;
     }
 }

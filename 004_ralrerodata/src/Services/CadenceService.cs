@@ -39,13 +39,11 @@ internal class CadenceService : BaseService, ICadenceService
 
             // Both Rid and Kid must match, so a term belonging to a different council is never
             // returned. When no row matches, this yields null instead of throwing.
-            string? codeValue = await _ralreRoRepository.RadyKadencjes
+            return await _ralreRoRepository.RadyKadencjes
                 .Where(item =>
                     item.Rid == currentUser.Rid && item.Id == currentUser.Kid)
                 .Select(item => item.Kod)
                 .FirstOrDefaultAsync();
-
-            return codeValue;
         }
 
         catch (Exception exc)

@@ -373,8 +373,7 @@ namespace ralrero.data.Services
                         session.Aktywny == true);
 
 
-            var sessionData = await GetSessionResponseItem(session, currentUser, true);
-            return sessionData;
+            return await GetSessionResponseItem(session, currentUser, true);
         }
 
         public async Task<Tuple<SessionDTO, string, int>> GetSessionByCodeForPublic(string code)
@@ -433,15 +432,13 @@ namespace ralrero.data.Services
                 throw new NotFoundException("Cannot find session with given data");
             }
 
-            var dto = await _ralreRoRepository
+            return await _ralreRoRepository
                    .Sesjes.Where(session => session.Id == sessionId &&
                         session.Kid == currentUser.Kid &&
                         session.Aktywny == true)
                    .Select(x => x.Kod)
                    .AsNoTracking()
                    .FirstAsync();
-
-            return dto;
 
         }
 
@@ -1432,12 +1429,10 @@ namespace ralrero.data.Services
                     throw new NotFoundException("Cannot find session");
                 }
 
-                var data = await _ralreRoRepository.Sesjes
+                return await _ralreRoRepository.Sesjes
                     .Where(x => x.Id == sessionId & x.Aktywny == true & x.Szablon == false & x.Kid == currentUser.Kid)
                     .Select(x => x.Kod)
                     .FirstOrDefaultAsync();
-
-                return data;
 
             }
             catch (Exception ex)

@@ -53,8 +53,7 @@ namespace ralrero.data.Services
             // That happens here for the ids, the chart labels and the Users list.
             var users = _ralreRoRepository.Uzytkownicies.Where(x => x.Kid == kid && x.Rid == rid && x.Aktywny == true && (!x.Imie.Contains("MWC") || !x.Nazwisko.Contains("MWC"))).AsNoTracking().AsEnumerable();
 
-            var data = new UserActivityDataDTO() { Users = users.Select(item => new UsersActivityDTO() { Id = item.Lid, LastLoginDate = item.OstatnieLogowanie, FirstName = item.Imie, LastName = item.Nazwisko, VisitsCount = item.Wizyty, LastActivity = item.LastActivity }), Chart = await GetChartData(users, dateFrom) };
-            return data;
+            return new UserActivityDataDTO() { Users = users.Select(item => new UsersActivityDTO() { Id = item.Lid, LastLoginDate = item.OstatnieLogowanie, FirstName = item.Imie, LastName = item.Nazwisko, VisitsCount = item.Wizyty, LastActivity = item.LastActivity }), Chart = await GetChartData(users, dateFrom) };
         }
 
         private async Task<IEnumerable<ChartDTO>> GetChartData(IEnumerable<Uzytkownicy> users, DateTime dateFrom)

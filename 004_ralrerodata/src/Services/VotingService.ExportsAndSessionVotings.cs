@@ -84,9 +84,7 @@ namespace ralrero.data.Services
                 // belongs to an open session of the user's Kid.
                 var item = await _ralreRoRepository.Glosowania.AnyAsync(item => item.Id == gid && item.Pid == pid);
                 if (!item) throw new NotFoundException("Cannot found voting with given data");
-                var names = await _ralreRoRepository.GlosowaniaGrupies.GetVotingsGroupsNames(gid);
-
-                return names;
+                return await _ralreRoRepository.GlosowaniaGrupies.GetVotingsGroupsNames(gid);
             }
             catch (Exception ex)
             {

@@ -170,8 +170,7 @@ namespace ralrero.data.Services
         {
             // The Select is lazy, so ToVotingMode runs again on each enumeration.
             // GetVotingsMetadata enumerates it once per voting through Single.
-            var result = (await _ralreRoRepository.GlosowaniaTrybies.GetAllAsync()).Select(item => ToVotingMode(item));
-            return result;
+            return (await _ralreRoRepository.GlosowaniaTrybies.GetAllAsync()).Select(item => ToVotingMode(item));
         }
 
         public async Task<VotingInteractiveDTO> StartVote(int sessionId, int pointId, int votingId, int userId, int councilId, int cadenceId)
@@ -273,9 +272,7 @@ namespace ralrero.data.Services
             var votingData = await this.GetVotingDataForInteractive(sessionId, pointId, votingId, councilId, cadenceId);
             var metadata = await _ralreRoRepository.GlosowaniaOdpowiedzis.Where(item => item.Gid == votingId).AsNoTracking().ToListAsync();
 
-            var response = this.GetParsedVotes(votingData.Users, currentVoices, metadata, votingData);
-
-            return response;
+            return this.GetParsedVotes(votingData.Users, currentVoices, metadata, votingData);
         }
 
         public async Task<VotingInteractiveDTO> SaveVote(int sessionId, int pointId, int votingId, int councilId, int cadenceId)
