@@ -23,9 +23,9 @@ public sealed partial class VotingService : BaseService, IVotingService
         using var scope = new TransactionScope(TransactionScopeAsyncFlowOption.Enabled);
         try
         {
-            var sessionFromDB = await _ralreRoRepository.Sesjes.AnyAsync(session => session.Id == votingDTO.VotingGlobal.sid && session.Szablon == false && session.Kid == currentUser.Kid && session.Zakonczone == false);
+            var sessionExists = await _ralreRoRepository.Sesjes.AnyAsync(session => session.Id == votingDTO.VotingGlobal.sid && session.Szablon == false && session.Kid == currentUser.Kid && session.Zakonczone == false);
 
-            if(!sessionFromDB) throw new NotFoundException("Cannot find session");
+            if(!sessionExists) throw new NotFoundException("Cannot find session");
 
             // This counts the votes already in point pid and is read once, before any insert.
             var sessionPointsCouner = await _ralreRoRepository.Glosowania.CountAsync(item => item.Pid == pid);
@@ -120,9 +120,9 @@ public sealed partial class VotingService : BaseService, IVotingService
 
             // The session must exist, must not be a template, must belong to the user's Kid and
             // must not be finished.
-            var sessionFromDB = await _ralreRoRepository.Sesjes.AnyAsync(session => session.Id == votingDTO.sid && session.Szablon == false && session.Kid == currentUser.Kid && session.Zakonczone == false);
+            var sessionExists = await _ralreRoRepository.Sesjes.AnyAsync(session => session.Id == votingDTO.sid && session.Szablon == false && session.Kid == currentUser.Kid && session.Zakonczone == false);
 
-            if (!sessionFromDB) throw new NotFoundException("Cannot find session");
+            if (!sessionExists) throw new NotFoundException("Cannot find session");
 
             var sessionPointsCouner = await _ralreRoRepository.Glosowania.CountAsync(item => item.Pid == pid);
 

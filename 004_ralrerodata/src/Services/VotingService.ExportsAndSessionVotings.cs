@@ -36,13 +36,13 @@ namespace ralrero.data.Services
 
                     // The point must match both the route sid and the DTO's Sid, so a mismatch
                     // between them is reported as not found.
-                    var point = await _ralreRoRepository.Punkties.AnyAsync(item => item.Id == v.Pid && item.Sid == v.Sid && item.Sid == sid);
+                    var pointExists = await _ralreRoRepository.Punkties.AnyAsync(item => item.Id == v.Pid && item.Sid == v.Sid && item.Sid == sid);
 
-                    if (!point) throw new NotFoundException("Cannot found point with given data");
+                    if (!pointExists) throw new NotFoundException("Cannot found point with given data");
                     // A missing shared result ends here with NotFoundException, before the delete
                     // is attempted.
-                    var eee = await _ralreRoRepository.PunktyUdostepnioneGlosowania.AnyAsync(item => item.Id == v.Id && item.Gid == v.Gid && item.Pid == v.Pid && item.Sid == v.Sid);
-                    if (!eee) throw new NotFoundException("Voting result allready exportet to selected point");
+                    var sharedResultExists = await _ralreRoRepository.PunktyUdostepnioneGlosowania.AnyAsync(item => item.Id == v.Id && item.Gid == v.Gid && item.Pid == v.Pid && item.Sid == v.Sid);
+                    if (!sharedResultExists) throw new NotFoundException("Voting result allready exportet to selected point");
 
                     var prezGlosowanie = await _ralreRoRepository.PunktyUdostepnioneGlosowania
                         .Where(item => item.Id == v.Id && item.Gid == v.Gid && item.Pid == v.Pid && item.Sid == v.Sid)
@@ -72,18 +72,18 @@ namespace ralrero.data.Services
         {
             try
             {
-                var eee = await _ralreRoRepository.Sesjes
+                var sessionExists = await _ralreRoRepository.Sesjes
                     .AnyAsync(session => session.Id == sid && session.Szablon == false && session.Kid == currentUser.Kid && session.Zakonczone == false);
 
-                if (!eee) throw new NotFoundException("Cannot find session from");
+                if (!sessionExists) throw new NotFoundException("Cannot find session from");
 
                 var pointInSession = await _ralreRoRepository.Punkties.AnyAsync(point => point.Id == pid && point.Sid == sid);
                 if (!pointInSession) throw new NotFoundException("Cannot found voting with given data");
 
                 // Names are returned only when the voting belongs to the point and the point
                 // belongs to an open session of the user's Kid.
-                var item = await _ralreRoRepository.Glosowania.AnyAsync(item => item.Id == gid && item.Pid == pid);
-                if (!item) throw new NotFoundException("Cannot found voting with given data");
+                var votingInPoint = await _ralreRoRepository.Glosowania.AnyAsync(item => item.Id == gid && item.Pid == pid);
+                if (!votingInPoint) throw new NotFoundException("Cannot found voting with given data");
                 return await _ralreRoRepository.GlosowaniaGrupies.GetVotingsGroupsNames(gid);
             }
             catch (Exception ex)

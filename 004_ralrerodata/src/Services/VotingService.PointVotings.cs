@@ -23,8 +23,8 @@ namespace ralrero.data.Services
         public async Task CopyVotings(List<AgendaCopiedItemDTO> copiedAgendasData, int sessionId, UserDTO currentUser, CopyElementType copyType)
         {
 
-            var sessionSource = await _ralreRoRepository.Sesjes.AnyAsync(session => session.Id == sessionId && session.Szablon == false && session.Kid == currentUser.Kid && session.Zakonczone == false);
-            if (!sessionSource)
+            var sessionExists = await _ralreRoRepository.Sesjes.AnyAsync(session => session.Id == sessionId && session.Szablon == false && session.Kid == currentUser.Kid && session.Zakonczone == false);
+            if (!sessionExists)
                 throw new NotFoundException("Cannot find session");
 
             _measure.Start();

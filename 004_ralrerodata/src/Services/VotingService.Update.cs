@@ -41,8 +41,8 @@ namespace ralrero.data.Services
             try
             {
                 // check if session isn't exist (just in case)
-                var s = await _ralreRoRepository.Sesjes.AnyAsync(session => session.Id == votingDTO.sid && !session.Szablon && session.Kid == currentUser.Kid && !session.Zakonczone);
-                if (!s)
+                var sessionExists = await _ralreRoRepository.Sesjes.AnyAsync(session => session.Id == votingDTO.sid && !session.Szablon && session.Kid == currentUser.Kid && !session.Zakonczone);
+                if (!sessionExists)
                 {
                     throw new NotFoundException("Cannot find session");
                 }
