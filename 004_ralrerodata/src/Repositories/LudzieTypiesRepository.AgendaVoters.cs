@@ -37,7 +37,7 @@ public sealed partial class LudzieTypiesRepository : BaseRepository<LudzieTypy>,
     /// </summary>
     public async Task<List<LudzieTypyPunktyOpiniujaComputed>> GetAllAgendaVotersWithoutBlockedUser(int cadenceId, int lid, List<int> agendaIds)
     {
-        var db = Set.Join(_ralreroContext.PunktyOpiniujas,
+        var visibleGroupOpinions = Set.Join(_ralreroContext.PunktyOpiniujas,
                 (userType => userType.Id),
                 (opinionGroup => opinionGroup.Lid),
                 ((userType, opinionGroup) =>
@@ -47,7 +47,7 @@ public sealed partial class LudzieTypiesRepository : BaseRepository<LudzieTypy>,
                 item.userType.Widoczny == true);
 
         // Groups are excluded when a GrupyBlokada row with Uid equal to lid names them in Lid.
-        return await db.Where(item => !_ralreroContext.GrupyBlokada.Where(x => x.Uid == lid).Select(x => x.Lid)
+        return await visibleGroupOpinions.Where(item => !_ralreroContext.GrupyBlokada.Where(x => x.Uid == lid).Select(x => x.Lid)
                 .Contains(item.userType.Id))
             .Where(item => agendaIds.Contains(item.opinionGroup.Pid.Value))
             .Select(item => new LudzieTypyPunktyOpiniujaComputed()

@@ -869,7 +869,7 @@ namespace ralrero.data.Services
                             }
                         }
 
-                        var db = new EmailTemp
+                        var queuedEmail = new EmailTemp
                         {
                             Body = msg,
                             Subject = title,
@@ -885,7 +885,7 @@ namespace ralrero.data.Services
                             SenderName = !string.IsNullOrEmpty(userEmailSettings.UserEmailSenderName) ? userEmailSettings.UserEmailSenderName : (string?)null
                         };
 
-                        await _ralreRoRepository.EmailTemp.AddAsync(db);
+                        await _ralreRoRepository.EmailTemp.AddAsync(queuedEmail);
                     }
                 }
 

@@ -417,7 +417,7 @@ namespace ralrero.data.Services
                     if (await _ralreRoRepository.PunktyUdostepnioneGlosowania.AnyAsync(item => item.Gid == v.VotingId && item.Pid == v.PointTo && item.Sid == v.SidTo))
                         throw new NotFoundException("Voting result allready exportet to selected point");
 
-                    var op = new PunktyUdostepnioneGlosowania()
+                    var sharedResult = new PunktyUdostepnioneGlosowania()
                     {
                         Gid = v.VotingId,
                         Pid = v.PointTo,
@@ -425,7 +425,7 @@ namespace ralrero.data.Services
                         Nazwa = v.Name.CheckSessionPointsCharacters()
                     };
 
-                    await _ralreRoRepository.PunktyUdostepnioneGlosowania.AddAsync(op);
+                    await _ralreRoRepository.PunktyUdostepnioneGlosowania.AddAsync(sharedResult);
                     await _sessionCommon.UpdateSessionEditTimeByPoint(v.PointFrom);
                     scope.Complete();
                 }
