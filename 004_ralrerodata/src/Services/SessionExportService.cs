@@ -106,7 +106,7 @@ public class SessionExportService : BaseService, ISessionExportService
             }
 
             var contentType = "application/msword";
-            return ($"Porzadek obrad.doc", Test2(htmlResults, currentUser), contentType);
+            return ($"Porzadek obrad.doc", ConvertHtmlToDocx(htmlResults, currentUser), contentType);
         }
         catch (Exception ex)
         {
@@ -178,7 +178,7 @@ public class SessionExportService : BaseService, ISessionExportService
 
             htmlResults = HtmlWrapper.AddParagraph(htmlResults, $"Głosowanie z dnia: {data.date}", false, false, false, 8, fontFamily);
 
-            return (name, Test2(htmlResults, u), contentType);
+            return (name, ConvertHtmlToDocx(htmlResults, u), contentType);
         }
         catch (Exception ex)
         {
@@ -310,7 +310,7 @@ public class SessionExportService : BaseService, ISessionExportService
             htmlProtocol = HtmlWrapper.AddParagraph(htmlProtocol, $"{sessionMetaData.CityCouncil.name}", false, true, false, 12, fontFamily);
             htmlProtocol = HtmlWrapper.AddParagraph(htmlProtocol, $"Przygotował: {currentUser.Name}", false, false, false, 12, fontFamily);
 
-            return (name, Test2(htmlProtocol, currentUser), contentType);
+            return (name, ConvertHtmlToDocx(htmlProtocol, currentUser), contentType);
         }
         catch (Exception ex)
         {
@@ -693,7 +693,7 @@ public class SessionExportService : BaseService, ISessionExportService
     /// DEPRECIATED MODEL - DO NOT USE!
     /// </summary>
     [Obsolete("depreciated")]
-    private byte[] Test(string html)
+    private byte[] ConvertHtmlToDocxWithTextFooter(string html)
     {
 
         using (MemoryStream generatedDocument = new MemoryStream())
@@ -754,7 +754,7 @@ public class SessionExportService : BaseService, ISessionExportService
         }
     }
 
-    private byte[] TestBrakeToNewPage(List<string> html_list, UserDTO u)
+    private byte[] ConvertHtmlPagesToDocx(List<string> html_list, UserDTO u)
     {
         try
         {
@@ -848,7 +848,7 @@ public class SessionExportService : BaseService, ISessionExportService
         }
     }
 
-    private byte[] Test2(string html, UserDTO u)
+    private byte[] ConvertHtmlToDocx(string html, UserDTO u)
     {
         try
         {
@@ -1001,7 +1001,7 @@ public class SessionExportService : BaseService, ISessionExportService
             htmlProtocol = HtmlWrapper.GetNumberListEnd(htmlProtocol);
             htmlProtocol = HtmlWrapper.AddParagraph(htmlProtocol, $"Przygotował: {currentUser.Name}", false, false, false, 12, fontFamily);
 
-            return (name, Test2(htmlProtocol, currentUser), contentType);
+            return (name, ConvertHtmlToDocx(htmlProtocol, currentUser), contentType);
         }
         catch (Exception ex)
         {
@@ -1097,7 +1097,7 @@ public class SessionExportService : BaseService, ISessionExportService
             if (kidDetails is not null)
                 htmlConverted = HtmlWrapper.AddParagraph(htmlConverted, "KOD/TOKEN: " + kidDetails.Kod, false, false, false, 11, font);
 
-            var file = Test2(htmlConverted, userDTO);
+            var file = ConvertHtmlToDocx(htmlConverted, userDTO);
 
             return (fileName, file, contentType);
         }
@@ -1186,7 +1186,7 @@ public class SessionExportService : BaseService, ISessionExportService
                 }
             }
 
-            var file = Test2(htmlConverted, userDTO);
+            var file = ConvertHtmlToDocx(htmlConverted, userDTO);
 
             return (fileName, file, contentType);
         }
@@ -1241,7 +1241,7 @@ public class SessionExportService : BaseService, ISessionExportService
                 counter++;
             }
 
-            var file = Test2(htmlConverted, currentUser);
+            var file = ConvertHtmlToDocx(htmlConverted, currentUser);
 
             return (fileName, file, contentType);
         }
@@ -1312,7 +1312,7 @@ public class SessionExportService : BaseService, ISessionExportService
                     htmlList.Add(htmlProtocol);
                 }
 
-                var file = TestBrakeToNewPage(htmlList, currentUser);
+                var file = ConvertHtmlPagesToDocx(htmlList, currentUser);
 
                 return (fileName, file, contentType);
             }
@@ -1332,7 +1332,7 @@ public class SessionExportService : BaseService, ISessionExportService
                 htmlProtocol = $"{htmlProtocol}{Environment.NewLine}";
                 htmlProtocol = $"{htmlProtocol}{invitation.Footer}";
 
-                var file = Test2(htmlProtocol, currentUser);
+                var file = ConvertHtmlToDocx(htmlProtocol, currentUser);
 
                 return (fileName, file, contentType);
             }
@@ -1388,7 +1388,7 @@ public class SessionExportService : BaseService, ISessionExportService
                 }
             }
 
-            var file = Test2(htmlConverted, currentUser);
+            var file = ConvertHtmlToDocx(htmlConverted, currentUser);
 
             return (fileName, file, contentType);
         }
@@ -1507,7 +1507,7 @@ public class SessionExportService : BaseService, ISessionExportService
             }
 
 
-            var file = Test2(htmlResults, currentUser);
+            var file = ConvertHtmlToDocx(htmlResults, currentUser);
 
             return (fileName, file, contentType);
         }
