@@ -6,6 +6,7 @@ using ralrero.common.Services.Interfaces;
 using ralrero.data.DTOs.GlobalDTO;
 using ralrero.data.DTOs.InteractiveDTO;
 using ralrero.data.DTOs.SessionDTO;
+using ralrero.data.DTOs.SettingsDTO.LogoSetting;
 using ralrero.data.DTOs.VotingDTO;
 using ralrero.data.Helpers;
 using ralrero.data.Models;
@@ -807,8 +808,8 @@ public class SessionExportService : BaseService, ISessionExportService
                     }
 
                     //footer
-                    var footerFileCode = _ralreRoRepository.KlienciLogo.Where(x => x.Type == 1 && x.Kid == u.Kid).Select(x => x.Path).FirstOrDefault();
-                    var headerFileCode = _ralreRoRepository.KlienciLogo.Where(x => x.Type == 0 && x.Kid == u.Kid).Select(x => x.Path).FirstOrDefault();
+                    var footerFileCode = _ralreRoRepository.KlienciLogo.Where(x => x.Type == (int)FileType.Footer && x.Kid == u.Kid).Select(x => x.Path).FirstOrDefault();
+                    var headerFileCode = _ralreRoRepository.KlienciLogo.Where(x => x.Type == (int)FileType.Logo && x.Kid == u.Kid).Select(x => x.Path).FirstOrDefault();
                     var generatDocxFooterHelper = new GeneratDocxFooterHelper();
 
                     if (!string.IsNullOrEmpty(headerFileCode))
@@ -876,8 +877,8 @@ public class SessionExportService : BaseService, ISessionExportService
                     }
 
                     //footer
-                    var footerFileCode = _ralreRoRepository.KlienciLogo.Where(x => x.Type == 1 && x.Kid == u.Kid).Select(x => x.Path).FirstOrDefault();
-                    var headerFileCode = _ralreRoRepository.KlienciLogo.Where(x => x.Type == 0 && x.Kid == u.Kid).Select(x => x.Path).FirstOrDefault();
+                    var footerFileCode = _ralreRoRepository.KlienciLogo.Where(x => x.Type == (int)FileType.Footer && x.Kid == u.Kid).Select(x => x.Path).FirstOrDefault();
+                    var headerFileCode = _ralreRoRepository.KlienciLogo.Where(x => x.Type == (int)FileType.Logo && x.Kid == u.Kid).Select(x => x.Path).FirstOrDefault();
                     var generatDocxFooterHelper = new GeneratDocxFooterHelper();
 
                     if (!string.IsNullOrEmpty(headerFileCode))
