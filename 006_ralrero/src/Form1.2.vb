@@ -11,7 +11,7 @@ Partial Public Class Form1
         browser.Document.InvokeScript("showtoolbox")
     End Sub
 
-    Private Sub ĄdkuDoToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EksportPorzadkuToolStripMenuItem.Click
+    Private Sub EksportPorzadkuToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EksportPorzadkuToolStripMenuItem.Click
         generuj_porzadek_doc_id(aktywna_sesja)
     End Sub
 
