@@ -38,7 +38,7 @@ Public Class dodaj_nowe_posiedzenie
         Me.Close()
     End Sub
 
-    Private Sub dodaj_nowa_sesje_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub dodaj_nowe_posiedzenie_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim odp As String, d() As String
         odp = getURL("/pobierz_nazwe_komisji.asp", "gid=" & aktywna_komisja)
         If InStr(odp, "ok") = 0 Then

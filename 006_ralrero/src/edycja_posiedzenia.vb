@@ -30,7 +30,7 @@ Public Class edycja_posiedzenia
         Me.Close()
     End Sub
 
-    Private Sub dodaj_nowa_sesje_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub edycja_posiedzenia_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         'pobieramy dane posiedzenia
 
         Dim odpowiedz As String

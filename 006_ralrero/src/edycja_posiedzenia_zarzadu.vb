@@ -34,7 +34,7 @@ Public Class edycja_posiedzenia_zarzadu
         Me.Close()
     End Sub
 
-    Private Sub dodaj_nowa_sesje_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub edycja_posiedzenia_zarzadu_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Dim akt As Integer = aktywna_komisja
 

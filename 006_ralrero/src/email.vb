@@ -4,7 +4,7 @@ Public Class email
     Private adresaci_id As String
     Private zmiana As Boolean = False
 
-    Private Sub edytor_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub email_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Dim lista_adresatow As String 'lista id kontaktów
         Dim dane As String

@@ -56,7 +56,7 @@ Public Class interpelacja
         WebBrowser1.Url = New Uri(apiurl & "/v5/interpelacja.asp?ikod=" + kod + "&iid=" + CStr(iid) & "&v=" & wersja_aplikacji & "&ukod=" & ukod & "&kid=" & kadencja & "&uid=" & uid & "&lnrnd=" & losowy)
         WebBrowser1.Select()
     End Sub
-    Private Sub komunikaty_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub interpelacja_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         WebBrowser1.ObjectForScripting = Me
         otworz_adres()
     End Sub

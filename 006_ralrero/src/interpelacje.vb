@@ -92,7 +92,7 @@ Public Class interpelacje
         Form1.sms_timer_tick()
     End Sub
 
-    Private Sub komunikaty_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub interpelacje_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' This is set before otworz_adres navigates, so scripts on the first loaded page can
         ' already reach this form.
         WebBrowser1.ObjectForScripting = Me

@@ -267,7 +267,7 @@ Partial Public Class protokoly
 
 
     End Sub
-    Private Sub uploaderek_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub protokoly_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         ' Page script reaches this form's public members, such as zmien_nazwe and otworz_url,
         ' through window.external. This works only because the class is ComVisible. It is set
         ' before the first navigation.
