@@ -108,7 +108,7 @@ Public Class adresaci
 
     End Sub
 
-    Private Sub TextBox1_TextChanged(sender As Object, e As EventArgs) Handles szukaj.TextChanged
+    Private Sub szukaj_TextChanged(sender As Object, e As EventArgs) Handles szukaj.TextChanged
         filtruj()
 
     End Sub
@@ -175,7 +175,7 @@ Public Class adresaci
     End Sub
 
  
-    Private Sub nemail_TextChanged(sender As Object, e As EventArgs) Handles nemail.GotFocus
+    Private Sub nemail_GotFocus(sender As Object, e As EventArgs) Handles nemail.GotFocus
         DataGridView1.ClearSelection()
     End Sub
 End Class

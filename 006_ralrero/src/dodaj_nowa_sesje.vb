@@ -58,7 +58,7 @@ Public Class dodaj_nowa_sesje
         sygnatura.Text = wsk(4)
     End Sub
 
-    Private Sub TextBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles numer_sesji.TextChanged
+    Private Sub numer_sesji_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles numer_sesji.TextChanged
 
     End Sub
 End Class

@@ -130,7 +130,7 @@ Public Class edycja
         End If
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bt_usun.Click
+    Private Sub bt_usun_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bt_usun.Click
         If (MessageBox.Show("Czy na pewno chcesz usunąć to zapytanie?", "Usuwanie zapytania", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes) Then
             If getURL("/v5/interpelacja_usun.asp", "id=" & iid & "&kod=" & kod) = "ok" Then
                 My.Forms.interpelacje.WebBrowser1.Refresh()

@@ -206,7 +206,7 @@ Public Class komunikat_dodaj
     ''' Invalidated fires on every repaint of the list, so the notification checkboxes follow
     ''' recipients added by the picker dialog.
     ''' </summary>
-    Private Sub ListView1_Invalidated(ByVal sender As Object, ByVal e As System.EventArgs) Handles email_lv.Invalidated
+    Private Sub email_lv_Invalidated(ByVal sender As Object, ByVal e As System.EventArgs) Handles email_lv.Invalidated
         sprawdz_adresatow()
     End Sub
 End Class

@@ -67,7 +67,7 @@ Public Class ludzie_grupy
     ''' <summary>
     ''' Wired to ItemChecked, so Zapisz is enabled only while at least one group is ticked.
     ''' </summary>
-    Private Sub lb_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lb.ItemChecked
+    Private Sub lb_ItemChecked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lb.ItemChecked
         sprawdz_wybrane()
     End Sub
 

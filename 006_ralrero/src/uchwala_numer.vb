@@ -89,7 +89,7 @@ Public Class uchwala_numer
 
     End Sub
 
-    Private Sub Label2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nazwa_punktu.Click
+    Private Sub nazwa_punktu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nazwa_punktu.Click
 
     End Sub
 End Class
