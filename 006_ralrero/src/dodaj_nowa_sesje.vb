@@ -7,13 +7,13 @@ Public Class dodaj_nowa_sesje
 
         If IsNumeric(numer_sesji.Text) Then
             Dim url = "/zapisz_nowa_sesje2.asp"
-            Dim k = "kid=" + CStr(kadencja) + "&numer=" + CStr(numer_sesji.Text) + "&sid=" + CStr(aktywna_sesja)
+            Dim k = "kid=" + CStr(kadencja) + "&numer=" + numer_sesji.Text + "&sid=" + CStr(aktywna_sesja)
 
-            Dim t = "&termin=" + CStr(termin.Text) + "&syg=" + System.web.HttpUtility.UrlEncode(sygnatura.Text) + "&godzina=" + CStr(godzina.Text)
+            Dim t = "&termin=" + termin.Text + "&syg=" + System.web.HttpUtility.UrlEncode(sygnatura.Text) + "&godzina=" + godzina.Text
 
             ' A reply above zero means the server saved the session; zero or below means this
             ' number is already taken in the term. A non-numeric reply makes CDbl throw.
-            If CDbl(CStr(getURL(url, k + t))) > 0 Then
+            If CDbl(getURL(url, k + t)) > 0 Then
                 odswiez()
                 Me.Close()
                 MsgBox("Dane zostały pomyślnie zapisane.")
@@ -37,14 +37,14 @@ Public Class dodaj_nowa_sesje
         Dim ktorysq = getURL("/edycja_sesji.asp", "kid=" + CStr(kadencja) + "&sid=" + CStr(as_temp))
 
         ' Without "ok" anywhere in the reply the dialog closes before any field is filled.
-        If InStr(CStr(ktorysq), "ok") = 0 Then
+        If InStr(ktorysq, "ok") = 0 Then
             MsgBox("Nie dodano kadencji, lub nie jesteś zalogowany")
             Me.Close()
             Return
         End If
         ' Reply lines: 1 is the edit flag (non-zero means edit), 2 the number, 3 the date, 4 the
         ' signature; fewer than five lines throws.
-        Dim wsk() As String = Split(CStr(ktorysq), vbNewLine)
+        Dim wsk() As String = Split(ktorysq, vbNewLine)
         'sprawdzenie czy edycja czy dodawanie
         If CInt(wsk(1)) Then
             Me.Text = "Edycja sesji"

@@ -197,11 +197,11 @@ Public Class edytor
     ''' flag.
     ''' </summary>
     Private Function pobierz_punkt(ByVal pid As Integer)
-        Return CStr(getURL("/pobierz_punkt.asp", "pid=" & pid))
+        Return getURL("/pobierz_punkt.asp", "pid=" & pid)
     End Function
 
     Private Function pobierz_zalacznik(ByVal zid As Integer)
-        Return CStr(getURL("/otworz_zalacznik.asp", "zid=" & zid))
+        Return getURL("/otworz_zalacznik.asp", "zid=" & zid)
     End Function
 
     Public Sub nowy_punkt(ByVal pid As Integer)

@@ -15,7 +15,7 @@ Public Class harmonogram
             losowa = CInt(CStr(losowa))
 
             ' The random lnrnd value makes the URL differ on each load.
-            WebBrowser1.Url = New Uri(CStr(apiurl & "/v2/harmonogram.asp?tid=" & tid & " &v=" & wersja_aplikacji & "&ukod=" & ukod & "&kid=" & kadencja & "&uid=" & uid & "&lnrnd=" & losowa))
+            WebBrowser1.Url = New Uri(apiurl & "/v2/harmonogram.asp?tid=" & tid & " &v=" & wersja_aplikacji & "&ukod=" & ukod & "&kid=" & kadencja & "&uid=" & uid & "&lnrnd=" & losowa)
             WebBrowser1.ObjectForScripting = Me
         Else
             Me.Close()

@@ -53,7 +53,7 @@ Public Class zadanie
 
             ' Only the exact reply "ok" counts as success. Any other reply leaves the form open
             ' for another try.
-            If CStr(getURL("/v2/dodaj_zadanie.asp", "id=" & numer_zadania & "&tid=" & numer_grupy & "&status=" & statusik & "&deadline=" & FormatDateTime(deadline.Text, DateFormat.ShortDate) & "&tytul=" & Web.HttpUtility.UrlEncode(tytul.Text) & "&lidy=" & ff & "&tresc=" & Web.HttpUtility.UrlEncode(tresc.Text))) = "ok" Then
+            If getURL("/v2/dodaj_zadanie.asp", "id=" & numer_zadania & "&tid=" & numer_grupy & "&status=" & statusik & "&deadline=" & FormatDateTime(deadline.Text, DateFormat.ShortDate) & "&tytul=" & Web.HttpUtility.UrlEncode(tytul.Text) & "&lidy=" & ff & "&tresc=" & Web.HttpUtility.UrlEncode(tresc.Text)) = "ok" Then
                 harmonogram.WebBrowser1.Refresh()
                 Me.Close()
             Else
@@ -156,7 +156,7 @@ Public Class zadanie
     End Sub
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         If MessageBox.Show("Czy na pewno chcesz usunąć to zadanie?", "Usuwanie zadania", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
-            If CStr(getURL("/v2/usun_zadanie.asp", "id=" & numer_zadania)) = "ok" Then
+            If getURL("/v2/usun_zadanie.asp", "id=" & numer_zadania) = "ok" Then
                 harmonogram.WebBrowser1.Refresh()
                 Me.Close()
             Else
