@@ -81,8 +81,7 @@ Public Class form_dodaj_ankiete
         End If
     End Sub
     Private Function pobierz_punkt(ByVal pid As Integer)
-        Dim tgt As String = getURL("/pobierz_punkt2.asp", "pid=" & pid)
-        Return tgt
+        Return getURL("/pobierz_punkt2.asp", "pid=" & pid)
     End Function
     Sub otworz_punkt(ByVal pid As Integer)
         Dim wynik As Object = pobierz_punkt(pid)
