@@ -209,14 +209,14 @@ Partial Public Class Form1
 
     Public Sub BackgroundWorker_url_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker_url.DoWork
 
-        Dim doworkSMS As String = ""
+        Dim odpowiedz As String = ""
 
         ' An empty URL skips the request and reports an empty result.
         If bw_url <> "" Then
-            doworkSMS = getURL(bw_url, bw_url_param)
+            odpowiedz = getURL(bw_url, bw_url_param)
         End If
 
-        e.Result = doworkSMS
+        e.Result = odpowiedz
 
     End Sub
 

@@ -53,9 +53,9 @@ Public Class importer_glosowan
                 If Not cc = "" And Not punkt = 0 Then
                     ' The reply is the new vote's numeric id; any non-numeric reply counts as a
                     ' failed save.
-                    Dim sss As Object = getURL("/v6/zapisz_glosowanie_import.asp", "pkt=" & punkt & "&gid=0&sprawa=" & System.Web.HttpUtility.UrlEncode(cc) & "&wniosek=" & zwniosek & "&j=" & zjawne & "&i=" & zimienne & "&grupy=" & grupki)
-                    If sss <> "error" And IsNumeric(sss) Then
-                        Dim nowyid As Integer = sss
+                    Dim odp As Object = getURL("/v6/zapisz_glosowanie_import.asp", "pkt=" & punkt & "&gid=0&sprawa=" & System.Web.HttpUtility.UrlEncode(cc) & "&wniosek=" & zwniosek & "&j=" & zjawne & "&i=" & zimienne & "&grupy=" & grupki)
+                    If odp <> "error" And IsNumeric(odp) Then
+                        Dim nowyid As Integer = odp
                         If zwniosek = 0 Then
                             If Not otwieracz = 1 Then
                                 If otwieracz = 2 Then

@@ -184,9 +184,9 @@ Public Class Logowanie
                 ' result means the server's version sorts after the local one. Example: "1.2.5"
                 ' against "1.2.4" gives "125" and "124", StrComp returns 1 and the notice is
                 ' shown.
-                Dim kadencjas = Replace(wersja_tmp, ".", "")
+                Dim wersja_serwera = Replace(wersja_tmp, ".", "")
                 Dim obecnaws = Replace(wersja_aplikacji, ".", "")
-                Dim isversionold = StrComp(kadencjas, obecnaws)
+                Dim isversionold = StrComp(wersja_serwera, obecnaws)
                 If (isversionold > 0) Then
                     Form1.wersja.Text = String.Format("ralreRo {0} (dostępna aktualizacja)", wersja_aplikacji)
                     Form1.wersja.LinkColor = Color.Red

@@ -27,14 +27,14 @@ Public Class rejestr_uchwal
         Else
 
             Randomize()
-            Dim uluf As Integer
+            Dim lnrnd As Integer
             ' A random 0 to 999999 is sent as lnrnd, so repeated loads request different URLs.
-            uluf = Int(1000000 * Rnd())
-            uluf = CStr(uluf)
+            lnrnd = Int(1000000 * Rnd())
+            lnrnd = CStr(lnrnd)
 
 
             Dim nwww As Object
-            nwww = apiurl & "/v3/rejestr.asp?id=" & CStr(numer_rejestru) & "&typ=" & CStr(typ_rejestru) & "&v=" & wersja_aplikacji & "&ukod=" & ukod & "&kid=" & kadencja & "&uid=" & uid & "&lnrnd=" & uluf
+            nwww = apiurl & "/v3/rejestr.asp?id=" & CStr(numer_rejestru) & "&typ=" & CStr(typ_rejestru) & "&v=" & wersja_aplikacji & "&ukod=" & ukod & "&kid=" & kadencja & "&uid=" & uid & "&lnrnd=" & lnrnd
 
 
             webrejestr.Url = New System.Uri(nwww)
@@ -72,14 +72,14 @@ Public Class rejestr_uchwal
 
     Public Sub otworz_url()
         'odświeża URL rejestru z losowym kodem
-        Dim uluf As Integer
+        Dim lnrnd As Integer
         Randomize()
-        uluf = Int(1000000 * Rnd())
-        uluf = CStr(uluf)
+        lnrnd = Int(1000000 * Rnd())
+        lnrnd = CStr(lnrnd)
 
 
         Dim nwww As Object
-        nwww = apiurl & "/rejestr_uchwal.asp?v=" & wersja_aplikacji & "&ukod=" & ukod & "&kid=" & kadencja & "&uid=" & uid & "&lnrnd=" & uluf
+        nwww = apiurl & "/rejestr_uchwal.asp?v=" & wersja_aplikacji & "&ukod=" & ukod & "&kid=" & kadencja & "&uid=" & uid & "&lnrnd=" & lnrnd
 
         webrejestr.Url = New System.Uri(nwww)
         webrejestr.Select()

@@ -10,13 +10,13 @@ Public Class uchwala_numer
 
         If IsNumeric(numer_uchwaly.Text) Then
 
-            Dim ppp As String = getURL("/v2/zatwierdz_uchwale.asp", "lid=" & lid & "&zid=" & zid & "&numer=" & numer_uchwaly.Text)
+            Dim odp As String = getURL("/v2/zatwierdz_uchwale.asp", "lid=" & lid & "&zid=" & zid & "&numer=" & numer_uchwaly.Text)
 
             ' The reply must hold "#" because the assigned number is read from the field after the
             ' first "#".
-            If InStr(ppp, "ok") <> 0 And InStr(ppp, "#") <> 0 Then
+            If InStr(odp, "ok") <> 0 And InStr(odp, "#") <> 0 Then
 
-                Dim arr() As String = Split(ppp, "#")
+                Dim arr() As String = Split(odp, "#")
 
                 ' Only 1 (Form1) or 2 (sesjalive) notifies an opener; any other value notifies
                 ' none.
