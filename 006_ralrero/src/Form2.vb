@@ -72,11 +72,11 @@ Public Class Form2
         End If
     End Sub
 
-    Private Sub Form1_deactivate(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Deactivate
+    Private Sub Form2_Deactivate(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Deactivate
         okno_aktywne = False
     End Sub
 
-    Private Sub Form1_activate(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Activated
+    Private Sub Form2_Activated(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Activated
         okno_aktywne = True
         zatrzymaj_mruganie()
         If zminimalizowane = True Then
