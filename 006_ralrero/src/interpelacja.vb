@@ -63,7 +63,7 @@ Public Class interpelacja
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         Me.Close()
     End Sub
-    Private Sub OK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
+    Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
         Me.Close()
     End Sub
     Public Sub eksport_pdf(ByVal odpowiedz As Integer, ByVal id As Integer, ByVal kod As String)

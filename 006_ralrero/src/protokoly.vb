@@ -60,11 +60,11 @@ Partial Public Class protokoly
         Me.Close()
     End Sub
 
-    Private Sub OK_Click(sender As Object, e As EventArgs) Handles Cancel_Button.Click
+    Private Sub Cancel_Button_Click(sender As Object, e As EventArgs) Handles Cancel_Button.Click
         Me.Close()
     End Sub
 
-    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles OK_Button.Click
+    Private Sub OK_Button_Click(sender As System.Object, e As System.EventArgs) Handles OK_Button.Click
         ' During an upload this same button requests cancellation instead of picking a file.
         If wysylanie = False Then
             If OpenFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
