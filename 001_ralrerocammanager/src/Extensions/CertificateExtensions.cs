@@ -23,9 +23,7 @@ namespace ralrero.cammanager.Extensions
 
                 var certificate = request.CreateSelfSigned(DateTimeOffset.Now.AddDays(-1), DateTimeOffset.Now.AddYears(expirationYears));
                 certificate.FriendlyName = certName;
-                var generatedCertificate = new X509Certificate2(certificate.Export(X509ContentType.Pfx, certPassword), certPassword, X509KeyStorageFlags.MachineKeySet);
-
-                return generatedCertificate;
+                return new X509Certificate2(certificate.Export(X509ContentType.Pfx, certPassword), certPassword, X509KeyStorageFlags.MachineKeySet);
             }
         }
 
