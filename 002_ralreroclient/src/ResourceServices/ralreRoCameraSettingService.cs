@@ -138,10 +138,7 @@ internal class ralreRoCameraSettingService : IeSesjaCameraSettingService
         {
             // A null deserialization result is turned into an exception, so callers always receive
             // a non-null sequence.
-            var cameraList = await _client.GetResource<IEnumerable<CameraItemDTO>>($"integration/{GetAllAction}") ?? throw new Exception("Nie udało się wykonać akcji GetAll");
-
-
-            return cameraList;
+            return await _client.GetResource<IEnumerable<CameraItemDTO>>($"integration/{GetAllAction}") ?? throw new Exception("Nie udało się wykonać akcji GetAll");
         }
         catch (ralreRoMissingCredentialException ex)
         {

@@ -29,9 +29,7 @@ internal class ralreRoCameraTypeService : IeSesjaCameraTypeService
         {
             // A JSON null body leads to an exception; the error texts here name GetCamera even
             // though this method fetches types.
-            var cameraTypesList = await _client.GetResource<IEnumerable<CameraTypesDTO>>($"integration/{GetAction}") ?? throw new Exception("Nie udało się wykonać akcji GetCamera");
-
-            return cameraTypesList;
+            return await _client.GetResource<IEnumerable<CameraTypesDTO>>($"integration/{GetAction}") ?? throw new Exception("Nie udało się wykonać akcji GetCamera");
         }
         catch (ralreRoMissingCredentialException ex)
         {

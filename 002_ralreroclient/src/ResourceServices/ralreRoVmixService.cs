@@ -81,8 +81,7 @@ namespace ralrero.client.ResourceServices
             try
             {
                 const string endpoint = $"{Controller}/{GetAction}";
-                var result = await _client.GetResource<vMixDTO>(endpoint);
-                return result;
+                return await _client.GetResource<vMixDTO>(endpoint);
             }
             catch (ralreRoMissingCredentialException e)
             {
