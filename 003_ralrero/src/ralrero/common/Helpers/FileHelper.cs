@@ -216,7 +216,7 @@ namespace ralrero.common.Helpers
 
                 // Spaces become dashes before the table runs. The table also removes dots,
                 // including the one before an extension, so "Plan A.pdf" becomes "plan-apdf".
-                text = utf8Name.Replace(" ", "-").ToLower().ToString();
+                text = utf8Name.Replace(" ", "-").ToLower();
 
                 // Entries are applied one after another, so a later entry can match the output of
                 // an earlier one. "---" and "--" come last and collapse dash runs: "a----b"
@@ -248,7 +248,7 @@ namespace ralrero.common.Helpers
 
                 // Same as prepareFileName, except spaces become underscores, which the table
                 // leaves alone: "Plan A.pdf" becomes "plan_apdf".
-                text = utf8Name.Replace(" ", "_").ToLower().ToString();
+                text = utf8Name.Replace(" ", "_").ToLower();
 
                 foreach (var item in NormalizeLetters())
                 {
