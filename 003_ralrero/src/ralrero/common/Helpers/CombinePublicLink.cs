@@ -81,11 +81,11 @@ public class CombinePublicLink : ICombinePublicLink
     {
         try
         {
-            var longest = Math.Min(s1.Length, s2.Length);
+            var shorterLength = Math.Min(s1.Length, s2.Length);
 
             var zip = s1.Zip(s2, (a, b) => new[] { a, b }).SelectMany(c => c);
 
-            return string.Concat(zip) + s1.Substring(longest) + s2.Substring(longest);
+            return string.Concat(zip) + s1.Substring(shorterLength) + s2.Substring(shorterLength);
 
         }
         catch (Exception)
