@@ -287,9 +287,9 @@ namespace ralrero.common.Helpers
             try
             {
                 Random rnd = new();
-                int end = rnd.Next(0, 100);
+                int versionNumber = rnd.Next(0, 100);
 
-                result += end.ToString();
+                result += versionNumber.ToString();
 
                 return result;
             }
