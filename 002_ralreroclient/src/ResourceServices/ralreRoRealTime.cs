@@ -151,10 +151,10 @@ namespace ralrero.client.ResourceServices
             
             _hubConnection!.On<IEnumerable<DiscussionItemDTO>>("VoiceRequestListChanged", collection =>
             {
-                var str = collection.Select<DiscussionItemDTO, string>(item => $"{item.UserId} {item.Name} {item.Surname} -> {item.IsActive} {item.TurnOff} {item.Camera} {item.Microphone} {item.Type?.Name}");
+                var entries = collection.Select<DiscussionItemDTO, string>(item => $"{item.UserId} {item.Name} {item.Surname} -> {item.IsActive} {item.TurnOff} {item.Camera} {item.Microphone} {item.Type?.Name}");
                 // Entries are joined with "\n\r" so that each list item appears on its own line in
                 // trace logs.
-                _logger.LogTrace("VoiceRequestListChanged -> " + string.Join("\n\r", str));
+                _logger.LogTrace("VoiceRequestListChanged -> " + string.Join("\n\r", entries));
                 Events.Discussion.HandlerVoiceListChanged(this, new VoiceListChangedArg(collection));
             });
 
