@@ -165,28 +165,28 @@ namespace Record
             
 
 
-            string STR = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData);
+            string folder = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData);
 
 
-            STR = Path.Combine(STR, "ralreRo");
+            folder = Path.Combine(folder, "ralreRo");
 
 
-            if (!Directory.Exists(STR))
+            if (!Directory.Exists(folder))
             {
-				Directory.CreateDirectory(STR);
+				Directory.CreateDirectory(folder);
             }
 
 
-            STR = Path.Combine(STR, "nagrania");
+            folder = Path.Combine(folder, "nagrania");
 
 
-            if (!Directory.Exists(STR))
+            if (!Directory.Exists(folder))
             {
-                Directory.CreateDirectory(STR);
+                Directory.CreateDirectory(folder);
             }
 
 
-            FileName.Text = STR + "\\ralrero_" + ident + "_" + unix2 + ".mp3";
+            FileName.Text = folder + "\\ralrero_" + ident + "_" + unix2 + ".mp3";
 
             String args2 = string.Format("-device=\"{0}\" -line=\"{1}\" -v={2} -br={3} -sr=32000",
                                       Devices.SelectedItem.ToString(),
