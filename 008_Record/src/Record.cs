@@ -22,8 +22,8 @@ namespace Record
         private int uid;
         private string ukod;
         private int unixTimestamp = (int)(DateTime.UtcNow.Subtract(new DateTime(1970, 1, 1)).TotalSeconds);
-        private string unixTimestamp2;
-        private string unix2;
+        private string serverTime;
+        private string fileNameTime;
         private int sprawdzaj;
 
         public Record()
@@ -139,22 +139,22 @@ namespace Record
                 using (var content = response.GetResponseStream())
                 using (var reader = new StreamReader(content))
                 {
-                    unixTimestamp2 = reader.ReadToEnd();
+                    serverTime = reader.ReadToEnd();
                 }
             }
             catch (Exception)
             {
                 // The fallback uses the same layout as the server text, so the replacements below
                 // give the same compact shape.
-                unixTimestamp2 = DateTime.UtcNow.ToString("yyyy-MM-dd HH:mm:ss");
+                serverTime = DateTime.UtcNow.ToString("yyyy-MM-dd HH:mm:ss");
             }
             
-            // "yyyy-MM-dd HH:mm:ss" becomes "yyyyMMddTHHmmss" for the file name. unixTimestamp2
+            // "yyyy-MM-dd HH:mm:ss" becomes "yyyyMMddTHHmmss" for the file name. serverTime
             // keeps the original text for the upload.
-            unix2=unixTimestamp2;
-            unix2=unix2.Replace("-","");
-            unix2=unix2.Replace(" ","T");
-            unix2=unix2.Replace(":",""); 
+            fileNameTime=serverTime;
+            fileNameTime=fileNameTime.Replace("-","");
+            fileNameTime=fileNameTime.Replace(" ","T");
+            fileNameTime=fileNameTime.Replace(":",""); 
 
             // uid must be numeric, or Int32.Parse throws here.
             string[] args = Environment.GetCommandLineArgs();
@@ -186,7 +186,7 @@ namespace Record
             }
 
 
-            FileName.Text = folder + "\\ralrero_" + ident + "_" + unix2 + ".mp3";
+            FileName.Text = folder + "\\ralrero_" + ident + "_" + fileNameTime + ".mp3";
 
             String args2 = string.Format("-device=\"{0}\" -line=\"{1}\" -v={2} -br={3} -sr=32000",
                                       Devices.SelectedItem.ToString(),
@@ -348,7 +348,7 @@ namespace Record
 
 
             // time sends the unaltered timestamp text, not the compact form used in the file name.
-            var url = ServerScript + ident + "&ekod=" + sesja_kod + "&uid=" + uid + "&ukod=" + ukod + "&time=" + unixTimestamp2;
+            var url = ServerScript + ident + "&ekod=" + sesja_kod + "&uid=" + uid + "&ukod=" + ukod + "&time=" + serverTime;
 
 
             byte[] Ret = Client.UploadFile(url, filename);
