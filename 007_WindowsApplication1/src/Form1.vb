@@ -18,11 +18,11 @@ Public Class Form1
             Button1.Enabled = False
             Thread.Sleep(300)
 
-            Dim curDir As String = Application.StartupPath + "\ralrero.zip"
+            Dim ralrero_zip As String = Application.StartupPath + "\ralrero.zip"
             Dim ralrero_pl As String = Application.StartupPath + "\ralrero.pl.exe"
 
-            If IO.File.Exists(curDir) Then
-                IO.File.Move(curDir, Application.StartupPath + "\ralrero.pl.zip_" & Now.TimeOfDay.TotalMilliseconds & ".old")
+            If IO.File.Exists(ralrero_zip) Then
+                IO.File.Move(ralrero_zip, Application.StartupPath + "\ralrero.pl.zip_" & Now.TimeOfDay.TotalMilliseconds & ".old")
             End If
 
             If IO.File.Exists(ralrero_pl) Then
@@ -32,7 +32,7 @@ Public Class Form1
 
                 My.Computer.Network.DownloadFile( _
                             "http://api.vendor.example/download/ralrero_setup.zip", _
-            curDir, "", "", _
+            ralrero_zip, "", "", _
             True, 100000, True)
 
                 rozpakuj("ralrero.zip")
