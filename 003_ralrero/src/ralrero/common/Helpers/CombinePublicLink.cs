@@ -30,7 +30,7 @@ public class CombinePublicLink : ICombinePublicLink
 
             using (MD5 md5 = MD5.Create())
             {
-                var pom_check = start + salt;
+                var pom_check = start + salt + part2_even;
                 var _data = Encoding.UTF8.GetBytes(pom_check);
                 hash = BitConverter.ToString(md5.ComputeHash(_data))
                     .ToLower().Replace("-", "");
@@ -61,7 +61,7 @@ public class CombinePublicLink : ICombinePublicLink
 
             using (MD5 md5 = MD5.Create())
             {
-                var data = Encoding.UTF8.GetBytes(start + salt);
+                var data = Encoding.UTF8.GetBytes(start + salt + code);
                 hash = BitConverter.ToString(md5.ComputeHash(data))
                     .ToLower().Replace("-", "");
             }
