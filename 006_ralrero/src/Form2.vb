@@ -84,7 +84,9 @@ Public Class Form2
             ' This needs the document written by resetuj, since r() is defined there. The
             ' zminimalizowane flag is set on minimize and cleared only here, so the scroll runs
             ' once after each restore.
-            history.Document.InvokeScript("r")
+            If Not history.Document Is Nothing Then
+                history.Document.InvokeScript("r")
+            End If
         End If
     End Sub
 
