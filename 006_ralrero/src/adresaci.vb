@@ -98,7 +98,14 @@ Public Class adresaci
             ' Doubling apostrophes keeps the typed text inside the quoted RowFilter literal, so
             ' O'Neil becomes O''Neil. Empty search text gives an empty filter, which shows every
             ' row.
-            Dim wzor As String = Replace(nazwa, "'", "''")
+            Dim wzor As String = ""
+            For Each c As Char In Replace(nazwa, "'", "''")
+                If c = "["c OrElse c = "]"c OrElse c = "*"c OrElse c = "%"c Then
+                    wzor &= "[" & c & "]"
+                Else
+                    wzor &= c
+                End If
+            Next
             fs = "Nazwisko like '%" & wzor & "%' or Imię like '%" & wzor & "%' or Funkcja like '%" & wzor & "%' or Grupa like '%" & wzor & "%'"
 
         End If

@@ -272,6 +272,19 @@ Public Class KontaktyTests
     End Sub
 
     <Fact>
+    Public Sub Adresaci_SearchWithAWildcardCharacter_FindsNothingInsteadOfFailing()
+        Okna.adresaci.pokaz_email = True
+        Okna.adresaci.target = New ListView
+        W_oknie(Of adresaci)(
+            Sub(okno)
+                okno.szukaj.Text = "Ziel*ska"
+                Assert.Equal(0, CType(okno.DataGridView1.DataSource, System.Data.DataView).Count)
+                okno.Close()
+            End Sub)
+        Wykonaj(Sub() Okna.adresaci.ShowDialog())
+    End Sub
+
+    <Fact>
     Public Sub MenuReports_OpenTheUserActivityAndAttendancePages()
         Okna.Form1.AktywnośćUżytkownikówToolStripMenuItem.PerformClick()
         Okna.Form1.raportyobecnosci.PerformClick()
