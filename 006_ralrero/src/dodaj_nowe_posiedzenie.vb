@@ -3,15 +3,15 @@ Public Class dodaj_nowe_posiedzenie
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         If IsDate(termin.Text) And aktywna_komisja <> 0 Then
             Dim odpowiedz As String
-            odpowiedz = getURL("/zapisz_nowe_posiedzenie.asp", "gid=" & aktywna_komisja & "&godzina=" & godzina.Text & "&termin=" & termin.Text & "&syg=" & sygnatura.Text)
-            ' The reply is converted to a number, so it must be numeric; a value above zero means
-            ' the meeting was saved.
-            If aktywna_komisja = zarzad And odpowiedz > 0 Then
+            odpowiedz = getURL("/zapisz_nowe_posiedzenie.asp", "gid=" & aktywna_komisja & "&godzina=" & System.Uri.EscapeDataString(godzina.Text) & "&termin=" & System.Uri.EscapeDataString(termin.Text) & "&syg=" & System.Uri.EscapeDataString(sygnatura.Text))
+            ' The reply is read as a number, so non-numeric text counts as zero; a value above zero
+            ' means the meeting was saved.
+            If aktywna_komisja = zarzad And Val(odpowiedz) > 0 Then
                 wczytaj_zarzad_do_menu(kadencja)
                 Me.Close()
                 MsgBox("Nowe posiedzenie zostało pomyślnie dodane.")
             
-            ElseIf odpowiedz > 0 Then
+            ElseIf Val(odpowiedz) > 0 Then
 
                 Me.Close()
                 MsgBox("Nowe posiedzenie zostało pomyślnie dodane.")
