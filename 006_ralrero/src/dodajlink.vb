@@ -75,6 +75,6 @@ Public Class dodajlink
         cm_pid = 0
     End Sub
     Private Sub url_focus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles url.GotFocus
-        url.Select()
+        url.SelectAll()
     End Sub
 End Class
