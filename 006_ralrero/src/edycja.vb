@@ -62,6 +62,7 @@ Public Class edycja
             Next
             autor.SelectedIndex = autorindex
             typy = Split(arr(1), "#$%&")
+            autorindex = 0
             For i = 0 To UBound(typy)
                 arrTemp = Split(typy(i), "|")
                 Dim id_ty As Integer = arrTemp(0)
