@@ -8,6 +8,10 @@ Public Class edycja_grupy
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         ' gi holds type ids at the same indexes as the combo items. SelectedIndex is -1 when no
         ' types were loaded, and Item(-1) throws.
+        If typ_grupy.SelectedIndex < 0 Then
+            MsgBox("Nie wybrano typu grupy.")
+            Exit Sub
+        End If
         Dim typ = gi.Item(typ_grupy.SelectedIndex)
         ' Only "1" means saved.
         If getURL("/zapisz_grupe.asp", "gid=" & grupa_id & "&typ=" & typ & "&nazwa=" & HttpUtility.UrlEncode(nazwa_grupy.Text)) = "1" Then
