@@ -82,7 +82,7 @@ Public Class edycja_kontaktu
             Exit Sub
         End If
 
-        Dim tmp As String = getURL("/zapisz_kontakt.asp", "id=" & edytowany_kontakt & "&imie=" & System.Web.HttpUtility.UrlEncode(bimie.Text) & "&nazwisko=" & System.Web.HttpUtility.UrlEncode(bnazwisko.Text) & "&nazwa=" & System.Web.HttpUtility.UrlEncode(bnazwa.Text) & "&telefon=" & btelefon.Text & "&fax=" & System.Web.HttpUtility.UrlEncode(bfax.Text) & "&email=" & System.Web.HttpUtility.UrlEncode(bemail.Text) & "&typ=" & nowy_kontakt_grupa)
+        Dim tmp As String = getURL("/zapisz_kontakt.asp", "id=" & edytowany_kontakt & "&imie=" & System.Web.HttpUtility.UrlEncode(bimie.Text) & "&nazwisko=" & System.Web.HttpUtility.UrlEncode(bnazwisko.Text) & "&nazwa=" & System.Web.HttpUtility.UrlEncode(bnazwa.Text) & "&telefon=" & System.Web.HttpUtility.UrlEncode(btelefon.Text) & "&fax=" & System.Web.HttpUtility.UrlEncode(bfax.Text) & "&email=" & System.Web.HttpUtility.UrlEncode(bemail.Text) & "&typ=" & nowy_kontakt_grupa)
         If InStr(tmp, "ok") Then
             ' The reply's second line holds the saved contact's id, which the page needs for a new
             ' contact.
