@@ -8,15 +8,16 @@ Public Class edycja_posiedzenia
 
             Dim odp As String
 
-            odp = getURL("/zapisz_nowe_posiedzenie2.asp", "gid=" & aktywna_komisja & "&godzina=" & godzina.Text & "&termin=" & termin.Text & "&syg=" & sygnatura.Text & "&pid=" & aktywne_posiedzenie)
+            odp = getURL("/zapisz_nowe_posiedzenie2.asp", "gid=" & aktywna_komisja & "&godzina=" & Uri.EscapeDataString(godzina.Text) & "&termin=" & Uri.EscapeDataString(termin.Text) & "&syg=" & Uri.EscapeDataString(sygnatura.Text) & "&pid=" & aktywne_posiedzenie)
 
             ' The reply is converted to a number; any value above zero counts as success.
-            If odp > 0 Then
+            If Val(odp) > 0 Then
                 Me.Close()
                 MsgBox("Dane zostały pomyślnie zaktualizowane.")
                 odswiez()
             Else
                 MsgBox("Aktualizacja danych nie powiodła się.")
+                Exit Sub
             End If
 
             Me.Close()

@@ -107,11 +107,13 @@ Public Class PosiedzeniaTests
                 Assert.Equal("KB.0012.5.2026", p.sygnatura.Text)
                 Assert.Equal("12:00", p.godzina.Text)
                 p.godzina.Text = "13:30"
+                p.sygnatura.Text = "KB.0012.5.2026 & KB.0012.6.2026"
                 p.OK_Button.PerformClick()
             End Sub)
 
         Assert.Equal({"Dane zostały pomyślnie zaktualizowane."}, komunikaty)
         Assert.EndsWith(vbCrLf & "4" & vbCrLf & "13:30", getURL("/pobierz_posiedzenie.asp", "pid=102"))
+        Assert.Contains(vbCrLf & "KB.0012.5.2026 & KB.0012.6.2026" & vbCrLf, getURL("/pobierz_posiedzenie.asp", "pid=102"))
     End Sub
 
     <Fact>
