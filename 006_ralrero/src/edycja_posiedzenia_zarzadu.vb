@@ -13,7 +13,7 @@ Public Class edycja_posiedzenia_zarzadu
             Dim wyslij1 As String = getURL(url1, dane)
             ' The reply is converted to a number: above zero means saved; anything else is shown
             ' as a number already taken.
-            If wyslij1 > 0 Then
+            If IsNumeric(wyslij1) AndAlso wyslij1 > 0 Then
                 Call wczytaj_zarzad_do_menu(kadencja)
                 Me.Close()
 
