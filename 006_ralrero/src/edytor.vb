@@ -69,18 +69,17 @@ Public Class edytor
     End Sub
 
     Private Sub m_size_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_size.SelectedIndexChanged
-        ' The Font(FontFamily, Single) constructor gives a regular style, so bold, italic and
-        ' underline on the selection are replaced here, as in the two buttons below.
+        ' The selection's bold, italic and underline are kept, as in the two buttons below.
         Dim newSize As Single = CSng(m_size.Text)
         Dim newFamily As FontFamily = rtb.SelectionFont.FontFamily
-        rtb.SelectionFont = New Font(newFamily, newSize)
+        rtb.SelectionFont = New Font(newFamily, newSize, rtb.SelectionFont.Style)
     End Sub
 
     Private Sub m_powieksz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_powieksz.Click
         ' Grows by 4 points per click with no upper bound.
         Dim newSize As Single = rtb.SelectionFont.Size + 4
         Dim newFamily As FontFamily = rtb.SelectionFont.FontFamily
-        rtb.SelectionFont = New Font(newFamily, newSize)
+        rtb.SelectionFont = New Font(newFamily, newSize, rtb.SelectionFont.Style)
     End Sub
 
     Private Sub m_pomniejsz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_pomniejsz.Click
@@ -88,7 +87,7 @@ Public Class edytor
         Dim newSize As Single = rtb.SelectionFont.Size - 4
         If newSize < 8 Then newSize = 8
         Dim newFamily As FontFamily = rtb.SelectionFont.FontFamily
-        rtb.SelectionFont = New Font(newFamily, newSize)
+        rtb.SelectionFont = New Font(newFamily, newSize, rtb.SelectionFont.Style)
     End Sub
 
     Private Sub m_cut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_cut.Click
@@ -146,17 +145,17 @@ Public Class edytor
         Else
             m_right.Checked = False
         End If
-        If rtb.SelectionFont.Bold = True Then
+        If rtb.SelectionFont IsNot Nothing AndAlso rtb.SelectionFont.Bold = True Then
             m_bold.Checked = True
         Else
             m_bold.Checked = False
         End If
-        If rtb.SelectionFont.Underline = True Then
+        If rtb.SelectionFont IsNot Nothing AndAlso rtb.SelectionFont.Underline = True Then
             m_underline.Checked = True
         Else
             m_underline.Checked = False
         End If
-        If rtb.SelectionFont.Italic = True Then
+        If rtb.SelectionFont IsNot Nothing AndAlso rtb.SelectionFont.Italic = True Then
             m_italic.Checked = True
         Else
             m_italic.Checked = False
@@ -167,8 +166,10 @@ Public Class edytor
             m_list.Checked = False
         End If
         ' The Single size is converted to text implicitly, e.g. 12 shows as "12".
-        m_size.Text = rtb.SelectionFont.Size
-        m_font.Text = rtb.SelectionFont.FontFamily.Name
+        If rtb.SelectionFont IsNot Nothing Then
+            m_size.Text = rtb.SelectionFont.Size
+            m_font.Text = rtb.SelectionFont.FontFamily.Name
+        End If
     End Sub
 
     Private Sub rtb_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rtb.SelectionChanged
@@ -250,6 +251,7 @@ Public Class edytor
             ' Reply fields: 0 session id, 1 item id, 2 nid, 3 session number, 4 day offset, 5
             ' attachment name, 6 item name, 7 opening flag.
             Dim zalacznik() As String = Split(pobierz_zalacznik(zid), ",")
+            If UBound(zalacznik) < 7 Then Exit Sub
             Dim sid As String = zalacznik(3) 'nr sesji
             Dim dni As Double = CDbl(zalacznik(4)) 'dni
             Dim nazwapunktu As String = zalacznik(6) 'punkt
