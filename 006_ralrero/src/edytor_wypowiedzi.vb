@@ -10,7 +10,7 @@ Public Class edytor_wypowiedzi
     ' editor.
     If wypowiedz_id <> 0 And punkt <> 0 Then
       Dim wyp As String = getURL("/v3/otworz_wypowiedz.asp", "pid=" & punkt & "&id=" & wypowiedz_id)
-      If InStr(wyp, "error") = 0 Then
+      If wyp <> "error" Then
         wypowiedz.Text = wyp
       Else
         Me.Close()
