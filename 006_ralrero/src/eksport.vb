@@ -5,6 +5,7 @@ Module eksport
     ''' stops on cancel, so the next run can start.
     ''' </summary>
     Dim anuluj As Boolean = False
+    Dim blad_pliku As Boolean = False
     Sub synchronizuj(ByVal sender As Object, ByVal e As System.EventArgs)
         If (MessageBox.Show("Czy na pewno chcesz wyeksportować załączniki?", "Eksport załączników", System.Windows.Forms.MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes) Then
             Form1.bwProgress.Value = 0
@@ -89,8 +90,9 @@ Module eksport
                                     End If
                                     If plik_aktualna_na_serwerze = True Then
                                         test = 2
-                                        pliki_wyslane = pliki_wyslane + 1
+                                        blad_pliku = False
                                         Call wyslij_plik(sesja, nazwa_pliku_local)
+                                        If Not blad_pliku Then pliki_wyslane = pliki_wyslane + 1
                                     End If
 
                                 End If
@@ -215,8 +217,9 @@ Module eksport
                                 End If
                                 If plik_aktualna_na_serwerze = True Then
                                     test = 2
-                                    pliki_pobrane = pliki_pobrane + 1
+                                    blad_pliku = False
                                     Call pobierz_plik(sesja, nazwa_pliku_serwer)
+                                    If Not blad_pliku Then pliki_pobrane = pliki_pobrane + 1
                                 End If
                             End If
 
@@ -263,6 +266,7 @@ Module eksport
         Catch ex As OperationCanceledException
             anuluj_wysylanie()
         Catch ex As Exception
+            blad_pliku = True
             MsgBox("Wystąpił błąd podczas przesyłania pliku " & plik & vbNewLine & "Spróbuj ponownie.")
         End Try
     End Sub
@@ -283,6 +287,7 @@ Module eksport
         Catch ex As OperationCanceledException
             anuluj_wysylanie()
         Catch ex As Exception
+            blad_pliku = True
             MsgBox("Wystąpił błąd podczas importowania pliku " & plik & vbNewLine & "Spróbuj ponownie.")
         End Try
     End Sub
