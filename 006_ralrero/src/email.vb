@@ -121,13 +121,13 @@ Public Class email
         ' The size box text must parse as a number for CSng.
         Dim size As Single = CSng(m_size.Text)
         Dim f As FontFamily = rtb.SelectionFont.FontFamily
-        rtb.SelectionFont = New Font(f, size)
+        rtb.SelectionFont = New Font(f, size, rtb.SelectionFont.Style)
     End Sub
 
     Private Sub m_powieksz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_powieksz.Click
         Dim size As Single = rtb.SelectionFont.Size + 4
         Dim f As FontFamily = rtb.SelectionFont.FontFamily
-        rtb.SelectionFont = New Font(f, size)
+        rtb.SelectionFont = New Font(f, size, rtb.SelectionFont.Style)
     End Sub
 
     Private Sub m_pomniejsz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_pomniejsz.Click
@@ -135,7 +135,7 @@ Public Class email
         ' Shrinking stops at 8 points, so a size of 10 becomes 8 instead of 6.
         If size < 8 Then size = 8
         Dim f As FontFamily = rtb.SelectionFont.FontFamily
-        rtb.SelectionFont = New Font(f, size)
+        rtb.SelectionFont = New Font(f, size, rtb.SelectionFont.Style)
     End Sub
 
     Private Sub m_cut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_cut.Click
@@ -193,17 +193,17 @@ Public Class email
         Else
             m_right.Checked = False
         End If
-        If rtb.SelectionFont.Bold Then
+        If rtb.SelectionFont IsNot Nothing AndAlso rtb.SelectionFont.Bold Then
             m_bold.Checked = True
         Else
             m_bold.Checked = False
         End If
-        If rtb.SelectionFont.Underline Then
+        If rtb.SelectionFont IsNot Nothing AndAlso rtb.SelectionFont.Underline Then
             m_underline.Checked = True
         Else
             m_underline.Checked = False
         End If
-        If rtb.SelectionFont.Italic Then
+        If rtb.SelectionFont IsNot Nothing AndAlso rtb.SelectionFont.Italic Then
             m_italic.Checked = True
         Else
             m_italic.Checked = False
@@ -213,8 +213,10 @@ Public Class email
         Else
             m_list.Checked = False
         End If
-        m_size.Text = CStr(rtb.SelectionFont.Size)
-        m_font.Text = rtb.SelectionFont.FontFamily.Name
+        If rtb.SelectionFont IsNot Nothing Then
+            m_size.Text = CStr(rtb.SelectionFont.Size)
+            m_font.Text = rtb.SelectionFont.FontFamily.Name
+        End If
     End Sub
 
     Private Sub rtb_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rtb.SelectionChanged
