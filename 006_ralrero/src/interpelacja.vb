@@ -85,12 +85,12 @@ Public Class interpelacja
                 Dim parametry As Object
                 parametry = apiurl & "/v5/interpelacja_druk.asp?v=" & wersja_aplikacji & "&ukod=" & ukod & "&kid=" & kadencja & "&odpowiedz=" & odpowiedz & "&uid=" & uid & "&id=" & id & "&iid=" & iid & "&kod=" & System.Web.HttpUtility.UrlEncode(kod)
                 Dim myProcess As Process = Process.Start(New ProcessStartInfo() With {.FileName = Application.StartupPath & "\wkhtmltopdf.exe", .CreateNoWindow = True, .Arguments = parametry & " """ & path & """", .WindowStyle = ProcessWindowStyle.Hidden, .UseShellExecute = True})
-                myProcess.WaitForExit(10000)
+                myProcess.WaitForExit()
                 myProcess.Close()
                 Try
                     Process.Start(path)
                 Catch ex As Exception
-
+                    MsgBox("Nie można otworzyć pliku PDF." & vbCrLf & ex.Message)
                 End Try
             End If
         End With
@@ -110,7 +110,7 @@ Public Class interpelacja
 
                     Else
 
-                        If InStr(plik, ".exe") = 0 And InStr(plik, ".asp") = 0 And InStr(plik, ".com") = 0 And InStr(plik, ".rar") = 0 Then
+                        If Array.IndexOf(New String() {".exe", ".asp", ".com", ".rar"}, LCase(System.IO.Path.GetExtension(plik))) = -1 Then
                             If wysylanie = False Then
                                 Try
                                     wc = New WebClient()
@@ -169,10 +169,12 @@ Public Class interpelacja
 
         Else
             If Not (e.Error Is Nothing) Then
+                anulacja = False
                 wysylanie = False
                 MsgBox("Wystąpił błąd podczas przekazywania pliku - " & e.Error.Message, , "Wystąpił błąd")
                 wysylam()
             Else
+                anulacja = False
                 wysylanie = False
                 wysylam()
                 otworz_adres()
