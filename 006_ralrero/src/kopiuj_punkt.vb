@@ -90,6 +90,7 @@ Handles Label6.MouseDown
         ' pliki and sa_pliki are filled by pobierz_pliki during Load.
         If sa_pliki And jest3 Then
             For ik As Integer = 0 To UBound(tab3)
+                If Not IsNumeric(tab3(ik)) Then Continue For
                 Dim zrodlo As String = My.Settings.zalaczniki
 
                 For k As Integer = 0 To UBound(pliki)
