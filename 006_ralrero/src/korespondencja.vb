@@ -42,6 +42,7 @@ Public Class korespondencja
                 End If
             Next
 
+            adresaci_id = ""
             For Each kont As Object In email_lv.Items
                 adresaci_id = adresaci_id & kont.tag & ","
             Next
@@ -86,14 +87,14 @@ Public Class korespondencja
         ' before the converter starts.
         Me.Close()
         Dim pr As Process = Process.Start(ps)
-        ' Waits at most 10 seconds. If conversion takes longer, the PDF may not exist yet, and the
-        ' open below fails with no message.
-        pr.WaitForExit(10000)
+        ' Waits until the conversion finishes, so the PDF is complete before it is opened.
+        pr.WaitForExit()
         pr.Close()
         Try
             ' Opens the PDF with the program Windows associates with .pdf.
             Process.Start(druk)
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
         watek4.Abort()
     End Sub
@@ -120,11 +121,12 @@ Public Class korespondencja
         Me.Close()
 
         Dim pr As Process = Process.Start(ps)
-        pr.WaitForExit(10000)
+        pr.WaitForExit()
         pr.Close()
         Try
             Process.Start(druk)
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
         watek5.Abort()
     End Sub
@@ -145,12 +147,12 @@ Public Class korespondencja
         ps.UseShellExecute = True
         Me.Close()
         Dim pr As Process = Process.Start(ps)
-        pr.WaitForExit(10000)
+        pr.WaitForExit()
         pr.Close()
         Try
             Process.Start(druk)
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
         watek.Abort()
     End Sub
