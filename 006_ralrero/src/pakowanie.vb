@@ -75,30 +75,36 @@ Public Class pakowanie
         If Not root.EndsWith(Path.DirectorySeparatorChar.ToString()) Then root += Path.DirectorySeparatorChar
         Dim target As String
 
-        Do
-            zipEntry = s.GetNextEntry()
-            If zipEntry Is Nothing Then Exit Do
-
-            ' Plain concatenation, so destination should end with a separator: "C:\out\" plus
-            ' "12\a.txt" gives "C:\out\12\a.txt".
-            target = Path.GetFullPath(destination + zipEntry.Name)
-            If Not target.StartsWith(root, StringComparison.OrdinalIgnoreCase) Then Continue Do
-
-            fs = File.Create(target, 2048)
-
+        Try
             Do
-                size = s.Read(buffer, 0, 2048)
+                zipEntry = s.GetNextEntry()
+                If zipEntry Is Nothing Then Exit Do
+                If zipEntry.IsDirectory Then Continue Do
 
-                If (size = 0) Then
-                    Exit Do
-                End If
+                ' Plain concatenation, so destination should end with a separator: "C:\out\" plus
+                ' "12\a.txt" gives "C:\out\12\a.txt".
+                target = Path.GetFullPath(destination + zipEntry.Name)
+                If Not target.StartsWith(root, StringComparison.OrdinalIgnoreCase) Then Continue Do
 
-                fs.Write(buffer, 0, size)
+                Directory.CreateDirectory(Path.GetDirectoryName(target))
+                fs = File.Create(target, 2048)
+                Try
+                    Do
+                        size = s.Read(buffer, 0, 2048)
+
+                        If (size = 0) Then
+                            Exit Do
+                        End If
+
+                        fs.Write(buffer, 0, size)
+                    Loop
+                Finally
+                    fs.Close()
+                End Try
             Loop
-            fs.Close()
-        Loop
-
-        s.Close()
+        Finally
+            s.Close()
+        End Try
 
     End Sub
 End Class
