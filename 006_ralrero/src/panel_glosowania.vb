@@ -148,8 +148,8 @@ Public Class panel_glosowania
         ' Before the match, the code is trimmed, carriage returns are removed and it is cut to 15
         ' characters, so "ABC" followed by a CR compares equal to "ABC".
         gkod2 = Trim(gkod2)
-        gkod2 = Replace(gkod2, Chr(13), "")
         gkod2 = Replace(gkod2, Chr(13) & Chr(10), "")
+        gkod2 = Replace(gkod2, Chr(13), "")
         If Len(gkod2) > 15 Then
             gkod2 = gkod2.Substring(0, 15)
         End If
@@ -337,9 +337,8 @@ Public Class panel_glosowania
                 Dim pdfname As String = .FileName
                 Dim ar As Process
                 ar = Process.Start(New System.Diagnostics.ProcessStartInfo With {.FileName = Application.StartupPath & "\wkhtmltopdf.exe", .CreateNoWindow = True, .Arguments = """" & ahost & """ """ & pdfname & """", .WindowStyle = ProcessWindowStyle.Hidden, .UseShellExecute = True})
-                ' The wait for the converter is capped at 10 seconds. If it runs longer, opening
-                ' the PDF below may fail, and that error is shown in a message box.
-                ar.WaitForExit(10000)
+                ' Waits until the conversion finishes, so the PDF is complete before it is opened.
+                ar.WaitForExit()
                 ar.Close()
 
                 Try
