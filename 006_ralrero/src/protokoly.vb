@@ -80,9 +80,9 @@ Partial Public Class protokoly
 
                     Else
 
-                        ' The checks match anywhere in the lower-cased name, not only at the end.
-                        ' For example, "plan.company.pdf" contains ".com" and is refused.
-                        If InStr(filename, ".exe") = 0 And InStr(filename, ".asp") = 0 And InStr(filename, ".com") = 0 And InStr(filename, ".zip") = 0 And InStr(filename, ".rar") = 0 Then
+                        ' Only the lower-cased name's extension is checked, so "plan.company.pdf"
+                        ' is sent.
+                        If Array.IndexOf(New String() {".exe", ".asp", ".com", ".zip", ".rar"}, IO.Path.GetExtension(filename)) = -1 Then
                             If wysylanie = False Then
                                 Try
                                     wc = New System.Net.WebClient
@@ -157,11 +157,13 @@ Partial Public Class protokoly
 
         Else
             If (e.Error IsNot Nothing) Then
+                anulacja = False
                 wysylanie = False
                 MsgBox("Wystąpił błąd podczas przekazywania pliku - " + e.Error.Message, Title:="Wystąpił błąd")
                 wysylam()
             Else
 
+                anulacja = False
                 wysylanie = False
                 wysylam()
                 ' The page is reloaded only after a successful upload so it lists the new file.
@@ -209,7 +211,7 @@ Partial Public Class protokoly
 
                     Else
 
-                        If InStr(filename, ".exe") = 0 And InStr(filename, ".asp") = 0 And InStr(filename, ".com") = 0 And InStr(filename, ".zip") = 0 And InStr(filename, ".rar") = 0 Then
+                        If Array.IndexOf(New String() {".exe", ".asp", ".com", ".zip", ".rar"}, IO.Path.GetExtension(filename)) = -1 Then
                             If wysylanie = False Then
                                 Try
                                     wc = New System.Net.WebClient
