@@ -55,10 +55,10 @@ Public Class przemowienie
 
     Private Sub przemowienie_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Width = Screen.PrimaryScreen.WorkingArea.Width
-        Dim x As Integer = 0
+        Dim x As Integer = Screen.PrimaryScreen.WorkingArea.Left
         ' Full width of the primary screen's working area, with the bar's bottom edge on the
         ' bottom of that area.
-        Dim y As Integer = Screen.PrimaryScreen.WorkingArea.Height - Me.Height
+        Dim y As Integer = Screen.PrimaryScreen.WorkingArea.Bottom - Me.Height
         Me.Location = New Point(x, y)
 
         ' The end time is fixed here, so czas_wypowiedzi (minutes, default 5) must be set before
