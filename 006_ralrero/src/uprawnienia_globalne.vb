@@ -122,6 +122,8 @@ Public Class uprawnienia_globalne
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
 
+        If uprawnienia_zaawansowane.Visible AndAlso uprawnienia_zaawansowane.uuid <> edytowany_kontakt Then uprawnienia_zaawansowane.Close()
+
         With uprawnienia_zaawansowane
             .uuid = edytowany_kontakt
             .uimie = uimie
