@@ -13,6 +13,7 @@ Public Class Form1
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        Dim stary_exe As String = ""
         Try
             Button1.Text = "Aktualizacja w toku..."
             Button1.Enabled = False
@@ -26,7 +27,8 @@ Public Class Form1
             End If
 
             If IO.File.Exists(ralrero_pl) Then
-                IO.File.Move(ralrero_pl, Application.StartupPath + "\ralrero.pl.exe_" & Now.TimeOfDay.TotalMilliseconds & ".old")
+                stary_exe = Application.StartupPath + "\ralrero.pl.exe_" & Now.TimeOfDay.TotalMilliseconds & ".old"
+                IO.File.Move(ralrero_pl, stary_exe)
 
             End If
 
@@ -39,6 +41,15 @@ Public Class Form1
                 okej = 1
         Catch ex As Exception
             MsgBox("Wystąpił błąd podczas aktualizacji programu:" & vbCr & vbCr & ex.Message & vbCr & "---------------" & vbCr & "Skontaktuj się z administratorem programu.")
+            Try
+                If stary_exe <> "" AndAlso IO.File.Exists(stary_exe) Then
+                    Dim biezacy_exe As String = Application.StartupPath + "\ralrero.pl.exe"
+                    If IO.File.Exists(biezacy_exe) Then IO.File.Delete(biezacy_exe)
+                    IO.File.Move(stary_exe, biezacy_exe)
+                End If
+            Catch ex2 As Exception
+                MsgBox("Nie udało się przywrócić poprzedniej wersji programu:" & vbCr & vbCr & ex2.Message)
+            End Try
         Finally
 
         End Try
@@ -59,31 +70,31 @@ Public Class Form1
     Private Sub rozpakuj(ByVal plik As String)
         Dim rozpakuj As String = Application.StartupPath + "\" & plik
         Dim rozpakuj_do As String = Application.StartupPath + "\"
-        Dim archiwum As New ZipInputStream(File.OpenRead(rozpakuj))
-        Dim pozycja As ZipEntry
-        Dim rozmiar As Integer
-        Dim dane(2047) As Byte
-        Do
-            pozycja = archiwum.GetNextEntry()
-            If pozycja Is Nothing Then
-                Exit Do
-            End If
-            Dim katalog_docelowy As String = Path.GetFullPath(rozpakuj_do)
-            Dim sciezka_docelowa As String = Path.GetFullPath(Path.Combine(katalog_docelowy, pozycja.Name))
-            If Not sciezka_docelowa.StartsWith(katalog_docelowy, StringComparison.OrdinalIgnoreCase) Then
-                Throw New IOException("Nieprawidłowa ścieżka pliku w archiwum: " & pozycja.Name)
-            End If
-            Dim plik_wyjsciowy As FileStream = File.Create(sciezka_docelowa, 2048)
+        Using archiwum As New ZipInputStream(File.OpenRead(rozpakuj))
+            Dim pozycja As ZipEntry
+            Dim rozmiar As Integer
+            Dim dane(2047) As Byte
             Do
-                rozmiar = archiwum.Read(dane, 0, dane.Length)
-                If rozmiar = 0 Then
+                pozycja = archiwum.GetNextEntry()
+                If pozycja Is Nothing Then
                     Exit Do
                 End If
-                plik_wyjsciowy.Write(dane, 0, rozmiar)
+                Dim katalog_docelowy As String = Path.GetFullPath(rozpakuj_do)
+                Dim sciezka_docelowa As String = Path.GetFullPath(Path.Combine(katalog_docelowy, pozycja.Name))
+                If Not sciezka_docelowa.StartsWith(katalog_docelowy, StringComparison.OrdinalIgnoreCase) Then
+                    Throw New IOException("Nieprawidłowa ścieżka pliku w archiwum: " & pozycja.Name)
+                End If
+                Using plik_wyjsciowy As FileStream = File.Create(sciezka_docelowa, 2048)
+                    Do
+                        rozmiar = archiwum.Read(dane, 0, dane.Length)
+                        If rozmiar = 0 Then
+                            Exit Do
+                        End If
+                        plik_wyjsciowy.Write(dane, 0, rozmiar)
+                    Loop
+                End Using
             Loop
-            plik_wyjsciowy.Close()
-        Loop
-        archiwum.Close()
+        End Using
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click

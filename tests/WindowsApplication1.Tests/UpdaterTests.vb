@@ -50,13 +50,15 @@ Public Class UpdaterTests
     End Sub
 
     <Fact>
-    Public Sub Update_without_a_setup_on_the_server_shows_the_error()
+    Public Sub Update_without_a_setup_on_the_server_shows_the_error_and_puts_the_old_program_back()
         If File.Exists(api.SetupZip) Then File.Delete(api.SetupZip)
         Dim run As New UpdaterRun(api.Folder)
+        File.WriteAllText(Path.Combine(run.Folder, "ralrero.pl.exe"), "stary program")
 
         run.Run("update", api.Proxy)
 
         Assert.StartsWith("Wystąpił błąd podczas aktualizacji programu:", run.Boxes().Single())
+        Assert.Equal("stary program", File.ReadAllText(Path.Combine(run.Folder, "ralrero.pl.exe")))
     End Sub
 
     <Fact>
