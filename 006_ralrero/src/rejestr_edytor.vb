@@ -60,8 +60,8 @@ Public Class rejestr_edytor
 
         Dim size As Single = CSng(m_size.Text)
         Dim cur_fontfamily As FontFamily = rtb.SelectionFont.FontFamily
-        ' This Font constructor drops bold, italic and underline; only family and size carry over.
-        rtb.SelectionFont = New Font(cur_fontfamily, size)
+        ' Family and style carry over; only the size changes.
+        rtb.SelectionFont = New Font(cur_fontfamily, size, rtb.SelectionFont.Style)
 
     End Sub
     Private Sub m_powieksz_Click(ByVal sender As Object, ByVal e As EventArgs) Handles m_powieksz.Click
@@ -69,7 +69,7 @@ Public Class rejestr_edytor
         ' Grows by 4 points, e.g. 10 becomes 14.
         Dim size As Single = rtb.SelectionFont.Size + 4
         Dim cur_fontfamily As FontFamily = rtb.SelectionFont.FontFamily
-        rtb.SelectionFont = New Font(cur_fontfamily, size)
+        rtb.SelectionFont = New Font(cur_fontfamily, size, rtb.SelectionFont.Style)
 
     End Sub
     Private Sub m_pomniejsz_Click(ByVal sender As Object, ByVal e As EventArgs) Handles m_pomniejsz.Click
@@ -80,7 +80,7 @@ Public Class rejestr_edytor
             size = 8
         End If
         Dim cur_fontfamily As FontFamily = rtb.SelectionFont.FontFamily
-        rtb.SelectionFont = New Font(cur_fontfamily, size)
+        rtb.SelectionFont = New Font(cur_fontfamily, size, rtb.SelectionFont.Style)
 
     End Sub
     Private Sub m_cut_Click(ByVal sender As Object, ByVal e As EventArgs) Handles m_cut.Click
@@ -146,17 +146,17 @@ Public Class rejestr_edytor
         Else
             m_right.Checked = False
         End If
-        If rtb.SelectionFont.Bold Then
+        If rtb.SelectionFont IsNot Nothing AndAlso rtb.SelectionFont.Bold Then
             m_bold.Checked = True
         Else
             m_bold.Checked = False
         End If
-        If rtb.SelectionFont.Underline Then
+        If rtb.SelectionFont IsNot Nothing AndAlso rtb.SelectionFont.Underline Then
             m_underline.Checked = True
         Else
             m_underline.Checked = False
         End If
-        If rtb.SelectionFont.Italic Then
+        If rtb.SelectionFont IsNot Nothing AndAlso rtb.SelectionFont.Italic Then
             m_italic.Checked = True
         Else
             m_italic.Checked = False
@@ -166,8 +166,10 @@ Public Class rejestr_edytor
         Else
             m_list.Checked = False
         End If
-        m_size.Text = rtb.SelectionFont.Size
-        m_font.Text = rtb.SelectionFont.FontFamily.Name
+        If rtb.SelectionFont IsNot Nothing Then
+            m_size.Text = rtb.SelectionFont.Size
+            m_font.Text = rtb.SelectionFont.FontFamily.Name
+        End If
 
     End Sub
     Private Sub rtb_SelectionChanged(ByVal sender As Object, ByVal e As EventArgs) Handles rtb.SelectionChanged
