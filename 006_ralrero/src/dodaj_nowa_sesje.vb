@@ -9,11 +9,11 @@ Public Class dodaj_nowa_sesje
             Dim url = "/zapisz_nowa_sesje2.asp"
             Dim k = "kid=" + CStr(kadencja) + "&numer=" + numer_sesji.Text + "&sid=" + CStr(aktywna_sesja)
 
-            Dim t = "&termin=" + termin.Text + "&syg=" + System.web.HttpUtility.UrlEncode(sygnatura.Text) + "&godzina=" + godzina.Text
+            Dim t = "&termin=" + termin.Text + "&syg=" + System.web.HttpUtility.UrlEncode(sygnatura.Text) + "&godzina=" + System.web.HttpUtility.UrlEncode(godzina.Text)
 
             ' A reply above zero means the server saved the session; zero or below means this
-            ' number is already taken in the term. A non-numeric reply makes CDbl throw.
-            If CDbl(getURL(url, k + t)) > 0 Then
+            ' number is already taken in the term. A non-numeric reply counts as zero.
+            If Val(getURL(url, k + t)) > 0 Then
                 odswiez()
                 Me.Close()
                 MsgBox("Dane zostały pomyślnie zapisane.")
