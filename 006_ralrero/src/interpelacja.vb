@@ -51,7 +51,6 @@ Public Class interpelacja
         Randomize()
         Dim losowy As Integer
         losowy = Int((1000000 * Rnd()))
-        losowy = CStr(losowy)
         WebBrowser1.Visible = True
         WebBrowser1.Url = New Uri(apiurl & "/v5/interpelacja.asp?ikod=" + kod + "&iid=" + CStr(iid) & "&v=" & wersja_aplikacji & "&ukod=" & ukod & "&kid=" & kadencja & "&uid=" & uid & "&lnrnd=" & losowy)
         WebBrowser1.Select()

@@ -61,7 +61,6 @@ Public Class korespondencja
         ' separate runs rarely write to the same file.
         rnd_part = Int(1000000 * Rnd())
         ksuf = rnd_part
-        ksuf = CStr(ksuf)
 
 
         Dim druk As String = Environment.GetEnvironmentVariable("Temp") & "\druk_" & ksuf & ".pdf"
@@ -105,7 +104,6 @@ Public Class korespondencja
         Randomize()
         rnd_part = Int(1000000 * Rnd())
         ksuf = rnd_part
-        ksuf = CStr(ksuf)
 
 
         Dim druk As String = Environment.GetEnvironmentVariable("Temp") & "\druk_" & ksuf & ".pdf"
@@ -137,7 +135,6 @@ Public Class korespondencja
         Randomize()
         rnd_part = Int(1000000 * Rnd())
         ksuf = rnd_part
-        ksuf = CStr(ksuf)
 
         Dim druk As String = Environment.GetEnvironmentVariable("Temp") & "\druk_" & ksuf & ".pdf"
 

@@ -134,7 +134,6 @@ Public Class panel_glosowania
         ' different URLs.
         Randomize()
         lnr = Int(1000000 * Rnd())
-        lnr = CStr(lnr)
 
         Dim strurl As Object = ""
 
@@ -186,7 +185,6 @@ Public Class panel_glosowania
 
         Randomize()
         lnr = Int(1000000 * Rnd())
-        lnr = CStr(lnr)
 
         Dim strurl As Object = apiurl & "/v7/glosuj3.asp?akcja=start&ukryj=" & ukryjwyn & "&astart=" & auruchomienie & "&azamykanie=" & azamykanie & "&gid=" & gid & "&sid=" & aktywna_sesja & "&v=" & wersja_aplikacji & "&ukod=" & ukod & "&kid=" & kadencja & "&uid=" & uid & "&lnrnd=" & lnr
         WebBrowser1.Url = New System.Uri(strurl)
@@ -204,7 +202,6 @@ Public Class panel_glosowania
 
         Randomize()
         lnr = Int(1000000 * Rnd())
-        lnr = CStr(lnr)
 
         Dim strurl As Object = apiurl & "/v7/glosuj3.asp?akcja=anuluj&gid=" & gid & "&sid=" & aktywna_sesja & "&v=" & wersja_aplikacji & "&ukod=" & ukod & "&kid=" & kadencja & "&uid=" & uid & "&lnrnd=" & lnr
         WebBrowser1.Url = New System.Uri(strurl)

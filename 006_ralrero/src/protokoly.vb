@@ -258,7 +258,6 @@ Partial Public Class protokoly
         ' The random value from 0 to 999999 makes each reload use a different URL, so the browser
         ' does not reuse a cached copy of the page.
         Dim nrrnd As Integer = CInt(Int(1000000 * Rnd()))
-        nrrnd = CStr(nrrnd)
         WebBrowser1.Visible = True
 
         Dim Address = apiurl & "/v4/protokol.asp?sid=" & numer_posiedzenia & "&v=" & wersja_aplikacji & "&ukod=" & ukod & "&kid=" & kadencja & "&uid=" & uid & "&lnrnd=" & nrrnd

@@ -30,7 +30,6 @@ Public Class rejestr_uchwal
             Dim lnrnd As Integer
             ' A random 0 to 999999 is sent as lnrnd, so repeated loads request different URLs.
             lnrnd = Int(1000000 * Rnd())
-            lnrnd = CStr(lnrnd)
 
 
             Dim nwww As Object
@@ -75,7 +74,6 @@ Public Class rejestr_uchwal
         Dim lnrnd As Integer
         Randomize()
         lnrnd = Int(1000000 * Rnd())
-        lnrnd = CStr(lnrnd)
 
 
         Dim nwww As Object

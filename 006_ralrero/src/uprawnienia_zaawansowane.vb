@@ -20,7 +20,6 @@ Public Class uprawnienia_zaawansowane
         Randomize()
         ' Number from 0 to 999999 sent as lnrnd, so the URL differs on each open.
         i = Int(1000000 * Rnd)
-        i = CStr(i)
         WebBrowser1.Visible = True
         Dim url As String = apiurl & "/v6/uprawnienia_zaawansowane.asp?v=" & wersja_aplikacji & "&ukod=" & ukod & "&kid=" & kadencja & "&uid=" & uid & "&lnrnd=" & i & "&id=" & uuid
         WebBrowser1.Url = New Uri(url)
