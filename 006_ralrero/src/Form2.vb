@@ -84,9 +84,7 @@ Public Class Form2
             ' This needs the document written by resetuj, since r() is defined there. The
             ' zminimalizowane flag is set on minimize and cleared only here, so the scroll runs
             ' once after each restore.
-            If Not history.Document Is Nothing Then
-                history.Document.InvokeScript("r")
-            End If
+            wywolaj_skrypt(history, "r")
         End If
     End Sub
 
