@@ -5,7 +5,6 @@ Module eksport
     ''' stops on cancel, so the next run can start.
     ''' </summary>
     Dim anuluj As Boolean = False
-    Dim blad_pliku As Boolean = False
     Sub synchronizuj(ByVal sender As Object, ByVal e As System.EventArgs)
         If (MessageBox.Show("Czy na pewno chcesz wyeksportować załączniki?", "Eksport załączników", System.Windows.Forms.MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes) Then
             Form1.bwProgress.Value = 0
@@ -90,9 +89,7 @@ Module eksport
                                     End If
                                     If plik_aktualna_na_serwerze = True Then
                                         test = 2
-                                        blad_pliku = False
-                                        Call wyslij_plik(sesja, nazwa_pliku_local)
-                                        If Not blad_pliku Then pliki_wyslane = pliki_wyslane + 1
+                                        If wyslij_plik(sesja, nazwa_pliku_local) Then pliki_wyslane = pliki_wyslane + 1
                                     End If
 
                                 End If
@@ -217,9 +214,7 @@ Module eksport
                                 End If
                                 If plik_aktualna_na_serwerze = True Then
                                     test = 2
-                                    blad_pliku = False
-                                    Call pobierz_plik(sesja, nazwa_pliku_serwer)
-                                    If Not blad_pliku Then pliki_pobrane = pliki_pobrane + 1
+                                    If pobierz_plik(sesja, nazwa_pliku_serwer) Then pliki_pobrane = pliki_pobrane + 1
                                 End If
                             End If
 
@@ -259,18 +254,19 @@ Module eksport
             IO.File.SetLastWriteTime(filename, Now())
         End If
     End Sub
-    Private Sub wyslij_plik(ByVal sesja As Integer, ByVal plik As String)
+    Private Function wyslij_plik(ByVal sesja As Integer, ByVal plik As String) As Boolean
         Try
             Dim plik_lokal As String = My.Settings.zalaczniki & "\" & sesja & "\" & plik
             My.Computer.Network.UploadFile(plik_lokal, api_url & "/admin/upload_file.asp?id=" & sesja & "&v=" & wersja_aplikacji & "&uid=" & uid & "&ukod=" & ukod, "", "", True, 500000000)
         Catch ex As OperationCanceledException
             anuluj_wysylanie()
         Catch ex As Exception
-            blad_pliku = True
             MsgBox("Wystąpił błąd podczas przesyłania pliku " & plik & vbNewLine & "Spróbuj ponownie.")
+            Return False
         End Try
-    End Sub
-    Private Sub pobierz_plik(ByVal sesja As Integer, ByVal plik As String)
+        Return True
+    End Function
+    Private Function pobierz_plik(ByVal sesja As Integer, ByVal plik As String) As Boolean
         Try
             ' The trailing separator makes the check stop at a folder boundary, so with a session
             ' folder "12" a path under "123" does not pass as being inside "12".
@@ -287,10 +283,11 @@ Module eksport
         Catch ex As OperationCanceledException
             anuluj_wysylanie()
         Catch ex As Exception
-            blad_pliku = True
             MsgBox("Wystąpił błąd podczas importowania pliku " & plik & vbNewLine & "Spróbuj ponownie.")
+            Return False
         End Try
-    End Sub
+        Return True
+    End Function
     Public Function MD5CalcFile(ByVal filepath As String) As String
         ' odczyt 100000 bajtów na raz - można zmienić na większą lub mniejszą paczkę
         Dim bufferLength As Integer = 100000
