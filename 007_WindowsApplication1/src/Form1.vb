@@ -14,13 +14,13 @@ Public Class Form1
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim stary_exe As String = ""
+        Dim ralrero_pl As String = Application.StartupPath + "\ralrero.pl.exe"
         Try
             Button1.Text = "Aktualizacja w toku..."
             Button1.Enabled = False
             Thread.Sleep(300)
 
             Dim ralrero_zip As String = Application.StartupPath + "\ralrero.zip"
-            Dim ralrero_pl As String = Application.StartupPath + "\ralrero.pl.exe"
 
             If IO.File.Exists(ralrero_zip) Then
                 IO.File.Move(ralrero_zip, Application.StartupPath + "\ralrero.pl.zip_" & Now.TimeOfDay.TotalMilliseconds & ".old")
@@ -43,9 +43,8 @@ Public Class Form1
             MsgBox("Wystąpił błąd podczas aktualizacji programu:" & vbCr & vbCr & ex.Message & vbCr & "---------------" & vbCr & "Skontaktuj się z administratorem programu.")
             Try
                 If stary_exe <> "" AndAlso IO.File.Exists(stary_exe) Then
-                    Dim biezacy_exe As String = Application.StartupPath + "\ralrero.pl.exe"
-                    If IO.File.Exists(biezacy_exe) Then IO.File.Delete(biezacy_exe)
-                    IO.File.Move(stary_exe, biezacy_exe)
+                    If IO.File.Exists(ralrero_pl) Then IO.File.Delete(ralrero_pl)
+                    IO.File.Move(stary_exe, ralrero_pl)
                 End If
             Catch ex2 As Exception
                 MsgBox("Nie udało się przywrócić poprzedniej wersji programu:" & vbCr & vbCr & ex2.Message)
