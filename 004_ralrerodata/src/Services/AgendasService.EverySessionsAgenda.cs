@@ -240,9 +240,9 @@ namespace ralrero.data.Services
                 {
                     if (!sclShortRepo)
                         return await _unitOfWork.AgendaWyszukajDlaPanelRepo.GetById(puGInner.First().SesjaIdFk ?? default, pointId ?? default, currentUser.OsobaId).ProjectTo<AgendaDTO>(_mapperDTO.ConfigurationProvider).SingleOrDefaultAsync();
+                    else
+                        return await _unitOfWork.AgendaWyszukajDlaPanelRepo.GetById(puGInner.First().SesjaIdFk ?? default, pointId ?? default, null).ProjectTo<AgendaDTO>(_mapperDTO.ConfigurationProvider).SingleOrDefaultAsync();
                 }
-                else
-                    return await _unitOfWork.AgendaWyszukajDlaPanelRepo.GetById(puGInner.First().SesjaIdFk ?? default, pointId ?? default, null).ProjectTo<AgendaDTO>(_mapperDTO.ConfigurationProvider).SingleOrDefaultAsync();
             }
             return null;
         }
