@@ -83,6 +83,10 @@ public class VotingTests : IClassFixture<HostFixture>
         form.id = added.id;
         var updated = await votings.UpdateVoting(p1, form, user);
         Assert.Equal("TAK\r\nNIE", updated.description);
+        // Głosowanie punktu innej sesji nie zmienia się przez sesję, do której nie należy.
+        var foreign = Voting(await SessionData.NewSession(_host, user, "Sesja bez tego głosowania", group: Group), "Głosowanie z innej sesji");
+        foreign.id = added.id;
+        await Assert.ThrowsAsync<NotFoundException>(() => votings.UpdateVoting(p1, foreign, user));
         await votings.EditVotingName(p1, new EditVotingNameDTO { Id = added.id, Sid = sid, Name = "Głosowanie nad autopoprawką" }, user);
         var metadata = await votings.GetVotingMetadata(user, added.id, p1, sid);
         Assert.Equal("Głosowanie nad autopoprawką", metadata.Name);

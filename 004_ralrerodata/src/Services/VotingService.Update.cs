@@ -48,7 +48,8 @@ namespace ralrero.data.Services
                 }
 
                 // check if voting exist
-                var ifExist = await _ralreRoRepository.Glosowania.AnyAsync(item => item.Id == votingDTO.id && item.Pid == pid);
+                var ifExist = await _ralreRoRepository.Glosowania.AnyAsync(item => item.Id == votingDTO.id && item.Pid == pid)
+                    && await _ralreRoRepository.Punkties.AnyAsync(point => point.Id == pid && point.Sid == votingDTO.sid);
                 if (!ifExist)
                 {
                     throw new NotFoundException("Cannot found voting with given data");
