@@ -2,6 +2,7 @@ using System.Text;
 using Microsoft.AspNetCore.Http;
 using Microsoft.Extensions.DependencyInjection;
 using ralrero.common.Exceptions;
+using ralrero.data.DataAccess;
 using ralrero.data.DTOs.GlobalDTO;
 using ralrero.data.DTOs.SessionDTO;
 using ralrero.data.DTOs.SessionTemplateDTO;
@@ -86,6 +87,17 @@ public class SessionJobsTests : IClassFixture<HostFixture>
         Assert.Contains(window, session => session.id == future);
         Assert.DoesNotContain(window, session => session.id == past);
         Assert.Contains(await sessions.GetArchiveSessions(user), session => session.id == past);
+
+        // Jedenaście nowszych sesji, dodawanych od najstarszej: archiwum daje dziesięć najnowszych.
+        var context = scope.ServiceProvider.GetRequiredService<ralreroContext>();
+        var recent = new List<int>();
+        for (var hour = 0; hour < 11; hour++)
+        {
+            recent.Add(await SessionData.NewSession(_host, user, "Sesja archiwalna " + hour, days: -2));
+            (await context.Sesjes.FindAsync(recent[^1]))!.Czas = DateTime.Today.AddDays(-2).AddHours(hour);
+            await context.SaveChangesAsync();
+        }
+        Assert.Equal(recent.Skip(1).Reverse(), (await sessions.GetArchiveSessions(user)).Select(session => session.id));
 
         var found = await sessions.SearchSessions(new SearchSessionDTO { SearchText = "archiwalna", DateFrom = DateTime.Today.AddDays(-11), ItemsPerPage = 50 }, user);
         Assert.Contains(found.Items, session => session.id == past);

@@ -197,8 +197,8 @@ public sealed class SesjesRepository : BaseRepository<Sesje>, ISesjesRepository
             .Where(session => !blocked.Contains(session.sessionGroups.Lid))
             .AsNoTracking()
             .Select(session => session.session)
-            .OrderByDescending(session => session.Czas)
             .Distinct()
+            .OrderByDescending(session => session.Czas)
             .Take(10);
     }
 
