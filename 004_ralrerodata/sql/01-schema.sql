@@ -1774,6 +1774,7 @@ CREATE TABLE "RadaKadencjes" (
     "Rid" integer,
     "Kod" text,
     "RokOd" integer,
+    "RokDo" integer,
     CONSTRAINT "PK_RadaKadencjes" PRIMARY KEY ("Id")
 );
 

@@ -9,7 +9,7 @@ INSERT INTO "RadyMiejskies" ("Id", "Nazwa", "Domena", "Klient", "Licencje", "Lic
     "Sms", "Glosowanie", "Informator", "Interpelacje", "Dyskusja", "Biplo", "Dicentis")
 VALUES (1, 'Rada Miejska w Przykładowie', '', 1, 3, 1, 'Przykładowo', 1, 1, 1, 1, 1, 0, false);
 
-INSERT INTO "RadaKadencjes" ("Id", "Rid", "Kod", "RokOd") VALUES (1, 1, 'k2024prz', 2024);
+INSERT INTO "RadaKadencjes" ("Id", "Rid", "Kod", "RokOd", "RokDo") VALUES (1, 1, 'k2024prz', 2024, 2029);
 
 INSERT INTO "LudzieTypies" ("Id", "Nazwa", "Typ", "Kid", "Aktywny", "Kolor", "Rejestr", "NazwaPosiedzenia",
     "SygnaturaDomyslna", "MiejscePosiedzenia", "NumeracjaPosiedzen", "Posiedzenia", "Widoczny", "Kod",

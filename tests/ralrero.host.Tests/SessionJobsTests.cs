@@ -109,7 +109,7 @@ public class SessionJobsTests : IClassFixture<HostFixture>
         var metadata = await sessions.GetSessionMetadata(future, user);
         Assert.True(metadata.Session.last_edit_time > before);
         Assert.Equal(("Sala sesyjna ratusza", 20), (metadata.Session.meeting_place, metadata.Session.number));
-        Assert.Equal("Rada Miejska w Przykładowie", metadata.CityCouncil.name);
+        Assert.Equal(("Rada Miejska w Przykładowie", 2024, 2029), (metadata.CityCouncil.name, metadata.CityCouncil.year_from, metadata.CityCouncil.year_to));
     }
 
     [Fact]

@@ -6,5 +6,6 @@ namespace ralrero.data.Models
         public int? Rid { get; set; }
         public string? Kod { get; set; }
         public int? RokOd { get; set; }
+        public int? RokDo { get; set; }
     }
 }

@@ -550,7 +550,7 @@ namespace ralrero.data.Services
                     city = council.Miasto ?? string.Empty,
                     name = council.Nazwa ?? string.Empty,
                     year_from = councilCadence.RokOd.GetValueOrDefault(-1),
-                    year_to = councilCadence.RokOd.GetValueOrDefault(-1)
+                    year_to = councilCadence.RokDo.GetValueOrDefault(-1)
                 };
 
                 dto.UserSessionReads = _ralreRoRepository.Ludzies.GetPeopleSessionRead(sessionId)
