@@ -386,10 +386,11 @@ namespace ralrero.data.Services
 
             try
             {
-                // Only a new top-level point (Pid 0) is checked against existing top-level points
-                // with the same Kolejnosc.
+                // Only a new top-level point (Pid 0) is checked against the session's existing
+                // top-level points with the same Kolejnosc.
                 Punkty? existMainParentAgendaInMainSession = request.Pid == 0 
                                                             ? await _ralreRoRepository.Punkties.FirstOrDefaultAsync(item => item.Pid == 0 &&
+                                                                                                                            item.Sid == sessionId &&
                                                                                                                             item.Kolejnosc == request.Kolejnosc &&
                                                                                                                             item.Sesja.Zakonczone != true &&
                                                                                                                             item.Sesja.Aktywny != false) 
