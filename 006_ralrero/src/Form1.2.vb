@@ -195,13 +195,14 @@ Partial Public Class Form1
 
     Public Sub geturlasync(ByVal url As String, ByVal param As String)
 
-        bw_url = url
-        bw_url_param = param
-
-        ' While a request is running, a new call only replaces the stored URL and parameters and
-        ' starts nothing. The completion handler then clears them.
+        ' While a request is running, a new call waits in bw_url_kolejka and the completion
+        ' handler sends it after the running one.
         If BackgroundWorker_url.IsBusy <> True Then
+            bw_url = url
+            bw_url_param = param
             BackgroundWorker_url.RunWorkerAsync()
+        Else
+            bw_url_kolejka.Enqueue({url, param})
         End If
 
     End Sub
@@ -227,6 +228,11 @@ Partial Public Class Form1
         ' Clearing these means a later worker run without a fresh URL makes no request.
         bw_url = ""
         bw_url_param = ""
+
+        If bw_url_kolejka.Count > 0 Then
+            Dim nastepny() As String = bw_url_kolejka.Dequeue()
+            geturlasync(nastepny(0), nastepny(1))
+        End If
 
     End Sub
 

@@ -16,6 +16,10 @@ Partial Public Class Form1
     Public cmenu_kod As String
     Public bw_url As String
     Public bw_url_param As String
+    ''' <summary>
+    ''' Requests made by geturlasync while the worker was busy, as {url, param}, in call order.
+    ''' </summary>
+    Public bw_url_kolejka As New Queue(Of String())
 
     ''' <summary>
     ''' A Thread object can be started only once. Starting it again after it has run throws
